@@ -1,0 +1,7 @@
+''' <summary>
+''' One area's display name and its total.
+''' </summary>
+Public Interface INAreaTotalDetail
+    Function GetName() As String
+    Function GetTotal() As Integer
+End Interface

@@ -1,0 +1,4 @@
+Partial Class frmLCDMain
+    Inherits FrmDialogTemplet
+
+End Class
