@@ -128,7 +128,7 @@ namespace AccessUploadOfChina.Repository
             {
                 // Passing true as buffered loads all rows before the connection is disposed, so
                 // enumerating later still works.
-                return conn.Query<TEntity>(sql, null, null, true);
+                return conn.Query<TEntity>(sql, (object)null, null, true);
             }
         }
 
@@ -137,7 +137,7 @@ namespace AccessUploadOfChina.Repository
             using (SqlConnection conn = new SqlConnection(ConnectionStr))
             {
                 // Buffered for the same reason: the connection is gone once the method returns.
-                return conn.Query<T>(sql, null, null, true);
+                return conn.Query<T>(sql, (object)null, null, true);
             }
         }
 

@@ -1,0 +1,8 @@
+# Sourced by the scripts: starts an Xvfb display unless DISPLAY already works, and exports DISPLAY.
+if ! xdpyinfo >/dev/null 2>&1; then
+  export DISPLAY=:${XVFB_DISPLAY:-91}
+  if ! xdpyinfo >/dev/null 2>&1; then
+    Xvfb "$DISPLAY" -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+    for _ in $(seq 50); do xdpyinfo >/dev/null 2>&1 && break; sleep 0.1; done
+  fi
+fi
