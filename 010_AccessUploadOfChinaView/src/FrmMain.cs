@@ -16,6 +16,10 @@ using System.Threading;
 using System.Windows.Forms;
 using System.Xml.Serialization;
 using AccessUploadOfChina.Utility;
+using Department_China_Upload = AccessUploadOfChina.Model.Department_China_Upload;
+using Personnel = AccessUploadOfChina.Model.Personnel;
+using Personnel_China_Upload = AccessUploadOfChina.Model.Personnel_China_Upload;
+using CardRecord_China_Upload = AccessUploadOfChina.Model.CardRecord_China_Upload;
 
 namespace AccessUploadOfChina.View
 {
@@ -593,7 +597,7 @@ namespace AccessUploadOfChina.View
         {
             if (!OpeCur.BLLSession.Department_China_Upload.Modify(value, new string[] { "UploadState", "AsncyCode", "TeamSysNo" }))
             {
-                IoOper.FileWrite(Path.Combine(Environment.CurrentDirectory, _Department_China_Upload), ToJson(value), overWritten: true, newFile: false);
+                IoOper.FileWrite(Path.Combine(Environment.CurrentDirectory, _Department_China_Upload), ToJson(value), wrap: true, newFile: false);
             }
         }
         /// <summary>

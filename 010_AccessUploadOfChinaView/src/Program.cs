@@ -41,8 +41,8 @@ namespace AccessUploadOfChina.View
                 Start.directSetTime = true;
             }
 
-            Process[] processes = Process.GetProcesses();
             Process currentProcesses = Process.GetCurrentProcess();
+            Process[] processes = Process.GetProcessesByName(currentProcesses.ProcessName);
 
             IEnumerable<Process> list = processes.Where(o => o.ProcessName == currentProcesses.ProcessName && o.Id != currentProcesses.Id);
 

@@ -1,5 +1,4 @@
 using AccessUploadOfChina.Model;
-using AccessUploadOfChina.Model.HttpModel;
 using AccessUploadOfChina.Service;
 using AccessUploadOfChina.Utility;
 using AccessUploadOfChina.View.Helper;
@@ -76,7 +75,7 @@ namespace AccessUploadOfChina.View
             {
                 Task.Factory.StartNew(() => { CheckAndSetSystemTime(); });
 
-            DataPool.ConnectionString = TalvaRa.RealNameAccess.Helper.Utility.GetConnectString();
+            AccessUploadOfChina.Utility.DataPool.ConnectionString = TalvaRa.RealNameAccess.Helper.Utility.GetConnectString();
 
                 if (ServiceHelper.TestConnection(TalvaRa.RealNameAccess.Helper.Utility.GetConnectString()))
                 {

@@ -395,10 +395,18 @@ namespace SqlServerStandIn
                 case "CREATE":
                     if (k1 == "DATABASE") { CreateDatabase(Value(s[2])); Done(w, inProc, 0, false); return; }
                     if (k1 == "TABLE") { Exec(TSql.Join(CreateTable(s))); Done(w, inProc, 0, false); return; }
+                    if (k1 == "TRIGGER") { CreateTrigger(StripStorage(s)); Done(w, inProc, 0, false); return; }
                     if (k1 != "VIEW") { Exec(TSql.Join(StripStorage(TSql.Rewrite(s)))); Done(w, inProc, 0, false); return; }
                     break;
                 case "DROP":
                     if (k1 == "DATABASE") { DropDatabase(Value(s[2])); Done(w, inProc, 0, false); return; }
+                    if (k1 == "TRIGGER")
+                    {
+                        var trigger = StripStorage(s)[2].Name;
+                        foreach (var suffix in new[] { "", "_INSERT", "_UPDATE", "_DELETE" }) Exec("DROP TRIGGER IF EXISTS [" + trigger + suffix + "]");
+                        Done(w, inProc, 0, false);
+                        return;
+                    }
                     break;
                 case "ALTER":
                     if (k1 == "TABLE") AlterTable(s);
@@ -716,6 +724,28 @@ namespace SqlServerStandIn
                 Exec("ALTER TABLE [" + temp + "] RENAME TO [" + table + "]");
             }
             // constraints, CHECK / NOCHECK: SQLite keeps no such thing; nothing to do
+        }
+
+        /// <summary>
+        /// CREATE TRIGGER t ON table AFTER INSERT, UPDATE AS ... -> one SQLite row trigger per event, in which
+        /// the tables inserted and deleted are the row's NEW and OLD values.
+        /// </summary>
+        void CreateTrigger(List<Token> s)
+        {
+            var name = s[2].Name;
+            var on = s.FindIndex(t => t.Key == "ON");
+            var table = s[on + 1].Name;
+            var asAt = s.FindIndex(on, t => t.Key == "AS");
+            var events = s.GetRange(on + 2, asAt - on - 2).Where(t => t.Key == "INSERT" || t.Key == "UPDATE" || t.Key == "DELETE").Select(t => t.Key).ToList();
+            var body = s.Skip(asAt + 1).ToList();
+            if (body.Count > 1 && body[0].Key == "BEGIN" && body[body.Count - 1].Key == "END") body = body.GetRange(1, body.Count - 2);
+            var columns = TableColumns(table);
+            string Row(string which) => "(SELECT " + string.Join(", ", columns.Select(c => which + ".[" + c + "] AS [" + c + "]")) + ")";
+            var statements = TSql.Split(body).Select(st => TSql.Join(TSql.Rewrite(st).Select(t =>
+                t.Kind == Kind.Word && (t.Key == "INSERTED" || t.Key == "DELETED") ? new Token(Kind.Word, Row(t.Key == "INSERTED" ? "NEW" : "OLD")) : t)));
+            foreach (var e in events)
+                Exec("CREATE TRIGGER [" + name + (events.Count > 1 ? "_" + e : "") + "] AFTER " + e + " ON [" + table + "] FOR EACH ROW BEGIN " +
+                     string.Join("; ", statements) + "; END");
         }
 
         static List<List<Token>> SplitTop(List<Token> s)

@@ -106,6 +106,8 @@ namespace SqlServerStandIn
                 var t = tokens[i];
                 if (t.Is("(")) depth++;
                 if (t.Is(")")) depth--;
+                // a trigger, procedure, function or view is the only statement of its batch
+                if (current.Count > 1 && (current[0].Key == "CREATE" || current[0].Key == "ALTER") && Bodies.Contains(current[1].Key)) { current.Add(t); continue; }
                 if (depth == 0 && t.Is(";")) { Flush(); continue; }
                 if (depth == 0 && current.Count > 0 && Starts.Contains(t.Key) && StartsStatement(current, t, i > 0 ? tokens[i - 1] : null))
                     Flush();
@@ -116,6 +118,8 @@ namespace SqlServerStandIn
             Flush();
             return result;
         }
+
+        static readonly HashSet<string> Bodies = new HashSet<string> { "TRIGGER", "PROCEDURE", "PROC", "FUNCTION", "VIEW" };
 
         static bool IsTransaction(List<Token> tokens, int i) => i < tokens.Count && (tokens[i].Key == "TRAN" || tokens[i].Key == "TRANSACTION");
 

@@ -141,7 +141,7 @@ namespace AccessUploadOfChina.View.Helper
             byte[] destiny = null;
             // When compression fails, an empty array is returned instead of null, so callers can
             // always read Length.
-            if (!ImageProcess.CompressImage(source, ref destiny, 100, 300))
+            if (!ImageProcess.CompressImage(source, out destiny, 100, 300))
             {
                 destiny = new byte[] { };
             }
