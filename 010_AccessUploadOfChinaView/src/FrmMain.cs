@@ -312,7 +312,7 @@ namespace AccessUploadOfChina.View
             var projectInfo = ToJson(pscAdd);
             var param = GetRequestParameter("ProjectSubContractor.Add", projectInfo);
             var dt = EntityToDictionary(param);
-            var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+            var result = request.DoPost(Helper.Utility.Url, dt);
             if (result.StatusCode == "200")
             {
                 var asyncResult = FromJson<ApiResult<AsyncRequest>>(result.HttpBody);
@@ -373,7 +373,7 @@ namespace AccessUploadOfChina.View
                 var meth = ToJson(teamAdd);
                 var param = GetRequestParameter("Team.Add", meth);
                 var dt = EntityToDictionary(param);
-                var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+                var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
                 {
                     var asyncResult = FromJson<ApiResult<AsyncRequest>>(result.HttpBody);
@@ -474,7 +474,7 @@ namespace AccessUploadOfChina.View
                 var meth = ToJson(teamUpdate);
                 var param = GetRequestParameter("Team.Update", meth);
                 var dt = EntityToDictionary(param);
-                var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+                var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
                 {
                     var updateResult = FromJson<ApiResult<AsyncRequest>>(result.HttpBody);
@@ -531,7 +531,7 @@ namespace AccessUploadOfChina.View
             var meth = ToJson(team);
             var param = GetRequestParameter("Team.Query", meth);
             var dt = EntityToDictionary(param);
-            var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+            var result = request.DoPost(Helper.Utility.Url, dt);
             if (result.StatusCode == "200")
             {
                 var apiResult = FromJson<ApiResult<TeamQuery>>(result.HttpBody);
@@ -687,7 +687,7 @@ namespace AccessUploadOfChina.View
                 var meth = ToJson(projectWorkerAdd);
                 var param = GetRequestParameter("ProjectWorker.Add", meth);
                 var dt = EntityToDictionary(param);
-                var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+                var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
                 {
                     var projectWorkerAddResult = FromJson<ApiResult<AsyncRequest>>(result.HttpBody);
@@ -842,7 +842,7 @@ namespace AccessUploadOfChina.View
                 var meth = ToJson(projectWorkerUpdate);
                 var param = GetRequestParameter("ProjectWorker.Update", meth);
                 var dt = EntityToDictionary(param);
-                var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+                var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
                 {
                     var updateResult = FromJson<ApiResult<AsyncRequest>>(result.HttpBody);
@@ -942,7 +942,7 @@ namespace AccessUploadOfChina.View
                 var meth = ToJson(personAdd);
                 var param = GetRequestParameter("WorkerEntryExit.Add", meth);
                 var dt = EntityToDictionary(param);
-                var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+                var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
                 {
                     var entryAdd = FromJson<ApiResult<AsyncResponse>>(result.HttpBody);
@@ -1009,7 +1009,7 @@ namespace AccessUploadOfChina.View
                 var meth = ToJson(workerExitAdd);
                 var param = GetRequestParameter("WorkerEntryExit.Add", meth);
                 var dt = EntityToDictionary(param);
-                var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+                var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
                 {
                     var entryAsyn = FromJson<ApiResult<AsyncResponse>>(result.HttpBody);
@@ -1132,7 +1132,7 @@ namespace AccessUploadOfChina.View
                 var meth = ToJson(wa);
                 var param = GetRequestParameter("WorkerAttendance.Add", meth);
                 var dt = EntityToDictionary(param);
-                var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+                var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
                 {
                     var jsonResult = FromJson<ApiResult<AsyncResponse>>(result.HttpBody);
@@ -1186,7 +1186,7 @@ namespace AccessUploadOfChina.View
             var meth = ToJson(teamSysNo);
             var param = GetRequestParameter("AsyncHandleResult.Query", meth);
             var args = EntityToDictionary(param);
-            var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", args);
+            var result = request.DoPost(Helper.Utility.Url, args);
             if (result.StatusCode != "200")
             {
                 return "【" + result.StatusCode + "】:" + result.StatusText;
@@ -1488,7 +1488,7 @@ namespace AccessUploadOfChina.View
                 var meth = ToJson(conAdd);
                 var param = GetRequestParameter("WorkerContract.Add", meth);
                 var dt = EntityToDictionary(param);
-                var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+                var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
                 {
                     var asynApi = FromJson<ApiResult<AsyncResponse>>(result.HttpBody);
@@ -1614,7 +1614,7 @@ namespace AccessUploadOfChina.View
                     var meth = ToJson(payAdd);
                     var param = GetRequestParameter("Payroll.Add", meth);
                     var dt = EntityToDictionary(param);
-                    var result = request.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", dt);
+                    var result = request.DoPost(Helper.Utility.Url, dt);
                     if (result.StatusCode == "200")
                     {
                         var asynApi = FromJson<ApiResult<AsyncResponse>>(result.HttpBody);

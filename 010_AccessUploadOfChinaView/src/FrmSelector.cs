@@ -43,10 +43,10 @@ namespace AccessUploadOfChina.View
         private void InitializeComponent()
         {
             this.clbDepts = new CheckedListBox { Dock = DockStyle.Fill, CheckOnClick = true };
-            var panButtons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 36, FlowDirection = FlowDirection.RightToLeft };
-            var btnCancel = new Button { Text = "取消", DialogResult = DialogResult.Cancel };
-            var btnSave = new Button { Text = "保存" };
-            var btnAll = new Button { Text = "全选" };
+            var panButtons = new Panel { Dock = DockStyle.Bottom, Height = 36 };
+            var btnAll = new Button { Text = "全选", Location = new Point(70, 6), Size = new Size(75, 25) };
+            var btnSave = new Button { Text = "保存", Location = new Point(150, 6), Size = new Size(75, 25) };
+            var btnCancel = new Button { Text = "取消", Location = new Point(230, 6), Size = new Size(75, 25), DialogResult = DialogResult.Cancel };
             btnSave.Click += new EventHandler(this.btnSave_Click);
             btnAll.Click += (s, e) => { for (int i = 0; i < clbDepts.Items.Count; i++) clbDepts.SetItemChecked(i, true); };
             panButtons.Controls.AddRange(new Control[] { btnCancel, btnSave, btnAll });

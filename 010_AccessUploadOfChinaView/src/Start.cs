@@ -223,7 +223,7 @@ namespace AccessUploadOfChina.View
         public void CheckAndSetSystemTime()
         {
             WebUtils http_W = new WebUtils { TimeOut = 5 * 1000 };
-            string url = "http://time.example/WebAPI/Login/GetServerDateTime";
+            string url = Helper.Utility.TimeUrl;
             HttpResult result = http_W.DoPost(url, null);
             
             DateTime dberTime;

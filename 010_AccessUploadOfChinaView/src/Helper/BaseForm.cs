@@ -836,7 +836,7 @@ namespace AccessUploadOfChina.View.Helper
             IDictionary<string, string> DataCollection = EntityToDictionary(request);
             // The call blocks until the POST completes or the WebUtils timeout (default _TimeOut)
             // passes, so run it through RunOnNewThread rather than on the UI thread.
-            HttpResult result = unils.DoPost("http://jzgr.mohurd.gov.cn:81/open.api", DataCollection);
+            HttpResult result = unils.DoPost(Utility.Url, DataCollection);
             // Both outcomes come back as a string. A non-200 reply is turned into "【status】:text"
             // instead of throwing, so callers must check for that prefix before parsing the body
             // as JSON.

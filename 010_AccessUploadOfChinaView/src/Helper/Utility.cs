@@ -24,7 +24,14 @@ namespace AccessUploadOfChina.View.Helper
         public const string ClearDataVer = "1.0";
         public const int CurrentDataBaseVer = 43590;
         public const int MinDataBaseVer = 43558;
-        public const string Url = "http://jzgr.mohurd.gov.cn:81/open.api";
+        /// <summary>
+        /// 实名制平台接口地址: 程序 .config 文件的 ApiUrl, 没有时用默认地址
+        /// </summary>
+        public static readonly string Url = System.Configuration.ConfigurationManager.AppSettings["ApiUrl"] ?? "http://jzgr.mohurd.gov.cn:81/open.api";
+        /// <summary>
+        /// 时间服务地址: 程序 .config 文件的 TimeUrl, 没有时用默认地址
+        /// </summary>
+        public static readonly string TimeUrl = System.Configuration.ConfigurationManager.AppSettings["TimeUrl"] ?? "http://time.example/WebAPI/Login/GetServerDateTime";
         /// <summary>
         /// 一卡通用的数据库版本号
         /// </summary>
