@@ -9,7 +9,7 @@ dotnet build Enterprise.slnx -nologo -v q || exit 1
 started=0
 bash scripts/sqlserver.sh status || { bash scripts/sqlserver.sh start || exit 1; started=1; }
 log=$(mktemp)
-dotnet test Enterprise.slnx --no-build -nologo 2>&1 | tee "$log"
+dotnet test Enterprise.slnx --no-build -nologo -m:1 2>&1 | tee "$log"
 status=${PIPESTATUS[0]}
 awk '/Passed:/ { for (i = 1; i < NF; i++) { v = $(i+1); gsub(",", "", v); if ($i == "Passed:") p += v; if ($i == "Failed:") f += v } }
      END { printf "%d passed, %d failed\n", p, f }' "$log"

@@ -143,6 +143,20 @@ namespace IPCStreamLib {
         [MethodImplAttribute(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig)]
         [DispIdAttribute(-552)]
         public virtual extern void AboutBox();
+
+        public virtual extern event _DRTSPOCXEvents_CaptureResultEventHandler CaptureResult;
+        public virtual extern event _DRTSPOCXEvents_RecordResuleEventHandler RecordResule;
+        public virtual extern event _DRTSPOCXEvents_ConnectStateEventHandler ConnectState;
+        public virtual extern event _DRTSPOCXEvents_ClickEventHandler Click;
+        public virtual extern event _DRTSPOCXEvents_DblClickEventHandler DblClick;
+        public virtual extern event _DRTSPOCXEvents_KeyDownEventHandler KeyDown;
+        public virtual extern event _DRTSPOCXEvents_KeyPressEventHandler KeyPress;
+        public virtual extern event _DRTSPOCXEvents_KeyUpEventHandler KeyUp;
+        public virtual extern event _DRTSPOCXEvents_MouseDownEventHandler MouseDown;
+        public virtual extern event _DRTSPOCXEvents_MouseUpEventHandler MouseUp;
+        public virtual extern event _DRTSPOCXEvents_MouseMoveEventHandler MouseMove;
+        public virtual extern event _DRTSPOCXEvents_SearchDVREventHandler SearchDVR;
+        public virtual extern event _DRTSPOCXEvents_LoginDVREventEventHandler LoginDVREvent;
     }
     
     /// <summary>

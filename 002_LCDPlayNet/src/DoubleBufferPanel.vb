@@ -119,6 +119,7 @@ Partial Class DoubleBufferPanel
     ''' Repaints the whole panel on every resize so the path follows the new size.
     ''' </summary>
     Protected Overrides Sub OnResize(ByVal eventargs As System.EventArgs)
+        MyBase.OnResize(eventargs)
         MyBase.Refresh()
     End Sub
 

@@ -59,7 +59,7 @@ Module ModMain
 
         gLanguageXML = GetLanguageXML("Enum")
 
-        gSkinPath = Application.StartupPath & "\" & lXML.GetValue("Skin", "Skin")
+        gSkinPath = IO.Path.Combine(Application.StartupPath, lXML.GetValue("Skin", "Skin"))
         mDateFormat = gLanguageXML.GetValue("DateFormat", "")
 
         Dim frm As New frmLogin

@@ -72,6 +72,7 @@ Public Class frmLogin
             Setting.SetValue("DBPW", EncryptSettingPar(mDB.Password))
             Setting.SetValue("DBAddr", EncryptSettingPar(mDB.ServerIP))
             Setting.SetValue("DBMode", "SQLServer")
+            Setting.SetValue("First", "False")
             Setting.Save(gSettingPath)
             If mDBConn Then
                 If mSQLServer IsNot Nothing Then
@@ -103,6 +104,7 @@ Public Class frmLogin
             gUserID = 1
 
             XML = GetSettingXML()
+            XML.SetValue("UserName", EncryptSettingPar(oUser.UserName))
             If chkRememberPwd.Checked Then
                 Dim sTemp = txtUPwd.Text
                 XML.SetValue("SavePassword", "1")
@@ -181,9 +183,9 @@ Public Class frmLogin
                 Me.Text = String.Empty
             End If
 
-            sIcoFile = gSkinPath & "\" & "System.png"
+            sIcoFile = IO.Path.Combine(gSkinPath, "System.png")
             Me.PicLogo.Load(sIcoFile)
-            Me.BackgroundImage = New Bitmap(gSkinPath & "\" & "Login.JPG")
+            Me.BackgroundImage = New Bitmap(IO.Path.Combine(gSkinPath, "Login.JPG"))
             lblTip.Text = String.Empty
             btnServerSet.Text = mXML.GetValue("DBConnStting", "")
             cmbUName.DropDownStyle = ComboBoxStyle.DropDownList

@@ -225,10 +225,12 @@ CREATE TABLE [dbo].[AreaList] (
 )
 GO
 
--- One row per door in an area. 002 uses only AreaID, in COUNT(*) ... GROUP BY AreaID, so the
--- table has no key.
+-- One row per door in an area: the console counts them (COUNT(*) ... GROUP BY AreaID), and 002's
+-- TV display finds the area's card records through the door's controller (CardRecord.EquptID).
+-- The table has no key.
 CREATE TABLE [dbo].[AreaListOfDoor] (
-    [AreaID] int NOT NULL
+    [AreaID] int NOT NULL,
+    [EquptID] int NOT NULL DEFAULT 0
 )
 GO
 
@@ -252,6 +254,12 @@ INSERT INTO [dbo].[SystemInfo] ([SystemKey], [SystemValue]) VALUES (N'DataBaseVe
 GO
 
 -- Seed: company name. 002 fills a blank company from here and calls .Trim() on the result
--- (frmLCDMain.vb:201-202).
+-- (frmLCDMain.vb:205-206).
 INSERT INTO [dbo].[Corporation] ([CorName]) VALUES (N'Demo Company')
+GO
+
+-- Seed: one area with one door (controller 1), so 002's console has an area to show.
+INSERT INTO [dbo].[AreaList] ([AreaName]) VALUES (N'1号工地')
+GO
+INSERT INTO [dbo].[AreaListOfDoor] ([AreaID], [EquptID]) VALUES (1, 1)
 GO

@@ -417,6 +417,7 @@ namespace SqlServerStandIn
                     break;
             }
             if (k0 == "INSERT") s = ColumnListForIdentity(s);
+            if (k0 == "SELECT") s = ExpandTableStars(s);
             Query(TSql.Rewrite(s), w, inProc);
         }
 
@@ -549,6 +550,50 @@ namespace SqlServerStandIn
             var result = s.Take(next).ToList();
             result.AddRange(TSql.Tokenize("(" + string.Join(", ", columns.Select(c => "[" + c + "]")) + ")"));
             result.AddRange(s.Skip(next));
+            return result;
+        }
+
+        /// <summary>t.* -> t.[c] AS [c], ...: inside a nested join SQLite would name a column c:1 when
+        /// another table there also has c, where SQL Server keeps c; and t.c -> t.c AS c.</summary>
+        List<Token> ExpandTableStars(List<Token> s)
+        {
+            var result = new List<Token>(s.Count);
+            for (var i = 0; i < s.Count; i++)
+            {
+                if (s[i].IsName && i + 2 < s.Count && s[i + 1].Is(".") && s[i + 2].Is("*") && (i == 0 || !s[i - 1].Is(".")))
+                {
+                    var columns = TableColumns(s[i].Name);
+                    if (columns.Count > 0)
+                    {
+                        var t = s[i].Text;
+                        result.AddRange(TSql.Tokenize(string.Join(", ", columns.Select(c => t + ".[" + c + "] AS [" + c + "]"))));
+                        i += 2;
+                        continue;
+                    }
+                }
+                result.Add(s[i]);
+            }
+            // t.c in a select list gets AS c, so that ORDER BY c finds it as SQL Server does
+            for (var i = 0; i < result.Count; i++)
+            {
+                if (result[i].Key != "SELECT") continue;
+                var start = i + 1;
+                if (start < result.Count && result[start].Key == "DISTINCT") start++;
+                if (start < result.Count && result[start].Key == "TOP") start += result[start + 1].Is("(") ? 4 : 2;
+                for (int j = start, depth = 0; j < result.Count; j++)
+                {
+                    if (result[j].Is("(")) depth++;
+                    else if (result[j].Is(")") && depth-- == 0) break;
+                    if (depth != 0 || !(result[j].Is(",") || result[j].Key == "FROM")) continue;
+                    if (j - start == 3 && result[start].IsName && result[start + 1].Is(".") && result[start + 2].IsName)
+                    {
+                        result.InsertRange(j, TSql.Tokenize("AS [" + result[start + 2].Name + "]"));
+                        j += 2;
+                    }
+                    if (result[j].Key == "FROM") break;
+                    start = j + 1;
+                }
+            }
             return result;
         }
 
@@ -778,7 +823,8 @@ namespace SqlServerStandIn
 
         // ----- backup files: a zip archive holding one entry pair per backup set -----
 
-        static string DiskPath(string path) => path.Replace('\\', '/');
+        // Windows drops trailing spaces from a file name, so the server finds 'x.bak ' as x.bak
+        static string DiskPath(string path) => path.TrimEnd(' ').Replace('\\', '/');
 
         void Backup(List<Token> s)
         {

@@ -244,6 +244,8 @@ namespace SqlServerStandIn
             }
             // DELETE t WHERE -> DELETE FROM t WHERE
             if (s.Count > 1 && s[0].Key == "DELETE" && s[1].Key != "FROM") s.Insert(1, new Token(Kind.Word, "FROM"));
+            // INSERT t (...) VALUES -> INSERT INTO t (...) VALUES
+            if (s.Count > 1 && s[0].Key == "INSERT" && s[1].Key != "INTO") s.Insert(1, new Token(Kind.Word, "INTO"));
             return NestJoins(s);
         }
 

@@ -29,12 +29,13 @@ namespace Enterprise.Tests
             return dir;
         }
 
-        static string Setting(string key) =>
+        public static string Setting(string key) =>
             Regex.Match(File.ReadAllText(Path.Combine(Root, "stubs", "SqlServer", "settings.json")), "\"" + key + "\": *\"([^\"]*)\"").Groups[1].Value;
 
         /// <summary>Drops and creates the test database and fills it from Card3500.sql.</summary>
         public static void Create()
         {
+            SqlConnection.ClearAllPools();
             using (var master = new SqlConnection(Master))
             {
                 if (master.ExecuteScalar<int>("SELECT COUNT(0) FROM master.dbo.sysdatabases WHERE name=@n", new { n = Name }) > 0)

@@ -1,12 +1,12 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using DAL;
+using VisitorManagement.DAL;
 using System.Data.OleDb;
-using Model;
+using VisitorManagement.Model;
 using VisitorManagement;
 
-namespace BLL
+namespace VisitorManagement.BLL
 {
     public class UserBLL
     {

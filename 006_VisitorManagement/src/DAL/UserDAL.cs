@@ -4,9 +4,9 @@ using System.Linq;
 using System.Text;
 using MySQLHelper;
 using System.Data.OleDb;
-using Model;
+using VisitorManagement.Model;
 
-namespace DAL
+namespace VisitorManagement.DAL
 {
     public class UserDAL
     {

@@ -1,6 +1,6 @@
 using System;
 
-namespace Model
+namespace VisitorManagement.Model
 {
     public class Card
     {

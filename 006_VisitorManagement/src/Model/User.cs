@@ -1,4 +1,4 @@
-namespace Model
+namespace VisitorManagement.Model
 {
     public class User
     {

@@ -5,7 +5,6 @@ using System.Data;
 using System.Data.OleDb;
 using System.Xml.Linq;
 using System.IO;
-using Model.Relation;
 
 namespace VisitorManagement
 {

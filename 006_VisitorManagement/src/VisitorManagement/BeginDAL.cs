@@ -119,9 +119,8 @@ namespace VisitorManagement
         /// <param name="path"></param>
         internal void SaveSqlDataBase(string path)
         {
-            // Backup always goes through the local default instance with Windows authentication,
-            // whatever server the main connection string names.
-            using (SqlConnection conn = new SqlConnection("Data Source=.;Initial Catalog=master;Integrated Security=True"))
+            // Backup goes through the configured server, on master with the same login.
+            using (SqlConnection conn = new SqlConnection(SqlHelper.strCon.Replace(SqlHelper.DBName, "master").Replace("Provider=SQLOLEDB;", "")))
             {
                 // NOINIT appends this backup to any existing sets in the file rather than
                 // overwriting it, so one file can hold several sets; STATS = 10 reports progress
@@ -143,7 +142,7 @@ namespace VisitorManagement
         /// </summary>
         internal void RestoreSqlDataBase(string path, int n)
         {
-            string constr = "Data Source=.;Initial Catalog=master;Integrated Security=True";
+            string constr = SqlHelper.strCon.Replace(SqlHelper.DBName, "master").Replace("Provider=SQLOLEDB;", "");
             using (SqlConnection conn = new SqlConnection(constr))
             {
                 // The database is taken offline first, rolling back other sessions at once,

@@ -3,7 +3,6 @@ using FCARD.Common;
 using Microsoft.Win32;
 using FCARD.CommonOp;
 using System.Windows;
-using VisitorManagement.Manage;
 
 namespace VisitorManagement
 {

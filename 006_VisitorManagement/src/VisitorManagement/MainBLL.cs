@@ -12,7 +12,6 @@ using System.Drawing;
 using FCardCDrive;
 using FCardCDrive.Connect;
 
-using VisitorManagement.DB.Model;
 using VisitorManagement.Model;
 using VisitorManagement.TOOL;
 

@@ -252,7 +252,7 @@ namespace VisitorManagement
             connInfo.ConnType = (ConnectInfo.e_ConnectType)Enum.Parse(typeof(ConnectInfo.e_ConnectType), qpt.ConnType.ToString());
             switch (connInfo.ConnType)
             {
-                case ConnectInfo.e_ConnectType.Comm:
+                case ConnectInfo.e_ConnectType.COM:
                     {
                         connInfo.CommPort = qpt.ComPort;
                         // The baud rate is fixed at 19200; the stored CommBaudrate is not used

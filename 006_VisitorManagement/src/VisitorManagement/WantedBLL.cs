@@ -140,13 +140,13 @@ namespace VisitorManagement
         internal void SaveWanted(string filePath, GridPanel gridPanel)
         {
             // Column order here must match the cell order GetAllWantedByExcel reads back.
-            using (Workbook workbook = new HSSFWorkbook())
+            IWorkbook workbook = new HSSFWorkbook();
             {
-                using (Sheet sheet = workbook.CreateSheet(I18N.GetString("通缉犯")))
+                ISheet sheet = workbook.CreateSheet(I18N.GetString("通缉犯"));
                 {
 
 
-                    Row rowTitle = sheet.CreateRow(0);
+                    IRow rowTitle = sheet.CreateRow(0);
                     rowTitle.CreateCell(0).SetCellValue(I18N.GetString("姓名"));
                     rowTitle.CreateCell(1).SetCellValue(I18N.GetString("性别"));
                     rowTitle.CreateCell(2).SetCellValue(I18N.GetString("方言口音"));
@@ -161,7 +161,7 @@ namespace VisitorManagement
                     int i = 1;
                     foreach (GridRow row in gridPanel.Rows)
                     {
-                        Row rowItem = sheet.CreateRow(i++);
+                        IRow rowItem = sheet.CreateRow(i++);
                         // Assumes the grid has at least nine columns in the header order, each
                         // cell holding a value.
                         for (int j = 0; j < 9; j++)
@@ -187,13 +187,13 @@ namespace VisitorManagement
             List<Wanted> listWanted = new List<Wanted>();
             using (FileStream fileStream = File.OpenRead(filePath))
             {
-                using (Workbook workbook = new HSSFWorkbook(fileStream))
+                IWorkbook workbook = new HSSFWorkbook(fileStream);
                 {
-                    using (Sheet sheet = workbook.GetSheetAt(0))
+                    ISheet sheet = workbook.GetSheetAt(0);
                     {
                         int i = 1;
                         // Row 0 is the header written by SaveWanted; reading starts at row 1.
-                        Row row = sheet.GetRow(i++);
+                        IRow row = sheet.GetRow(i++);
                         if(row == null)
                             return null;
                         // Stored entries are deleted only after the sheet is known to have a data

@@ -5,17 +5,13 @@ using System.Windows.Forms;
 using System.Xml.Linq;
 using DevComponents.DotNetBar;
 
-using VisitorManagement.DB;
 using VisitorManagement.Model;
 using DevComponents.DotNetBar.SuperGrid;
 using DevComponents.DotNetBar.SuperGrid.Style;
 using System.Text.RegularExpressions;
 using VisitorManagement.TOOL;
 using VisitorManagement.BLL;
-using VisitorManagement.Printer;
 using System.Drawing.Imaging;
-using VisitorManagement.TOOL.CommunicationProtocol;
-using VisitorManagement.TOOL.CardRelated;
 using VisitorManagement.DAL;
 
 namespace VisitorManagement

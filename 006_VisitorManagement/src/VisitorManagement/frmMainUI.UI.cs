@@ -10,8 +10,6 @@ using System.Runtime.InteropServices;
 using System.Threading.Tasks;
 using System.Windows.Forms;
 using AForge.Video.DirectShow;
-using VisitorManagement.Controller.Temp;
-using VisitorManagement.DB.Model;
 using VisitorManagement.Properties;
 using VisitorManagement.TOOL;
 using Microsoft.Reporting.WinForms;
@@ -1234,7 +1232,7 @@ namespace VisitorManagement
             if (VisitorHelper.SqlCanRun)
             {
                 DueCardBLL DueCard = new DueCardBLL();
-                DueCardByVisitor[] DueCardList = DueCard.GetDueCards();
+                DueCard[] DueCardList = DueCard.GetDueCards();
                 if (DueCardList.Length == 0)
                 {
                     pictureLamp.Hide();

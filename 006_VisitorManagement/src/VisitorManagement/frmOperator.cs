@@ -120,7 +120,7 @@ namespace VisitorManagement
         {
             DevComponents.DotNetBar.SuperGrid.GridPanel panel = this.superGridOperator.PrimaryGrid;
             panel.Rows.Clear();
-            List<VisitorManagement.Model.User> visitors = bll.GetUser();
+            VisitorManagement.Model.User[] visitors = bll.GetUser();
 
             foreach (var item in visitors)
             {

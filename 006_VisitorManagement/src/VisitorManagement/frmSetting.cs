@@ -9,8 +9,6 @@ using DevComponents.DotNetBar;
 using DevComponents.DotNetBar.Controls;
 using DevComponents.DotNetBar.Rendering;
 using VisitorManagement.TOOL;
-using VisitorManagement.UTL;
-using VisitorManagement.DB.Model;
 using FCardCDrive;
 using System.Drawing.Printing;
 using FCARD.Common;

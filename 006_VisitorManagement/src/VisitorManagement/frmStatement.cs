@@ -181,6 +181,20 @@ namespace VisitorManagement
         }
 
         /// <summary>
+        /// 把一次来访添加为记录行（姓名、年龄、证件类型、证件号、访问时间、登记卡数、公司名称、被访人、访问事由），
+        /// 其下是这次来访的卡片
+        /// </summary>
+        private void AddVisitorToPanel(Model.Visitor visitor, VisitTimes visitTimes)
+        {
+            GridRow row = new GridRow(visitor.Name, visitor.Age, visitor.CardClass, visitor.CardID,
+                visitTimes.VisitTime.ToString("yyyy/MM/dd HH:mm:ss"), visitTimes.Cards,
+                visitTimes.Organisation ?? string.Empty, visitTimes.VisitorEmplName ?? string.Empty, visitTimes.VisitorDesc ?? string.Empty);
+            row.Tag = visitTimes;
+            AddCardsPanelToRow(row, visitTimes, vtbll.GetVisitCards(visitTimes.AutoID));
+            this.sgRecord.PrimaryGrid.Rows.Add(row);
+        }
+
+        /// <summary>
         /// 给指定行添加记录行和卡片信息列
         /// </summary>
         /// <param name="row"></param>
@@ -570,7 +584,7 @@ namespace VisitorManagement
         private void btnExport_Click(object sender, EventArgs e)
         {
             SaveFileDialog file = new SaveFileDialog();
-            MIVILIX.Common.MyXML xml = I18N.GetSettingXML();
+            FCARD.Common.MyXML xml = I18N.GetSettingXML();
 
             file.Filter = "Excel文件(*.xls)|*.xls";
              string folder = xml.GetElementValue(this.Name + "_ExportPath","");
@@ -582,13 +596,13 @@ namespace VisitorManagement
              if (file.ShowDialog() == DialogResult.OK)
             {
                 // The workbook is the .xls format, which matches the file filter.
-                using (Workbook workbook = new NPOI.HSSF.UserModel.HSSFWorkbook())
+                IWorkbook workbook = new NPOI.HSSF.UserModel.HSSFWorkbook();
                 {
-                    using (Sheet sheet = workbook.CreateSheet(I18N.GetString("报表明细")))
+                    ISheet sheet = workbook.CreateSheet(I18N.GetString("报表明细"));
                     {
                         int rowIndex = 1;
                         //设置标题
-                        Row headerRow = sheet.CreateRow(0);
+                        IRow headerRow = sheet.CreateRow(0);
                         headerRow.CreateCell(0).SetCellValue(I18N.GetString("姓名"));
                         headerRow.CreateCell(1).SetCellValue(I18N.GetString("年龄"));
                         headerRow.CreateCell(2).SetCellValue(I18N.GetString("证件类型"));
@@ -611,7 +625,7 @@ namespace VisitorManagement
                             // hidden.
                             List<Model.Card> cards = vtbll.GetVisitCards(dt.AutoID);
 
-                            Row dataRow = sheet.CreateRow(rowIndex++);
+                            IRow dataRow = sheet.CreateRow(rowIndex++);
                             // Columns 0 to 8 of each record row go into the sheet. Each card then
                             // gets its own row below it, using columns 9 to 12 only.
                             for (int i = 0; i <= 8; i++)
@@ -623,7 +637,7 @@ namespace VisitorManagement
                             {
                                 foreach (Model.Card card in cards)
                                 {
-                                    Row cardRow = sheet.CreateRow(rowIndex++);
+                                    IRow cardRow = sheet.CreateRow(rowIndex++);
                                     cardRow.CreateCell(9).SetCellValue(card.CardID);
                                     cardRow.CreateCell(10).SetCellValue(card.CardCode);
                                     cardRow.CreateCell(11).SetCellValue(card.CheckInTime.ToString());

@@ -53,13 +53,13 @@ namespace VisitorManagement
             if (dialog.ShowDialog() == DialogResult.OK)
             {
                 // NPOI
-                using (var workbook = new NPOI.HSSF.UserModel.HSSFWorkbook())
+                var workbook = new NPOI.HSSF.UserModel.HSSFWorkbook();
                 {
                     // The sheet name is localized, so it follows the current language.
-                    using (var sheet = workbook.CreateSheet(I18N.GetString("报表分析")))
+                    var sheet = workbook.CreateSheet(I18N.GetString("报表分析"));
                     {
                         // Header
-                        NPOI.SS.UserModel.Row header = sheet.CreateRow(0);
+                        NPOI.SS.UserModel.IRow header = sheet.CreateRow(0);
                         header.CreateCell(0).SetCellValue(I18N.GetString("分组"));
                         header.CreateCell(1).SetCellValue(I18N.GetString("时间范围"));
                         header.CreateCell(2).SetCellValue(I18N.GetString("总人数"));
@@ -74,7 +74,7 @@ namespace VisitorManagement
                         // header.
                         foreach (GridRow row in superGridControl1.PrimaryGrid.Rows)
                         {
-                            NPOI.SS.UserModel.Row gridRow = sheet.CreateRow(rownum++);
+                            NPOI.SS.UserModel.IRow gridRow = sheet.CreateRow(rownum++);
                             for (int i = 0; i < 6; i++)
                             {
                                 gridRow.CreateCell(i).SetCellValue(row[i].Value.ToString());

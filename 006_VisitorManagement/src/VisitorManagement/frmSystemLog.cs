@@ -230,7 +230,7 @@ namespace VisitorManagement
         {
             try
             {
-                List<SystemLog> listLog = bll.LoadSystemLogByLogDate();
+                SystemLog[] listLog = bll.LoadSystemLogByLogDate();
                 foreach (SystemLog log in listLog)
                 {
                     DevComponents.DotNetBar.SuperGrid.GridRow row = new DevComponents.DotNetBar.SuperGrid.GridRow

@@ -62,6 +62,34 @@ namespace VisitorManagement
 
         
 
+        /// <summary>
+        /// 后台线程：从网站读取通缉人员并保存，再逐条加到通缉犯窗口的列表中，完成后按钮显示“完成”
+        /// </summary>
+        private void GetWanteds()
+        {
+            WantedBLL bll = new WantedBLL(this);
+            Wanted[] wanteds;
+            try
+            {
+                wanteds = bll.GetAllWanted();
+            }
+            catch (Exception ex)
+            {
+                this.Invoke(new EnableButton(ChangeButtonText), TOOL.I18N.GetString("关闭"));
+                MessageBox.Show(TOOL.I18N.GetString("更新失败！") + "\n" + ex.Message, TOOL.I18N.GetString("提示"));
+                return;
+            }
+            if (wanteds != null && frmBlacklist != null)
+            {
+                this.Invoke(new EnableSuperGrid(frmBlacklist.superGridControl1.PrimaryGrid.Rows.Clear));
+                foreach (Wanted wt in wanteds)
+                {
+                    this.Invoke(new EnableSuperGridRow(AddWantedToPanel), wt);
+                }
+            }
+            this.Invoke(new EnableButton(ChangeButtonText), TOOL.I18N.GetString("完成"));
+        }
+
         private delegate void EnabledForm();
         
         private void buttonX1_Click(object sender, EventArgs e)

@@ -1,4 +1,0 @@
-Partial Class frmLCDMain
-    Inherits FrmDialogTemplet
-
-End Class

@@ -1,0 +1,95 @@
+using System;
+using System.Data.SqlClient;
+using System.IO;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+using System.Xml.Linq;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace VisitorManagement.Tests
+{
+    /// <summary>
+    /// The program as its start command lays it out: a working folder holding the files of
+    /// 006_VisitorManagement/app, whose Setting.xml points at a fresh database on the SQL Server
+    /// stand-in (started by scripts/test.sh) that holds Card3500's tables.
+    /// </summary>
+    public static class Program
+    {
+        public const string Name = "VisitorTests";
+        public static readonly string Root = FindRoot();
+        public static readonly string Folder = Path.Combine(Path.GetTempPath(), "visitor-tests-" + System.Diagnostics.Process.GetCurrentProcess().Id);
+        static readonly string Server = "Data Source=127.0.0.1," + Setting("Port") + ";User ID=" + Setting("User") + ";Password=" + Setting("Password") + ";Pooling=false";
+
+        static Program()
+        {
+            foreach (string file in Directory.GetFiles(Path.Combine(Root, "006_VisitorManagement", "app"), "*", SearchOption.AllDirectories))
+            {
+                string target = Path.Combine(Folder, file.Substring(Path.Combine(Root, "006_VisitorManagement", "app").Length + 1));
+                Directory.CreateDirectory(Path.GetDirectoryName(target));
+                File.Copy(file, target, true);
+            }
+            Environment.CurrentDirectory = Folder;
+            SetSetting("DBName", Name);
+        }
+
+        static string FindRoot()
+        {
+            var dir = AppDomain.CurrentDomain.BaseDirectory;
+            while (!File.Exists(Path.Combine(dir, "Enterprise.slnx"))) dir = Path.GetDirectoryName(dir);
+            return dir;
+        }
+
+        static string Setting(string key) =>
+            Regex.Match(File.ReadAllText(Path.Combine(Root, "stubs", "SqlServer", "settings.json")), "\"" + key + "\": *\"?([^\",]*)").Groups[1].Value;
+
+        public static string SettingPath => Path.Combine(Folder, "Setting.xml");
+
+        public static string GetSetting(string name) => XDocument.Load(SettingPath).Root.Element(name).Value;
+
+        public static void SetSetting(string name, string value)
+        {
+            var xml = XDocument.Load(SettingPath);
+            xml.Root.SetElementValue(name, value);
+            xml.Save(SettingPath);
+        }
+
+        /// <summary>Drops and creates the test database from Card3500.sql and reads the connection settings, as a start does.</summary>
+        public static void CreateDatabase()
+        {
+            SqlConnection.ClearAllPools();   // pooled sessions would still hold the dropped database
+            if (Convert.ToInt32(Execute("master", "SELECT COUNT(0) FROM master.dbo.sysdatabases WHERE name='" + Name + "'")) > 0)
+                Execute("master", "DROP DATABASE [" + Name + "]");
+            Execute("master", "CREATE DATABASE [" + Name + "]");
+            foreach (string batch in Regex.Split(File.ReadAllText(Path.Combine(Root, "stubs", "SqlServer", "Card3500.sql")), @"^\s*GO\s*$", RegexOptions.Multiline))
+                if (batch.Trim().Length > 0) Execute(Name, batch);
+            new SQLSettingBLL().SettingSQLConeciton();
+        }
+
+        public static object Execute(string database, string sql)
+        {
+            using (var conn = new SqlConnection(Server + ";Initial Catalog=" + database))
+            using (var cmd = new SqlCommand(sql, conn))
+            {
+                conn.Open();
+                return cmd.ExecuteScalar();
+            }
+        }
+
+        /// <summary>Runs the message loop until the condition holds, as the program's UI thread would.</summary>
+        public static void WaitFor(Func<bool> condition)
+        {
+            var until = DateTime.Now.AddSeconds(30);
+            while (!condition())
+            {
+                Assert.True(DateTime.Now < until, "timed out");
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(20);
+            }
+        }
+
+        public static T Field<T>(object form, string name) =>
+            (T)form.GetType().GetField(name, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(form);
+    }
+}
