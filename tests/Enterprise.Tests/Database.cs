@@ -17,6 +17,7 @@ namespace Enterprise.Tests
     public class Database
     {
         public const string Name = "EnterpriseTests";
+
         public static readonly string Root = FindRoot();
         static readonly string Server = "Data Source=127.0.0.1,1433;User ID=" + Setting("User") + ";Password=" + Setting("Password") + ";Pooling=false";
         public static string Master => Server + ";Initial Catalog=master";

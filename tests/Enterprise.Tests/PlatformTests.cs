@@ -17,8 +17,8 @@ using Xunit;
 namespace Enterprise.Tests
 {
     /// <summary>
-    /// The real-name platform stand-in on the port that this project's App.config names, with its own
-    /// data folder, for as long as the platform tests run.
+    /// The real-name platform stand-in, with its own data folder, for as long as the platform tests
+    /// run; the program's platform URL points at it.
     /// </summary>
     public class Platform : IDisposable
     {
@@ -35,6 +35,7 @@ namespace Enterprise.Tests
             var dll = Path.Combine(Database.Root, "stubs", "RealNameApi", "bin", "Debug", "net10.0", "RealNameApi.dll");
             server = Process.Start(new ProcessStartInfo("dotnet", "\"" + dll + "\" \"" + settings + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
             Assert.StartsWith("Real-name platform stand-in", server.StandardOutput.ReadLine());
+            Utility.Url = "http://127.0.0.1:18089/open.api";
         }
 
         /// <summary>How many rows of a kind the platform holds.</summary>
@@ -78,9 +79,7 @@ namespace Enterprise.Tests
         FrmMain OpenMainWithOneWorker()
         {
             var login = new Start().LoginForm;
-            UploadProgramTests.Connect(login, Database.Setting("Password"));
-            var start = typeof(Start).GetMethod("BuilderDataBaseStruct", BindingFlags.Instance | BindingFlags.NonPublic);
-            Assert.True(((TalvaRa.RealNameAccess.Model.ActionResult)start.Invoke(new Start(), null)).Success);
+            UploadProgramTests.BuildTables(login);
             var photo = new MemoryStream();
             using (var bitmap = new Bitmap(60, 80)) bitmap.Save(photo, ImageFormat.Jpeg);
             var now = DateTime.Now.ToOADate();

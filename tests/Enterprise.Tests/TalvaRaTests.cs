@@ -4,6 +4,7 @@ using System.IO;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
+using System.Text.RegularExpressions;
 using System.Threading;
 using System.Threading.Tasks;
 using TalvaRa.Extend;
@@ -15,37 +16,55 @@ namespace Enterprise.Tests
 {
     public class WebUtilsTests
     {
-        /// <summary>Serves one request with the given handler on a free loopback port; returns the URL.</summary>
-        static string Serve(Action<HttpListenerContext> handle)
+        /// <summary>A request as it arrived: its headers and its body.</summary>
+        class Request
         {
-            var probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            var port = ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
-            var listener = new HttpListener();
-            listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
+            public string Headers, Body;
+        }
+
+        /// <summary>
+        /// Serves one request on a free loopback port with the reply the handler gives (status line,
+        /// headers and body, or null for no reply); returns the URL.
+        /// </summary>
+        static string Serve(Func<Request, string> handle)
+        {
+            var listener = new TcpListener(IPAddress.Loopback, 0);
             listener.Start();
             Task.Run(() =>
             {
-                var context = listener.GetContext();
-                handle(context);
-                listener.Close();
+                using (var client = listener.AcceptTcpClient())
+                {
+                    var stream = client.GetStream();
+                    var raw = new List<byte>();
+                    while (!Encoding.ASCII.GetString(raw.ToArray()).Contains("\r\n\r\n")) raw.Add((byte)stream.ReadByte());
+                    var request = new Request { Headers = Encoding.ASCII.GetString(raw.ToArray()) };
+                    var length = int.Parse(Regex.Match(request.Headers, @"Content-Length: (\d+)", RegexOptions.IgnoreCase).Groups[1].Value);
+                    var body = new byte[length];
+                    for (var read = 0; read < length;) read += stream.Read(body, read, length - read);
+                    request.Body = Encoding.UTF8.GetString(body);
+                    var reply = handle(request);
+                    if (reply != null)
+                    {
+                        var bytes = Encoding.UTF8.GetBytes(reply);
+                        stream.Write(bytes, 0, bytes.Length);
+                    }
+                }
+                listener.Stop();
             });
-            return "http://127.0.0.1:" + port + "/open.api";
+            return "http://127.0.0.1:" + ((IPEndPoint)listener.LocalEndpoint).Port + "/open.api";
         }
+
+        static string Reply(string status, string contentType, string body) =>
+            "HTTP/1.1 " + status + "\r\nContent-Type: " + contentType + "\r\nContent-Length: " + Encoding.UTF8.GetByteCount(body) + "\r\nConnection: close\r\n\r\n" + body;
 
         [Fact]
         public void DoPostSendsUrlEncodedBodyAndDecodesUtf8Reply()
         {
-            string received = null, contentType = null;
-            var url = Serve(ctx =>
+            Request received = null;
+            var url = Serve(request =>
             {
-                received = new StreamReader(ctx.Request.InputStream).ReadToEnd();
-                contentType = ctx.Request.ContentType;
-                var body = Encoding.UTF8.GetBytes("{\"code\":\"0\",\"message\":\"班组已存在!\"}");
-                ctx.Response.ContentType = "application/json; charset=utf-8";
-                ctx.Response.OutputStream.Write(body, 0, body.Length);
-                ctx.Response.Close();
+                received = request;
+                return Reply("200 OK", "application/json; charset=utf-8", "{\"code\":\"0\",\"message\":\"班组已存在!\"}");
             });
 
             var parameters = new SortedDictionary<string, string> { { "data", "{\"teamName\":\"木工 班\"}" }, { "method", "Team.Add" } };
@@ -53,20 +72,14 @@ namespace Enterprise.Tests
 
             Assert.Equal("200", result.StatusCode);
             Assert.Equal("{\"code\":\"0\",\"message\":\"班组已存在!\"}", result.HttpBody);
-            Assert.Equal("data=%7b%22teamName%22%3a%22%e6%9c%a8%e5%b7%a5+%e7%8f%ad%22%7d&method=Team.Add", received);
-            Assert.Equal("application/x-www-form-urlencoded;charset=utf-8", contentType);
+            Assert.Equal("data=%7b%22teamName%22%3a%22%e6%9c%a8%e5%b7%a5+%e7%8f%ad%22%7d&method=Team.Add", received.Body);
+            Assert.Contains("Content-Type: application/x-www-form-urlencoded;charset=utf-8", received.Headers);
         }
 
         [Fact]
         public void DoPostReportsErrorStatusWithItsBody()
         {
-            var url = Serve(ctx =>
-            {
-                var body = Encoding.UTF8.GetBytes("服务器错误");
-                ctx.Response.StatusCode = 500;
-                ctx.Response.OutputStream.Write(body, 0, body.Length);
-                ctx.Response.Close();
-            });
+            var url = Serve(request => Reply("500 Internal Server Error", "text/plain", "服务器错误"));
 
             var result = new WebUtils().DoPost(url, null);
 
@@ -78,7 +91,7 @@ namespace Enterprise.Tests
         public void DoPostTimesOutWhenTheServerDoesNotAnswer()
         {
             var release = new ManualResetEventSlim();
-            var url = Serve(ctx => { release.Wait(5000); ctx.Response.Abort(); });
+            var url = Serve(request => { release.Wait(5000); return null; });
 
             var result = new WebUtils { TimeOut = 300 }.DoPost(url, new Dictionary<string, string> { { "a", "1" } });
             release.Set();

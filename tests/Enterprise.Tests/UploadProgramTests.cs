@@ -37,6 +37,22 @@ namespace Enterprise.Tests
             return Raise(form, "DbConfigReady", DataPool.DbSetting);
         }
 
+        /// <summary>What a first login does to the database: connects and builds the upload tables.</summary>
+        internal static void BuildTables(LoginForm form)
+        {
+            Connect(form, Database.Setting("Password"));
+            var build = typeof(Start).GetMethod("BuilderDataBaseStruct", BindingFlags.Instance | BindingFlags.NonPublic);
+            Assert.True(((ActionResult)build.Invoke(new Start(), null)).Success);
+        }
+
+        /// <summary>Logs in; the main window it opens is closed again, so that its background loading ends with this test.</summary>
+        static ActionResult Login(LoginForm form, string user, string password)
+        {
+            var result = Raise(form, "Login", user, password);
+            Application.OpenForms.OfType<FrmMain>().ToList().ForEach(f => f.Dispose());
+            return result;
+        }
+
         [Fact]
         public void DatabaseSettingsConnectOrReportTheFailure()
         {
@@ -54,14 +70,13 @@ namespace Enterprise.Tests
         {
             Connect(login, Database.Setting("Password"));
 
-            Assert.Equal("用户不存在", Raise(login, "Login", "nobody", "x").Message);
-            Assert.Equal("登录失败", Raise(login, "Login", "admin", "wrong").Message);
-            var first = Raise(login, "Login", "admin", "123456");
-            Assert.True(first.Success, first.Message + AccessUploadOfChina.Utility.CommonFunction.LogText);
+            Assert.Equal("用户不存在", Login(login, "nobody", "x").Message);
+            Assert.Equal("登录失败", Login(login, "admin", "wrong").Message);
+            Assert.True(Login(login, "admin", "123456").Success);
             Assert.True(ServiceHelper.HasTable("Personnel_China_Upload"));
             Assert.Null(ServiceHelper.ReadConfig("SqlScriptForUpdateVer"));
 
-            Assert.True(Raise(login, "Login", "admin", "123456").Success);
+            Assert.True(Login(login, "admin", "123456").Success);
             Assert.Equal("2.6", ServiceHelper.ReadConfig("SqlScriptForUpdateVer"));
         }
 
@@ -72,7 +87,7 @@ namespace Enterprise.Tests
                 conn.Execute("UPDATE SystemInfo SET SystemValue = 0x003433353030 WHERE SystemKey = 'DataBaseVer'");
             Connect(login, Database.Setting("Password"));
 
-            var result = Raise(login, "Login", "admin", "123456");
+            var result = Login(login, "admin", "123456");
 
             Assert.False(result.Success);
             Assert.Contains("7.22", result.Message);
@@ -82,8 +97,7 @@ namespace Enterprise.Tests
         [Fact]
         public void UploadTablesFollowTheOneCardData()
         {
-            Connect(login, Database.Setting("Password"));
-            Raise(login, "Login", "admin", "123456");
+            BuildTables(login);
             using (var conn = new SqlConnection(Database.Connection))
             {
                 conn.Execute("INSERT INTO Department (DeptName) VALUES (N'木工班')");
@@ -104,8 +118,7 @@ namespace Enterprise.Tests
         [Fact]
         public void TeamSelectorSavesTheChosenTeams()
         {
-            Connect(login, Database.Setting("Password"));
-            Raise(login, "Login", "admin", "123456");
+            BuildTables(login);
             using (var conn = new SqlConnection(Database.Connection))
                 conn.Execute("INSERT INTO Department (DeptName) VALUES (N'木工班'); INSERT INTO Department (DeptName) VALUES (N'钢筋班')");
             var selector = new FrmSelector();

@@ -27,11 +27,11 @@ namespace AccessUploadOfChina.View.Helper
         /// <summary>
         /// 实名制平台接口地址: 程序 .config 文件的 ApiUrl, 没有时用默认地址
         /// </summary>
-        public static readonly string Url = System.Configuration.ConfigurationManager.AppSettings["ApiUrl"] ?? "http://jzgr.mohurd.gov.cn:81/open.api";
+        public static string Url = System.Configuration.ConfigurationManager.AppSettings["ApiUrl"] ?? "http://jzgr.mohurd.gov.cn:81/open.api";
         /// <summary>
         /// 时间服务地址: 程序 .config 文件的 TimeUrl, 没有时用默认地址
         /// </summary>
-        public static readonly string TimeUrl = System.Configuration.ConfigurationManager.AppSettings["TimeUrl"] ?? "http://time.example/WebAPI/Login/GetServerDateTime";
+        public static string TimeUrl = System.Configuration.ConfigurationManager.AppSettings["TimeUrl"] ?? "http://time.example/WebAPI/Login/GetServerDateTime";
         /// <summary>
         /// 一卡通用的数据库版本号
         /// </summary>
