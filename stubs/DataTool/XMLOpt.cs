@@ -19,25 +19,20 @@ namespace DataTool
 
         public bool LoadXMLOnFile(string path)
         {
-            try
-            {
-                document = new XmlDocument();
-                document.Load(path);
-                return true;
-            }
-            catch (Exception)
-            {
-                document = new XmlDocument();
-                return false;
-            }
+            return Load(d => d.Load(path));
         }
 
         public bool LoadXMLOnString(string xml)
         {
+            return Load(d => d.LoadXml(xml));
+        }
+
+        bool Load(Action<XmlDocument> load)
+        {
             try
             {
                 document = new XmlDocument();
-                document.LoadXml(xml);
+                load(document);
                 return true;
             }
             catch (Exception)
