@@ -26,16 +26,21 @@ namespace Enterprise.Tests
         public readonly string Folder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
         readonly Process server;
 
-        public Platform()
+        public readonly string Url;
+
+        public Platform() : this(18089, 0) { }
+
+        /// <summary>A platform on the given port whose async results are ready after the given delay.</summary>
+        protected Platform(int port, int delaySeconds)
         {
             Directory.CreateDirectory(Folder);
             var settings = Path.Combine(Folder, "settings.json");
-            File.WriteAllText(settings, "{\"Port\": 18089, \"AppId\": \"" + AppId + "\", \"AppSecret\": \"" + Secret + "\", \"ProjectName\": \"示范工程项目\", " +
-                "\"ContractorCorpCode\": \"91340100MA2N000001\", \"ContractorCorpName\": \"示范建设集团有限公司\", \"DataFolder\": \".\"}");
+            File.WriteAllText(settings, "{\"Port\": " + port + ", \"AppId\": \"" + AppId + "\", \"AppSecret\": \"" + Secret + "\", \"ProjectName\": \"示范工程项目\", " +
+                "\"ContractorCorpCode\": \"91340100MA2N000001\", \"ContractorCorpName\": \"示范建设集团有限公司\", \"AsyncDelaySeconds\": " + delaySeconds + ", \"DataFolder\": \".\"}");
             var dll = Path.Combine(Database.Root, "stubs", "RealNameApi", "bin", "Debug", "net10.0", "RealNameApi.dll");
             server = Process.Start(new ProcessStartInfo("dotnet", "\"" + dll + "\" \"" + settings + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
             Assert.StartsWith("Real-name platform stand-in", server.StandardOutput.ReadLine());
-            Utility.Url = "http://127.0.0.1:18089/open.api";
+            Url = "http://127.0.0.1:" + port + "/open.api";
         }
 
         /// <summary>How many rows of a kind the platform holds.</summary>
@@ -59,6 +64,7 @@ namespace Enterprise.Tests
         {
             this.platform = platform;
             Database.Create();
+            Utility.Url = platform.Url;
             Utility.AppId = Platform.AppId;
             Utility.Appsecret = Platform.Secret;
         }
@@ -76,7 +82,7 @@ namespace Enterprise.Tests
         }
 
         /// <summary>Logs in, fills Card3500 with one team, one worker with a photo, a swipe and a payroll, and opens FrmMain.</summary>
-        FrmMain OpenMainWithOneWorker()
+        internal static FrmMain OpenMainWithOneWorker()
         {
             var login = new Start().LoginForm;
             UploadProgramTests.BuildTables(login);
@@ -111,7 +117,7 @@ namespace Enterprise.Tests
         static T Field<T>(object form, string name) => (T)form.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form);
 
         /// <summary>One cycle of the periodic upload, as the 开始 button's loop runs it; its message boxes are closed as a user would.</summary>
-        static void UploadCycle(FrmMain main)
+        internal static void UploadCycle(FrmMain main)
         {
             var dismiss = new Timer { Interval = 300 };
             dismiss.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => !(f is FrmMain) && f.Modal).ToList().ForEach(f => f.Close());
@@ -159,6 +165,44 @@ namespace Enterprise.Tests
             Assert.Equal(1, grid.Rows.Count);
             Assert.Equal("张三", grid.Rows[0].Cells["WorkerName"].Value);
             query.Close();
+        }
+    }
+
+    /// <summary>A platform whose async results are pending for three seconds.</summary>
+    public class SlowPlatform : Platform
+    {
+        public SlowPlatform() : base(18090, 3) { }
+    }
+
+    public class PendingResultTests : IClassFixture<SlowPlatform>
+    {
+        readonly SlowPlatform platform;
+
+        public PendingResultTests(SlowPlatform platform)
+        {
+            this.platform = platform;
+            Database.Create();
+            Utility.Url = platform.Url;
+        }
+
+        [Fact]
+        public void APendingWorkerIsPolledOnTheNextCycle()
+        {
+            var main = PlatformTests.OpenMainWithOneWorker();
+
+            PlatformTests.UploadCycle(main);
+
+            using (var conn = new SqlConnection(Database.Connection))
+            {
+                Assert.Equal(1, conn.ExecuteScalar<int>("SELECT UploadState FROM Personnel_China_Upload"));
+                Assert.StartsWith("projectworker-add", conn.ExecuteScalar<string>("SELECT AsncyCode FROM Personnel_China_Upload"));
+                System.Threading.Thread.Sleep(3000);
+
+                PlatformTests.UploadCycle(main);
+
+                Assert.NotEqual(1, conn.ExecuteScalar<int>("SELECT UploadState FROM Personnel_China_Upload"));
+                Assert.Equal(1, platform.Count("workers"));
+            }
         }
     }
 }
