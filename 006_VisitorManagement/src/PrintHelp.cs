@@ -150,7 +150,7 @@ public class PrintHelp
 
     private void PrintPage(object sender, PrintPageEventArgs ev)
     {
-        Metafile pageImage = new Metafile(m_streams[m_currentPageIndex]);
+        Image pageImage = Image.FromStream(m_streams[m_currentPageIndex]);   // EMF on Windows, the page image elsewhere
         ev.Graphics.DrawImage(pageImage, 0, 0,ev.PageBounds.Width,ev.PageBounds.Height);
 
         m_currentPageIndex++;

@@ -1,8 +1,12 @@
 // Stand-in for AForge.Video.DirectShow and AForge.Controls.VideoSourcePlayer (USB camera through
-// DirectShow, which exists only on Windows). No camera is attached here: the device list is empty,
-// and a player shows a video source only when it is running.
+// DirectShow, which exists only on Windows). The cameras are the image files in the Cameras folder
+// beside this assembly (or the folder named by AFORGE_CAMERAS): each is one camera, named after the
+// file, whose every frame is that image. With no file there is no camera.
+using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace AForge.Video
@@ -31,22 +35,36 @@ namespace AForge.Video.DirectShow
         public string MonikerString { get; private set; }
     }
 
-    /// <summary>The capture devices of a category; none are present here.</summary>
+    /// <summary>The capture devices of a category: one per image file in the cameras folder, its path as moniker.</summary>
     public class FilterInfoCollection : List<FilterInfo>
     {
-        public FilterInfoCollection(System.Guid category) { }
+        public static string Folder = Environment.GetEnvironmentVariable("AFORGE_CAMERAS")
+            ?? Path.Combine(Path.GetDirectoryName(typeof(FilterInfoCollection).Assembly.Location), "Cameras");
+
+        public FilterInfoCollection(System.Guid category)
+        {
+            if (Directory.Exists(Folder))
+                AddRange(Directory.GetFiles(Folder).OrderBy(f => f).Select(f => new FilterInfo(Path.GetFileNameWithoutExtension(f), f)));
+        }
     }
 
-    /// <summary>A capture device by moniker. Without DirectShow it never starts running.</summary>
+    /// <summary>A capture device by moniker: it runs while its image file can be read.</summary>
     public class VideoCaptureDevice : IVideoSource
     {
+        private bool mRunning;
         public VideoCaptureDevice(string moniker) { Source = moniker; }
         public string Source { get; private set; }
-        public bool IsRunning { get { return false; } }
-        public void Start() { }
-        public void SignalToStop() { }
+        public bool IsRunning { get { return mRunning && File.Exists(Source); } }
+        public void Start() { mRunning = File.Exists(Source); }
+        public void SignalToStop() { mRunning = false; }
         public void WaitForStop() { }
-        public void Stop() { }
+        public void Stop() { mRunning = false; }
+
+        /// <summary>The frame the camera sees now.</summary>
+        public Bitmap GetFrame()
+        {
+            using (var image = Image.FromFile(Source)) return new Bitmap(image);
+        }
     }
 }
 
@@ -54,13 +72,26 @@ namespace AForge.Controls
 {
     public class VideoSourcePlayer : Control
     {
-        public AForge.Video.IVideoSource VideoSource { get; set; }
+        private AForge.Video.IVideoSource mSource;
+        public AForge.Video.IVideoSource VideoSource { get { return mSource; } set { mSource = value; Invalidate(); } }
         public bool IsRunning { get { return VideoSource != null && VideoSource.IsRunning; } }
         public Color BorderColor { get; set; }
         public void SignalToStop() { if (VideoSource != null) VideoSource.SignalToStop(); }
         public void WaitForStop() { if (VideoSource != null) VideoSource.WaitForStop(); }
         public void Stop() { if (VideoSource != null) VideoSource.Stop(); }
+
         /// <summary>The frame shown now, or null when no source runs.</summary>
-        public Bitmap GetCurrentVideoFrame() { return null; }
+        public Bitmap GetCurrentVideoFrame()
+        {
+            var device = VideoSource as AForge.Video.DirectShow.VideoCaptureDevice;
+            return IsRunning && device != null ? device.GetFrame() : null;
+        }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            using (Bitmap frame = GetCurrentVideoFrame())
+                if (frame != null) e.Graphics.DrawImage(frame, ClientRectangle);
+        }
     }
 }

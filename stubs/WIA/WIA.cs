@@ -1,6 +1,9 @@
 // Stand-in for the Windows Image Acquisition COM interop (WIA 2.0, scanners), which exists only on
-// Windows. The device manager lists no scanner here, and the acquire dialog returns no image.
+// Windows. The scanner is the image file Scan.png beside this assembly (or the file named by
+// WIA_SCAN): while it exists the device manager lists one scanner, and acquiring returns its bytes.
+using System;
 using System.Collections.Generic;
+using System.IO;
 
 namespace WIA
 {
@@ -11,8 +14,19 @@ namespace WIA
     public interface DeviceManager { List<DeviceInfo> DeviceInfos { get; } }
     public class DeviceManagerClass : DeviceManager
     {
-        private readonly List<DeviceInfo> mInfos = new List<DeviceInfo>();
-        public List<DeviceInfo> DeviceInfos { get { return mInfos; } }
+        /// <summary>The page lying on the scanner.</summary>
+        public static string ScanFile = Environment.GetEnvironmentVariable("WIA_SCAN")
+            ?? Path.Combine(Path.GetDirectoryName(typeof(DeviceManagerClass).Assembly.Location), "Scan.png");
+
+        public List<DeviceInfo> DeviceInfos
+        {
+            get
+            {
+                var infos = new List<DeviceInfo>();
+                if (File.Exists(ScanFile)) infos.Add(new DeviceInfo { Type = WiaDeviceType.ScannerDeviceType });
+                return infos;
+            }
+        }
     }
 
     public class DeviceInfo
@@ -44,7 +58,8 @@ namespace WIA
         public ImageFile ShowAcquireImage(WiaDeviceType deviceType, WiaImageIntent intent, WiaImageBias bias,
             string formatID, bool alwaysSelectDevice, bool useCommonUI, bool cancelError)
         {
-            return null;
+            if (!File.Exists(DeviceManagerClass.ScanFile)) return null;
+            return new ImageFile { FileData = new Vector { BinaryData = File.ReadAllBytes(DeviceManagerClass.ScanFile) } };
         }
     }
 }

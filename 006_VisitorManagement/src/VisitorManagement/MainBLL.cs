@@ -808,7 +808,7 @@ namespace VisitorManagement
                 // The buffers are preallocated with spaces because the native call writes into
                 // fixed-size ByRef strings; each field needs the length the DLL expects.
                 String Name = new String(' ', 31);
-                String Sex = new String(' ', 3);
+                String Sex = new String(' ', 4); // the reader's code page: 男 takes 2 bytes on Windows, 3 in UTF-8
                 String Folk = new String(' ', 10);
                 String Birthday = new String(' ', 19);
                 String Code = new String(' ', 71);
@@ -1003,9 +1003,9 @@ namespace VisitorManagement
 
             foreach (string item in sName)
             {
-                int iCOM = Int32.Parse(item.Replace("COM", string.Empty));
-                // Ports numbered 50 and above are skipped; names that are not "COM" plus digits
-                // make Int32.Parse throw.
+                // Outside Windows the ports are named /dev/ttyS0, /dev/ttyUSB0...: the first is COM1.
+                int iCOM = item.StartsWith("COM") ? Int32.Parse(item.Replace("COM", string.Empty)) : Int32.Parse("0" + System.Text.RegularExpressions.Regex.Match(item, @"\d*$").Value) + 1;
+                // Ports numbered 50 and above are skipped.
                 if (iCOM < 50)
                 {
                     ConnectInfo oInfo = MainBLL.GetReaderConnInfo(iCOM, 1); //创建对象

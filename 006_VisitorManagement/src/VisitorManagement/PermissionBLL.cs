@@ -21,19 +21,19 @@ namespace VisitorManagement
         }
 
         /// <summary>
-        /// 所有设备名称
+        /// 所有设备名称，没有设备时返回null
         /// </summary>
         public string[] GetEquipment()
         {
-            return ReadStrings(dal.GetEquipment());
+            return NullWhenEmpty(ReadStrings(dal.GetEquipment()));
         }
 
         /// <summary>
-        /// 所有开门时段名称
+        /// 所有开门时段名称，没有时返回null
         /// </summary>
         public string[] GetTimePiece()
         {
-            return ReadStrings(dal.GetTimePiece());
+            return NullWhenEmpty(ReadStrings(dal.GetTimePiece()));
         }
 
         /// <summary>
@@ -139,11 +139,16 @@ namespace VisitorManagement
         private bool GetIDs(string equptName, string timePieceName, out int equptID, out int timePieceID)
         {
             equptID = 0;
-            timePieceID = Array.IndexOf(GetTimePiece(), timePieceName) + 1;
+            timePieceID = Array.IndexOf(GetTimePiece() ?? new string[0], timePieceName) + 1;
             object id = dal.GetEquipmentID(equptName);
             if (id == null || id == DBNull.Value || timePieceID == 0) return false;
             equptID = Convert.ToInt32(id);
             return true;
+        }
+
+        private static string[] NullWhenEmpty(string[] list)
+        {
+            return list.Length == 0 ? null : list;
         }
 
         private static string[] ReadStrings(OleDbDataReader reader)

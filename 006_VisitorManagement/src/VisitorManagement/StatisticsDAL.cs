@@ -93,7 +93,7 @@ namespace VisitorManagement
         /// <returns>返回各组发卡数</returns>
         public OleDbDataReader GetCardsByTeam()
         {
-            string strSQL = "select COUNT(*) from VisitorCards as vc inner join Visitor as vt on vt.autoID=vc.VisitorID group by Team";
+            string strSQL = "select COUNT(*) from VisitorCards as vc inner join Visitor as vt on vt.autoID=vc.VisitorID group by vt.Team";
             return SqlHelper.ExecuteReader(strSQL);
         }
 
@@ -120,7 +120,7 @@ namespace VisitorManagement
         public OleDbDataReader GetCardsByTeam(DateTime dtBegin, DateTime dtEnd)
         {
             string strSQL = "select COUNT(*) from VisitorCards as vc inner join Visitor as vt on vt.autoID=vc.VisitorID " +
-                            "where RegistrationTime >=? and  RegistrationTime <=? group by Team";
+                            "where RegistrationTime >=? and  RegistrationTime <=? group by vt.Team";
             OleDbParameter[] paramSams = new OleDbParameter[] { new OleDbParameter("?", dtBegin), new OleDbParameter("?", dtEnd) };
             return SqlHelper.ExecuteReader(strSQL, paramSams);
         }

@@ -71,8 +71,10 @@ namespace VisitorManagement
             List<Wanted> arrayWanted = new List<Wanted>();
             // Both list pages are always fetched in full before anything is written to the
             // database.
-            Wanted[] wantedArrayOne = GetAWantedNameAndstrURL("http://www.mps.gov.cn/n16/n1237/n1417/n456851/index.html");
-            Wanted[] wantedArrayTwo = GetAWantedNameAndstrURL("http://www.mps.gov.cn/n16/n1237/n1417/n456866/index.html");
+            // The site's address comes from Setting.xml (WantedSite), the ministry's site by default.
+            string site = new FCARD.Common.MyXML(Path.Combine(Environment.CurrentDirectory, "Setting.xml")).GetElementValue("WantedSite", "http://www.mps.gov.cn");
+            Wanted[] wantedArrayOne = GetAWantedNameAndstrURL(site + "/n16/n1237/n1417/n456851/index.html");
+            Wanted[] wantedArrayTwo = GetAWantedNameAndstrURL(site + "/n16/n1237/n1417/n456866/index.html");
             if ((wantedArrayOne != null) || (wantedArrayTwo != null))
             {
                 // The stored list is wiped before reinsertion, so it holds only what this fetch

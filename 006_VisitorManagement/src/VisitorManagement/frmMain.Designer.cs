@@ -21,6 +21,7 @@ namespace VisitorManagement
         private DevComponents.DotNetBar.ButtonItem btnRestore;
         private DevComponents.DotNetBar.ButtonItem btnPermission;
         private DevComponents.DotNetBar.ButtonItem btnBlacklist;
+        private DevComponents.DotNetBar.ButtonItem btnStatistices;
         private DevComponents.DotNetBar.ButtonItem btnCheckIn;
         private DevComponents.DotNetBar.ButtonItem btnDestroyCard;
         private DevComponents.DotNetBar.ButtonItem btnLostCard;
@@ -77,6 +78,7 @@ namespace VisitorManagement
             this.btnPermission = new DevComponents.DotNetBar.ButtonItem();
             this.btnBlacklist = new DevComponents.DotNetBar.ButtonItem();
             this.btnStatement = new DevComponents.DotNetBar.ButtonItem();
+            this.btnStatistices = new DevComponents.DotNetBar.ButtonItem();
             this.buttonItem7 = new DevComponents.DotNetBar.ButtonItem();
             this.btnCheckIn = new DevComponents.DotNetBar.ButtonItem();
             this.btnDestroyCard = new DevComponents.DotNetBar.ButtonItem();
@@ -164,7 +166,8 @@ namespace VisitorManagement
             this.btnVisitorManager,
             this.btnPermission,
             this.btnBlacklist,
-            this.btnStatement});
+            this.btnStatement,
+            this.btnStatistices});
             this.buttonItem19.Text = "资料查询";
             // 
             // btnVisitorManager
@@ -190,6 +193,12 @@ namespace VisitorManagement
             this.btnStatement.Name = "btnStatement";
             this.btnStatement.Text = "报表明细";
             this.btnStatement.Click += new System.EventHandler(this.btnStatement_Click);
+            // 
+            // btnStatistices
+            // 
+            this.btnStatistices.Name = "btnStatistices";
+            this.btnStatistices.Text = "统计信息";
+            this.btnStatistices.Click += new System.EventHandler(this.btnStatistices_Click);
             // 
             // buttonItem7
             // 

@@ -47,6 +47,7 @@ namespace VisitorManagement
             buttonItem19.Text = I18N.GetString(buttonItem19.Text);
             btnVisitorManager.Text = I18N.GetString(btnVisitorManager.Text);
             btnStatement.Text = I18N.GetString(btnStatement.Text);
+            btnStatistices.Text = I18N.GetString(btnStatistices.Text);
             btnBackups.Text = I18N.GetString(btnBackups.Text);
             btnRestore.Text = I18N.GetString(btnRestore.Text);
             btnPermission.Text = I18N.GetString(btnPermission.Text);

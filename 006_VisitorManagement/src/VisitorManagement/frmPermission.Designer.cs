@@ -770,6 +770,7 @@ namespace VisitorManagement
             this.superGridControl1.FilterExprColors.SysFunction = System.Drawing.Color.DarkRed;
             this.superGridControl1.Location = new System.Drawing.Point(25, 166);
             this.superGridControl1.Name = "superGridControl1";
+            this.superGridControl1.RowClick += new System.EventHandler<DevComponents.DotNetBar.SuperGrid.GridRowClickEventArgs>(this.superGridControl1_RowClick);
             this.superGridControl1.PrimaryGrid.ColumnAutoSizeMode = DevComponents.DotNetBar.SuperGrid.ColumnAutoSizeMode.AllCells;
             gridColumn5.Name = "门设备";
             gridColumn6.Name = "开门时间段";

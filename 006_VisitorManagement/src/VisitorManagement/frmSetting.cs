@@ -473,10 +473,8 @@ namespace VisitorManagement
             systemLogBll.SetSystem();
             //卡片张数
             xml.SetElementValue("MaxCard", cmbCardNum.Text);
-            // int.Parse runs on the combo text, so choosing the "no limit" entry makes this line
-            // throw. When that happens, "MaxCard" has already been set in memory but the file has
-            // not been written yet.
-            int curMaxCard = int.Parse(cmbCardNum.Text);
+            // The "no limit" entry is no limit at all, as the registration desk reads it at start.
+            int curMaxCard = cmbCardNum.Text == I18N.GetString("无限制") ? int.MaxValue : int.Parse(cmbCardNum.Text);
             mParent.GetUI().setMaxCard(curMaxCard);
             //界面重置
             xml.SetElementValue("MaxSecond", cmbResetTime.Text);

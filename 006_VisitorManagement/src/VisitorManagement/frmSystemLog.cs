@@ -660,6 +660,7 @@ namespace VisitorManagement
             this.node0.Expanded = true;
             this.node0.Image = ((System.Drawing.Image)(resources.GetObject("node0.Image")));
             this.node0.Name = "node0";
+            this.node0.NodeClick += new System.EventHandler(this.node0_NodeClick);
             this.node0.Nodes.AddRange(new DevComponents.AdvTree.Node[] {
             this.node1,
             this.node2,
@@ -672,6 +673,7 @@ namespace VisitorManagement
             this.node1.Expanded = true;
             this.node1.Image = ((System.Drawing.Image)(resources.GetObject("node1.Image")));
             this.node1.Name = "node1";
+            this.node1.NodeClick += new System.EventHandler(this.node0_NodeClick);
             this.node1.Text = "系统设置管理";
             // 
             // node2
@@ -679,6 +681,7 @@ namespace VisitorManagement
             this.node2.Expanded = true;
             this.node2.Image = ((System.Drawing.Image)(resources.GetObject("node2.Image")));
             this.node2.Name = "node2";
+            this.node2.NodeClick += new System.EventHandler(this.node0_NodeClick);
             this.node2.Text = "访客信息管理";
             // 
             // node3
@@ -686,6 +689,7 @@ namespace VisitorManagement
             this.node3.Expanded = true;
             this.node3.Image = ((System.Drawing.Image)(resources.GetObject("node3.Image")));
             this.node3.Name = "node3";
+            this.node3.NodeClick += new System.EventHandler(this.node0_NodeClick);
             this.node3.Text = "权限分组管理";
             // 
             // node4
@@ -693,6 +697,7 @@ namespace VisitorManagement
             this.node4.Expanded = true;
             this.node4.Image = ((System.Drawing.Image)(resources.GetObject("node4.Image")));
             this.node4.Name = "node4";
+            this.node4.NodeClick += new System.EventHandler(this.node0_NodeClick);
             this.node4.Text = "操作员管理";
             // 
             // nodeConnector1

@@ -133,7 +133,7 @@ namespace VisitorManagement
                         cmbEquipment1.Items.Add(e.EquptName);
                     else
                     {
-                        var result = equiT.Select(o => o.EquptID == e.EquptID);
+                        var result = equiT.FirstOrDefault(o => o.EquptID == e.EquptID);
                         if (result == null)
                             cmbEquipment1.Items.Add(e.EquptName);
                     }
@@ -301,13 +301,13 @@ namespace VisitorManagement
                 return;
             }
             //先查询设备编号是否存在 
-            if (bll.EquipmentEistByNameAndTeamID(cmbEquipment1.Text.Trim(), 1) < 0)
+            if (bll.EquipmentEistByNameAndTeamID(cmbEquipment1.Text.Trim(), 5) < 0)
             {
                 System.Windows.Forms.MessageBox.Show(TOOL.I18N.GetString("请先添加设备再进行修改"), TOOL.I18N.GetString("提示"));
                 return;
             }
             // The same lookup runs again to get the row ID passed to the update.
-            int id = bll.EquipmentEistByNameAndTeamID(cmbEquipment1.Text.Trim(), 1);
+            int id = bll.EquipmentEistByNameAndTeamID(cmbEquipment1.Text.Trim(), 5);
             try
             {
                 if (cmbDay1.Text == TOOL.I18N.GetString("无限制"))

@@ -1,0 +1,236 @@
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using System.Xml.Linq;
+using DevComponents.DotNetBar;
+using DevComponents.DotNetBar.SuperGrid;
+using FCardCDrive;
+using Microsoft.Reporting.WinForms;
+using VisitorManagement.Model;
+using Xunit;
+
+namespace VisitorManagement.Tests
+{
+    /// <summary>The registration desk on its devices: the ID-card reader, the card issuer and the door controllers.</summary>
+    public class DeskTests
+    {
+        const string SN = "FC-8940A46060007";
+
+        /// <summary>A database with one door controller, one time piece and a door right for group 1; a devices file naming the controller.</summary>
+        static string PrepareDesk(bool online)
+        {
+            Program.CreateDatabase();
+            new BeginBLL().CheckExist();
+            CurrentUser.CurUser = new BLL.UserBLL().GetCurrentUser("admin", "123456");
+            Program.Execute(Program.Name, "insert into Equipment (EquptName,EquptType,EquptSN,PortNum,ConnType,ComPort,CommBaudrate,IPAddr,NetPort,ConnPsw) values (N'大门',0,'" + SN + "',1,1,0,19200,'127.0.0.1',8000,0xFFFFFFFF)");
+            Program.Execute(Program.Name, "insert into TimePiece (TimePieceName) values (N'全天')");
+            Assert.True(new PermissionBLL().AddPermission("大门", "全天", 0, DateTime.Now.AddDays(1), 1));
+            string file = Path.Combine(Program.Folder, "Devices.xml");
+            new XDocument(new XElement("Devices",
+                new XElement("Reader", new XAttribute("Port", 1), new XAttribute("Card", "0012D687")),
+                new XElement("Controller", new XAttribute("SN", SN), new XAttribute("Password", "FFFFFFFF"), new XAttribute("Online", online ? "true" : "false")))).Save(file);
+            ConnectMain.DevicesFile = file;
+            return file;
+        }
+
+        static XElement HeldCard(string file) =>
+            XDocument.Load(file).Root.Element("Controller").Elements("Card").FirstOrDefault(c => (string)c.Attribute("Number") == "1234567");
+
+        static CardReaderEnum IssueCard(MainBLL bll, int team)
+        {
+            var visitor = new Visitor { Name = "李四", Gender = "男", Age = 30, CardClass = "二代身份证", CardID = "110101199401010011", Team = team, VisitTime = DateTime.Now, VisitTimes = 1 };
+            var visit = bll.AddVisitorReturnVisitTimes(ref visitor);
+            return bll.AddCard(visitor, visit, team, 0x12D687);
+        }
+
+        [Fact]
+        public void ACardIssuedForAGroupIsWrittenToTheControllersOfTheGroup()
+        {
+            string file = PrepareDesk(true);
+            var bll = new MainBLL();
+            try
+            {
+                Assert.Equal(CardReaderEnum.NotEmplInTeam, IssueCard(bll, 2));
+                Assert.Equal(CardReaderEnum.Succeed, IssueCard(bll, 1));
+                Program.WaitFor(() => HeldCard(file) != null && MainBLL.UploadCardlist.Count == 0);
+                Assert.Equal("1", (string)HeldCard(file).Attribute("Doors"));
+                Assert.Equal("1,0,0,0", (string)HeldCard(file).Attribute("TimeGroups"));   // the door's time piece
+                Assert.True(DateTime.Parse((string)HeldCard(file).Attribute("Expiry"), CultureInfo.InvariantCulture) > DateTime.Now);
+                Assert.Equal("1", Program.Execute(Program.Name, "select CardState from VisitorCardState").ToString());
+                Assert.Equal(CardReaderEnum.CardUsing, IssueCard(bll, 1));
+            }
+            finally { bll.CloseCardUpload(); }
+        }
+
+        [Fact]
+        public void AWriteToAControllerOutOfReachIsRetriedUntilItAnswers()
+        {
+            string file = PrepareDesk(false);
+            var bll = new MainBLL();
+            try
+            {
+                Assert.Equal(CardReaderEnum.Succeed, IssueCard(bll, 1));
+                Program.WaitFor(() => new CardStateBLL().GetCardStates().Any(c => c.State == 4));   // listed by frmCardState as a port error
+                Assert.Null(HeldCard(file));
+                var doc = XDocument.Load(file);
+                doc.Root.Element("Controller").SetAttributeValue("Online", "true");
+                doc.Save(file);
+                Program.WaitFor(() => Program.Execute(Program.Name, "select CardState from VisitorCardState").ToString() == "1");
+                Assert.NotNull(HeldCard(file));
+            }
+            finally { bll.CloseCardUpload(); }
+        }
+
+        [Fact]
+        public void ADestroyedCardIsTakenBackAndDeletedFromItsControllers()
+        {
+            string file = PrepareDesk(true);
+            var bll = new MainBLL();
+            try
+            {
+                Assert.Equal(CardReaderEnum.Succeed, IssueCard(bll, 1));
+                Program.WaitFor(() => HeldCard(file) != null && MainBLL.UploadCardlist.Count == 0);
+                Visitor visitor = null;
+                VisitorManagement.Model.Card card = null;
+                VisitTimes times = null;
+                var cards = new CardBLL();
+                Assert.Equal(CardReaderEnum.Succeed, cards.UnpinlessCard(0x12D687, ref visitor, ref card, ref times));
+                Assert.True(cards.LoseCard(card.CardID, card.ID, visitor.ID));
+                Program.WaitFor(() => HeldCard(file) == null && MainBLL.UploadCardlist.Count == 0);
+                Assert.Equal(CardReaderEnum.IsNotTheSystemCard, cards.UnpinlessCard(0x12D687, ref visitor, ref card, ref times));
+                Assert.Equal(CardReaderEnum.Succeed, IssueCard(bll, 1));   // the card taken back is issued again
+                Program.WaitFor(() => HeldCard(file) != null && MainBLL.UploadCardlist.Count == 0);
+            }
+            finally { bll.CloseCardUpload(); }
+        }
+
+        [Fact]
+        public void AnExpiredCardIsListedAndReportedLostFromItsControllers()
+        {
+            string file = PrepareDesk(true);
+            var bll = new MainBLL();
+            try
+            {
+                Assert.Equal(CardReaderEnum.Succeed, IssueCard(bll, 1));
+                Program.WaitFor(() => HeldCard(file) != null && MainBLL.UploadCardlist.Count == 0);
+                Program.Execute(Program.Name, "update EmplOfEqupt set PermitTime=" + DateTime.Now.AddMinutes(-1).ToOADate().ToString(CultureInfo.InvariantCulture));
+                using (var main = new frmMain())
+                using (var desk = new frmMainUI { MdiParent = main })
+                using (var due = new frmDueCard(desk))
+                {
+                    due.Show();
+                    var grid = Program.Field<SuperGridControl>(due, "superGridControl1");
+                    Program.WaitFor(() => grid.PrimaryGrid.Rows.Count == 1);
+                    ((GridRow)grid.PrimaryGrid.Rows[0]).Checked = true;
+                    Program.Field<ButtonItem>(due, "btnLostCard").RaiseClick();
+                    Program.WaitFor(() => HeldCard(file) == null && MainBLL.UploadCardlist.Count == 0);
+                    Assert.Equal(0, grid.PrimaryGrid.Rows.Count);
+                    Assert.Equal("2", Program.Execute(Program.Name, "select CardStatus from CardList").ToString());   // lost
+                }
+            }
+            finally { bll.CloseCardUpload(); }
+        }
+
+        [Fact]
+        public void TheTemporaryGroupOffersOnlyTheDoorsItLacks()
+        {
+            PrepareDesk(true);
+            Program.Execute(Program.Name, "insert into Equipment (EquptName,EquptType,EquptSN,PortNum,ConnType,ComPort,CommBaudrate,IPAddr,NetPort,ConnPsw) values (N'侧门',0,'" + SN + "',2,1,0,19200,'127.0.0.1',8000,0xFFFFFFFF)");
+            Assert.True(new PermissionBLL().AddPermission("侧门", "全天", 0, null, 5));
+            using (var team = new frmTemporaryTeam())
+            {
+                team.Show();
+                Assert.Equal(new[] { "大门" }, Program.Field<ComboBox>(team, "cmbEquipment1").Items.Cast<object>().Select(o => o.ToString().Trim()));
+            }
+        }
+
+        [Fact]
+        public void TheSlipIsLaidOutOnEitherPaper()
+        {
+            PrepareDesk(true);
+            var shown = new List<string>();   // a message box here would mean the layout refused a parameter
+            var closer = new Timer { Interval = 100 };
+            closer.Tick += (s, e) => { foreach (var f in Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm").ToList()) { shown.Add((string)f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(f) ?? f.Text); f.Close(); } };
+            closer.Start();
+            try
+            {
+                using (var desk = new frmMainUI())
+                {
+                    var sizes = new List<string>();
+                    object slip = typeof(frmMainUI).GetField("mPVisitor", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(desk);
+                    slip.GetType().GetProperty("VisitorPhoto").SetValue(slip, Path.Combine(Program.Folder, "NoPic.bmp"));   // the face photo taken
+                    foreach (string paper in new[] { "B7", "72mm" })
+                    {
+                        typeof(frmMainUI).GetField("mPrintPaper", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(desk, paper);
+                        var report = (LocalReport)typeof(frmMainUI).GetMethod("GetReport", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(desk, null);
+                        var page = new MemoryStream();
+                        Warning[] warnings;
+                        report.Render("Image", null, (n, x, en, m, w) => page, out warnings);
+                        var size = report.GetDefaultPageSettings().PaperSize;
+                        sizes.Add(size.Width + "x" + size.Height);
+                        Assert.True(page.Length > 0);
+                    }
+                    Assert.Equal(new[] { "346x492", "283x591" }, sizes);   // 88 x 125 mm and 72 x 150 mm
+                }
+                Assert.True(shown.Count == 0, string.Join("\n", shown));
+            }
+            finally { closer.Dispose(); new MainBLL().CloseCardUpload(); }   // the desk's connection to the devices
+        }
+
+        [Fact]
+        public void AVisitorRegisteredFromAnIDCardIsFoundAgainOnTheNextVisit()
+        {
+            PrepareDesk(true);
+            var bll = new MainBLL();
+            var closer = new Timer { Interval = 100 };
+            closer.Tick += (s, e) => { foreach (var f in Application.OpenForms.OfType<FrmVisitorInfo>().ToList()) f.Close(); };
+            closer.Start();
+            try
+            {
+                for (int visit = 1; visit <= 2; visit++)
+                {
+                    Visitor visitor = null;
+                    VisitTimes times = null;
+                    System.Drawing.Bitmap photo;
+                    Assert.Equal(IDCardReader.Succeed, bll.AddVisitorBySecondGenerationIDCardReader(ref visitor, ref times, DateTime.Now.AddMinutes(visit), out photo));
+                    Assert.Equal("张三", visitor.Name);
+                    Assert.Equal("男", visitor.Gender);
+                    Assert.Equal(visit, visitor.VisitTimes);
+                    Assert.True(File.Exists(visitor.Photo));
+                }
+                Assert.Equal(1, Convert.ToInt32(Program.Execute(Program.Name, "select count(*) from Visitor where IDNumber='110101198503120018'")));
+            }
+            finally { closer.Dispose(); bll.CloseCardUpload(); }
+        }
+
+        [Fact]
+        public void ARecentVisitShowsItsPhotosAndDetails()
+        {
+            PrepareDesk(true);
+            var bll = new MainBLL();
+            var closer = new Timer { Interval = 100 };
+            closer.Tick += (s, e) => { foreach (var f in Application.OpenForms.OfType<FrmVisitorInfo>().ToList()) f.Close(); };
+            closer.Start();
+            try
+            {
+                Visitor visitor = null;
+                VisitTimes times = null;
+                System.Drawing.Bitmap photo;
+                Assert.Equal(IDCardReader.Succeed, bll.AddVisitorBySecondGenerationIDCardReader(ref visitor, ref times, DateTime.Now.AddMinutes(5), out photo));
+                Assert.Contains(bll.GetVisitTimes(), v => v.AutoID == times.AutoID);   // among the recent visits the desk shows
+                using (var picture = new frmPicture())
+                {
+                    picture.SetVisitorRegID(times.AutoID);
+                    Assert.Equal("张三", Program.Field<Label>(picture, "labNameValue").Text);
+                    Assert.Equal("110101198503120018", Program.Field<Label>(picture, "labCardIDValue").Text);
+                    Assert.NotNull(Program.Field<PictureBox>(picture, "picCardPhoto").Image);
+                }
+            }
+            finally { closer.Dispose(); bll.CloseCardUpload(); }
+        }
+    }
+}

@@ -1,0 +1,181 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using DevComponents.DotNetBar.SuperGrid;
+using Xunit;
+
+namespace VisitorManagement.Tests
+{
+    /// <summary>The management screens of frmMain's menu, through the classes they call.</summary>
+    public class ManagementTests
+    {
+        /// <summary>A fresh database with the visitor tables, admin logged in, two doors and one time slot.</summary>
+        static void Start(bool doors = true)
+        {
+            Program.CreateDatabase();
+            new BeginBLL().CheckExist();
+            CurrentUser.CurUser = new BLL.UserBLL().GetCurrentUser("admin", "123456");
+            if (!doors) return;
+            Program.Execute(Program.Name, "INSERT INTO Equipment (EquptName, EquptSN) VALUES (N'1号门', N'FC-8910A00000001')");
+            Program.Execute(Program.Name, "INSERT INTO Equipment (EquptName, EquptSN) VALUES (N'2号门', N'FC-8910A00000002')");
+            Program.Execute(Program.Name, "INSERT INTO TimePiece (TimePieceName) VALUES (N'全天')");
+        }
+
+        /// <summary>Visitor 张三 of group 2 with one visit and one card of the given day, the card not returned.</summary>
+        static void AddVisit(string day)
+        {
+            Program.Execute(Program.Name, "INSERT INTO Visitor (Name, Gender, Age, IDType, IDNumber, Team, LastVisitTime, VisitTimes, Cards) VALUES (N'张三', N'男', 30, N'身份证', '110101199001010011', 2, '" + day + " 09:00:00', 1, 1)");
+            Program.Execute(Program.Name, "INSERT INTO VisitTimes (VisitorID, VisitTime, Cards, VisitorEmplName, VisitorDesc, Organisation) VALUES (1, '" + day + " 09:00:00', 1, N'李四', N'送货', N'某公司')");
+            Program.Execute(Program.Name, "INSERT INTO VisitorCards (CardData, CardCode, VisitTimesID, VisitorID, RegistrationTime, Team) VALUES ('123456', '0000123456', 1, 1, '" + day + " 09:00:00', 2)");
+        }
+
+        [Fact]
+        public void StatisticsCountCardsPerGroupForAPeriod()
+        {
+            Start(false);
+            AddVisit(DateTime.Today.ToString("yyyy-MM-dd"));
+            var counts = new StatisticsBLL().GetCardsByTeam(DateTime.Today, DateTime.Today.AddDays(1));
+            Assert.Equal(1, counts.Sum());
+            using (var form = new frmStatistics()) form.Show();   // its load counts every group and period
+        }
+
+        [Fact]
+        public void SystemLogCategoryTreeShowsOneCategory()
+        {
+            Start(false);
+            new SystemLogBLL().LogIn();
+            new SystemLogBLL().AddOperator("guard");
+            using (var form = new frmSystemLog())
+            {
+                form.Show();
+                var grid = Program.Field<SuperGridControl>(form, "superGridControl1").PrimaryGrid;
+                Assert.Equal(2, grid.Rows.Count);
+                var node4 = Program.Field<DevComponents.AdvTree.Node>(form, "node4");
+                typeof(DevComponents.AdvTree.Node).GetMethod("RaiseNodeClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(node4, null);
+                Assert.Equal(new[] { 4 }, grid.Rows.Cast<GridRow>().Where(r => r.Visible).Select(r => Convert.ToInt32(r.Tag)).ToArray());
+            }
+        }
+
+        [Fact]
+        public void DoorPermissionsAreAddedChangedAndDeletedPerGroup()
+        {
+            Start(false);
+            using (var form = new frmPermission()) form.Show();   // opens with no doors listed
+            Start();
+            var bll = new PermissionBLL();
+            Assert.True(bll.AddPermission("1号门", "全天", -1, null, 2));
+            int id = bll.EquipmentEistByNameAndTeamID("1号门", 2);
+            Assert.True(id >= 0);
+            Assert.True(bll.UpdateEquipmentTeamByTeamID(id, "2号门", "全天", 5, DateTime.Now.AddDays(1), 2));
+            Assert.Equal(5, bll.GetPermission(2).Single().OpenTimes);
+            Assert.True(bll.DeleteEquipmentByAutoID(bll.GetPermission(2).Single().autoID));
+            Assert.Null(bll.GetPermission(2));
+            Assert.True(bll.UpdateTeamName("供应商", 2));
+            Assert.Equal("供应商", bll.GetTeamName()[1]);
+        }
+
+        [Fact]
+        public void OperatorsAreAddedChangedAndDeletedAndADuplicateNameIsRefused()
+        {
+            Start(false);
+            var users = new BLL.UserBLL();
+            var guard = new Model.User { UserID = "guard", UserPsw = "1", PswQst = "", PswAsw = "", SettingPms = 0, TeamPms = 1, OperatorPms = 0 };
+            Assert.Equal(CreateOperatorEnum.Success, users.AddOperator(guard));
+            Assert.Equal(CreateOperatorEnum.Exist, users.AddOperator(guard));
+            guard = users.GetUser().Single(u => u.UserID.Trim() == "guard");
+            Assert.Equal(1, guard.TeamPms);
+            guard.TeamPms = 2;
+            Assert.Equal(ChangeOperatorEnum.Success, users.ChangeOperator(guard));
+            Assert.Equal(2, users.GetCurrentUser("guard", "1").TeamPms);
+            guard.UserID = "admin";
+            Assert.Equal(ChangeOperatorEnum.Exist, users.ChangeOperator(guard));
+            Assert.True(users.DeleteOperator(guard.AutoID));
+        }
+
+        [Fact]
+        public void VisitorsAndVisitRecordsAreFoundByNameAndDate()
+        {
+            Start(false);
+            AddVisit("2026-01-05");
+            var visitors = new VisitorBLL().GetVisitorByName("张三", null, "", new DateTime(2026, 1, 1), new DateTime(2026, 1, 31));
+            Assert.Equal("张三", visitors.Single().Name.Trim());
+            Assert.Empty(new VisitorBLL().GetVisitorByName("张三", null, "", new DateTime(2026, 2, 1), new DateTime(2026, 2, 28)));
+            var visit = new StatementBLL().GetVisitTimesByName("张三", "", null, new DateTime(2026, 1, 1), new DateTime(2026, 1, 31)).Single();
+            visit.VisitorEmplName = "王五";
+            new StatementBLL().updateVisitTimes(visit);
+            Assert.Equal("王五", Program.Execute(Program.Name, "select VisitorEmplName from VisitTimes where autoID=1").ToString().Trim());
+        }
+
+        [Fact]
+        public void LostCardsListVisitorsWithCardsNotReturned()
+        {
+            Start(false);
+            AddVisit(DateTime.Today.ToString("yyyy-MM-dd"));
+            var bll = new LostCardBLL();
+            var visitor = bll.GetLostCardVisitor().Single();
+            var card = bll.GetLostCardByVisitorID(visitor.ID).Single();
+            Assert.True(bll.UpdateCardLeaveTime(card));
+            Assert.Null(bll.GetLostCardVisitor());
+        }
+
+        [Fact]
+        public void WantedListIsDownloadedFromTheConfiguredSite()
+        {
+            Start(false);
+            Process site = null;
+            string dll = Path.Combine(Program.Root, "stubs", "WantedSite", "bin", "Debug", "net10.0", "WantedSite.dll");
+            if (!Listening(18082))
+            {
+                site = Process.Start(new ProcessStartInfo("dotnet", "\"" + dll + "\" \"" + Path.Combine(Program.Root, "stubs", "WantedSite", "settings.json") + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
+                Program.WaitFor(() => Listening(18082));
+            }
+            try
+            {
+                Assert.Equal("http://127.0.0.1:18082", Program.GetSetting("WantedSite"));
+                Assert.Equal(4, new WantedBLL().GetAllWanted().Length);   // two pages of the first list, one of the second
+                var stored = new WantedBLL().GetAllWantedBySQL();
+                Assert.Equal("510104198507120022", stored.Single(w => w.Name.Trim() == "李某乙").IDnumber.Trim());
+            }
+            finally
+            {
+                if (site != null) site.Kill();
+            }
+        }
+
+        [Fact]
+        public void BlacklistIsExportedToExcelAndImportedBack()
+        {
+            Start(false);
+            string path = Path.Combine(Program.Folder, "wanted.xls");
+            var panel = new GridPanel();
+            panel.Rows.Add(new GridRow("张某甲", "男", "普通话", "1980年5月1日", "110101198005010011", "175厘米", "2013年3月1日", "北京市东城区", "左眉有疤"));
+            var bll = new WantedBLL();
+            bll.SaveWanted(path, panel);
+            Assert.Equal("110101198005010011", bll.GetAllWantedByExcel(path).Single().IDnumber);
+            Assert.Equal("张某甲", bll.GetAllWantedBySQL().Single().Name.Trim());
+        }
+
+        static bool Listening(int port)
+        {
+            try { using (new System.Net.Sockets.TcpClient("127.0.0.1", port)) return true; }
+            catch { return false; }
+        }
+
+        [Fact]
+        public void ABackupSetIsChosenAndRestored()
+        {
+            Start(false);
+            string path = Path.Combine(Program.Folder, "backup.bak");
+            File.Delete(path);
+            var bll = new BeginBLL();
+            bll.SaveSqlDataBase(path);
+            Program.Execute(Program.Name, "INSERT INTO TimePiece (TimePieceName) VALUES (N'全天')");
+            bll.SaveSqlDataBase(path);
+            Assert.Equal(2, bll.GetRecoverList(path).Length);
+            bll.RestoreSqlDataBase(path, 1);
+            System.Data.SqlClient.SqlConnection.ClearAllPools();
+            Assert.Equal(0, Convert.ToInt32(Program.Execute(Program.Name, "select count(*) from TimePiece")));
+        }
+    }
+}
