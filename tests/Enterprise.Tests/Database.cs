@@ -12,11 +12,14 @@ namespace Enterprise.Tests
 {
     /// <summary>
     /// A fresh database on the SQL Server stand-in (started by scripts/test.sh), holding Card3500's
-    /// tables, with DataPool.ConnectionString pointing at it as the program sets it.
+    /// tables, with DataPool.ConnectionString pointing at it as the program sets it. Each test gets a
+    /// database of a new name, so that the program's pooled connections of an earlier test, and its
+    /// background work, never reach it.
     /// </summary>
     public class Database
     {
-        public const string Name = "EnterpriseTests";
+        static int count;
+        public static string Name { get; private set; } = "EnterpriseTests";
 
         public static readonly string Root = FindRoot();
         static readonly string Server = "Data Source=127.0.0.1,1433;User ID=" + Setting("User") + ";Password=" + Setting("Password") + ";Pooling=false";
@@ -37,6 +40,7 @@ namespace Enterprise.Tests
         public static void Create()
         {
             SqlConnection.ClearAllPools();
+            Name = "EnterpriseTests" + ++count;
             using (var master = new SqlConnection(Master))
             {
                 if (master.ExecuteScalar<int>("SELECT COUNT(0) FROM master.dbo.sysdatabases WHERE name=@n", new { n = Name }) > 0)
