@@ -264,6 +264,8 @@ namespace DevComponents.DotNetBar.SuperGrid
                     view.Columns.Clear();
                     foreach (GridColumn column in PrimaryGrid.Columns) view.Columns.Add(CreateColumn(column));
                 }
+                // a designer names a column after adding it
+                for (int i = 0; i < view.ColumnCount; i++) view.Columns[i].HeaderText = PrimaryGrid.Columns[i].HeaderText;
                 view.RowHeadersVisible = PrimaryGrid.ShowRowHeaders;
                 view.SelectionMode = PrimaryGrid.SelectionGranularity == SelectionGranularity.Cell ? DataGridViewSelectionMode.CellSelect : DataGridViewSelectionMode.FullRowSelect;
                 foreach (var row in PrimaryGrid.Rows.List)
