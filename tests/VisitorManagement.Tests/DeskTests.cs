@@ -136,6 +136,30 @@ namespace VisitorManagement.Tests
         }
 
         [Fact]
+        public void WithAutomaticLossSetTheDeskReportsAnExpiredCardLostByItself()
+        {
+            string file = PrepareDesk(true);
+            var bll = new MainBLL();
+            Program.SetSetting("CardAutoDelete", "1");
+            VisitorHelper.SqlCanRun = true;   // as the login sets it
+            try
+            {
+                Assert.Equal(CardReaderEnum.Succeed, IssueCard(bll, 1));
+                Program.WaitFor(() => HeldCard(file) != null && MainBLL.UploadCardlist.Count == 0);
+                Program.Execute(Program.Name, "update EmplOfEqupt set PermitTime=" + DateTime.Now.AddMinutes(-1).ToOADate().ToString(CultureInfo.InvariantCulture));
+                using (var main = new frmMain())
+                using (var desk = new frmMainUI { MdiParent = main })
+                {
+                    typeof(frmMainUI).GetMethod("TmrCheckExpiredCard_Tick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(desk, new object[] { null, EventArgs.Empty });
+                    Program.WaitFor(() => HeldCard(file) == null && MainBLL.UploadCardlist.Count == 0);
+                    Assert.Equal("0", Program.Execute(Program.Name, "select CardStatus from CardList").ToString());   // CardBLL.LoseCard's status
+                    Assert.Equal(0, Convert.ToInt32(Program.Execute(Program.Name, "select count(*) from VisitorCards where LeaveTime is null")));
+                }
+            }
+            finally { Program.SetSetting("CardAutoDelete", "0"); bll.CloseCardUpload(); }
+        }
+
+        [Fact]
         public void TheTemporaryGroupOffersOnlyTheDoorsItLacks()
         {
             PrepareDesk(true);
@@ -153,9 +177,7 @@ namespace VisitorManagement.Tests
         {
             PrepareDesk(true);
             var shown = new List<string>();   // a message box here would mean the layout refused a parameter
-            var closer = new Timer { Interval = 100 };
-            closer.Tick += (s, e) => { foreach (var f in Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm").ToList()) { shown.Add((string)f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(f) ?? f.Text); f.Close(); } };
-            closer.Start();
+            var closer = Program.CloseMessageBoxes(shown);
             try
             {
                 using (var desk = new frmMainUI())
@@ -179,6 +201,52 @@ namespace VisitorManagement.Tests
                 Assert.True(shown.Count == 0, string.Join("\n", shown));
             }
             finally { closer.Dispose(); new MainBLL().CloseCardUpload(); }   // the desk's connection to the devices
+        }
+
+        [Fact]
+        public void SettingsAreSavedAndUsedAndTheICPasswordReachesTheIssuer()
+        {
+            string file = PrepareDesk(true);
+            string saved = File.ReadAllText(Program.SettingPath);
+            var shown = new List<string>();
+            var closer = Program.CloseMessageBoxes(shown);
+            var main = new frmMain();
+            try
+            {
+                main.Show();
+                Program.Field<Timer>(main.GetUI(), "TmrLoadCamera").Stop();   // no camera here
+                using (var setting = new frmSetting(main))
+                {
+                    setting.Show();
+                    Program.WaitFor(() => Program.Field<Control>(setting, "sgReaderLockCard").Visible);   // the issuer answered the search
+                    Program.Field<ComboBox>(setting, "cmbCardNum").SelectedIndex = 4;
+                    Program.Field<ComboBox>(setting, "cmbDay").SelectedIndex = 30;
+                    Program.Field<TextBox>(setting, "txtTitle").Text = "东门访客登记";
+                    Program.Field<DevComponents.DotNetBar.Controls.SwitchButton>(setting, "sbutCardAutoDelete").Value = true;
+                    Program.Field<DevComponents.DotNetBar.Controls.CheckBoxX>(setting, "chkPaper_72mm").Checked = true;
+                    Program.Field<DevComponents.DotNetBar.Controls.SwitchButton>(setting, "sButICCheckUse").Value = true;
+                    Program.Field<TextBox>(setting, "TxtICCheckSectionPWD").Text = "A1B2C3D4E5F6";
+                    Program.Field<ComboBox>(setting, "CmbICCheckPWDType").SelectedIndex = 1;
+                    Program.Field<ButtonX>(setting, "btnSave").PerformClick();
+                    Program.WaitFor(() => shown.Count > 0 && !setting.Visible);
+                }
+                Assert.Equal(new[] { "发卡器参数设置完毕！" }, shown);
+                Assert.Equal("True,4,1,A1B2C3D4E5F6,2,False,0,0,", (string)XDocument.Load(file).Root.Element("Reader").Attribute("ICCheck"));
+                Assert.Equal("5", Program.GetSetting("MaxCard"));
+                Assert.Equal("60", Program.GetSetting("SystemLog"));
+                Assert.Equal("1", Program.GetSetting("CardAutoDelete"));
+                Assert.Equal("72mm", Program.GetSetting("PrintPaper"));
+                Assert.StartsWith("True,4,A1B2C3D4E5F6,0,1,", Program.GetSetting("ReaderCardLock"));
+                Assert.Equal(5, Program.Field<int>(main.GetUI(), "Cards"));   // the desk's card limit
+                Assert.Equal("东门访客登记", Program.Field<Label>(main, "LblCaption").Text);
+            }
+            finally
+            {
+                closer.Dispose();
+                main.Hide();
+                File.WriteAllText(Program.SettingPath, saved);
+                new MainBLL().CloseCardUpload();
+            }
         }
 
         [Fact]

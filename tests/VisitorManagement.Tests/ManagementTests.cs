@@ -1,7 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using DevComponents.DotNetBar;
 using DevComponents.DotNetBar.SuperGrid;
 using Xunit;
 
@@ -73,6 +75,35 @@ namespace VisitorManagement.Tests
             Assert.Null(bll.GetPermission(2));
             Assert.True(bll.UpdateTeamName("供应商", 2));
             Assert.Equal("供应商", bll.GetTeamName()[1]);
+        }
+
+        [Fact]
+        public void AnOperatorBelowLevelTwoOnlyViewsDoorPermissionsAndSettings()
+        {
+            Start();
+            Assert.True(new PermissionBLL().AddPermission("1号门", "全天", -1, null, 1));
+            CurrentUser.CurUser.TeamPms = 1;
+            CurrentUser.CurUser.SettingPms = 1;
+            var shown = new List<string>();
+            var closer = Program.CloseMessageBoxes(shown);
+            try
+            {
+                using (var form = new frmPermission())
+                {
+                    form.Show();
+                    Assert.Equal(1, Program.Field<SuperGridControl>(form, "superGridControl1").PrimaryGrid.Rows.Count);
+                    Assert.False(Program.Field<ButtonX>(form, "btnAdd1").Enabled);
+                    Assert.False(Program.Field<ButtonX>(form, "btnDelete4").Enabled);
+                    Assert.False(Program.Field<ButtonItem>(form, "btnSave").Enabled);
+                }
+                using (var form = new frmSetting())
+                {
+                    form.Show();
+                    Assert.False(Program.Field<ButtonX>(form, "btnSave").Enabled);
+                }
+                Program.WaitFor(() => shown.Count == 2);
+            }
+            finally { closer.Dispose(); new MainBLL().CloseCardUpload(); }
         }
 
         [Fact]

@@ -89,6 +89,23 @@ namespace VisitorManagement.Tests
             }
         }
 
+        /// <summary>Closes each message box the program shows, keeping its text.</summary>
+        public static Timer CloseMessageBoxes(System.Collections.Generic.List<string> shown)
+        {
+            var closer = new Timer { Interval = 100 };
+            closer.Tick += (s, e) =>
+            {
+                foreach (Form f in new System.Collections.ArrayList(Application.OpenForms))
+                    if (f.GetType().Name == "MessageBoxForm")
+                    {
+                        shown.Add((string)f.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)?.GetValue(f) ?? f.Text);
+                        f.Close();
+                    }
+            };
+            closer.Start();
+            return closer;
+        }
+
         public static T Field<T>(object form, string name) =>
             (T)form.GetType().GetField(name, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(form);
     }
