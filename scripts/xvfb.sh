@@ -1,4 +1,6 @@
-# Sourced by the scripts: starts an Xvfb display unless DISPLAY already works, and exports DISPLAY.
+# Sourced by the scripts: starts an Xvfb display unless DISPLAY already works, and exports DISPLAY
+# and the fonts the forms are laid out for (scripts/fonts.conf).
+export FONTCONFIG_FILE="$(cd "$(dirname "${BASH_SOURCE[0]}")" && pwd)/fonts.conf"
 if ! xdpyinfo >/dev/null 2>&1; then
   export DISPLAY=:${XVFB_DISPLAY:-91}
   if ! xdpyinfo >/dev/null 2>&1; then

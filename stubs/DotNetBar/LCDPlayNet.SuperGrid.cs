@@ -68,7 +68,9 @@ namespace DevComponents.DotNetBar.SuperGrid
     public partial class GridColumn
     {
         public GridColumn() { CellStyles = new CellVisualStyles(); Width = 100; }
-        public string HeaderText { get; set; }
+        string headerText;
+        /// <summary>The header shows the column's name until a header text is set.</summary>
+        public string HeaderText { get { return headerText ?? Name; } set { headerText = value; } }
         public string Name { get; set; }
         public bool AllowEdit { get; set; }
         public int Width { get; set; }
@@ -159,7 +161,8 @@ namespace DevComponents.DotNetBar.SuperGrid
         public GridPanel() { Columns = new GridColumnCollection(this); ShowRowHeaders = true; }
         public GridColumnCollection Columns { get; private set; }
         public SelectionGranularity SelectionGranularity { get; set; }
-        public bool ShowRowHeaders { get; set; }
+        bool showRowHeaders;
+        public bool ShowRowHeaders { get { return showRowHeaders; } set { showRowHeaders = value; Changed(); } }
     }
 
     /// <summary>The grid: PrimaryGrid's columns and rows on a DataGridView, rebuilt after each change outside BeginUpdate/EndUpdate.</summary>
@@ -267,6 +270,7 @@ namespace DevComponents.DotNetBar.SuperGrid
                 // a designer names a column after adding it
                 for (int i = 0; i < view.ColumnCount; i++) view.Columns[i].HeaderText = PrimaryGrid.Columns[i].HeaderText;
                 view.RowHeadersVisible = PrimaryGrid.ShowRowHeaders;
+                if (PrimaryGrid.ColumnAutoSizeMode == ColumnAutoSizeMode.Fill) view.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
                 view.SelectionMode = PrimaryGrid.SelectionGranularity == SelectionGranularity.Cell ? DataGridViewSelectionMode.CellSelect : DataGridViewSelectionMode.FullRowSelect;
                 foreach (var row in PrimaryGrid.Rows.List)
                 {

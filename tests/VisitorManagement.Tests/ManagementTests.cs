@@ -36,10 +36,18 @@ namespace VisitorManagement.Tests
         public void StatisticsCountCardsPerGroupForAPeriod()
         {
             Start(false);
-            AddVisit(DateTime.Today.ToString("yyyy-MM-dd"));
-            var counts = new StatisticsBLL().GetCardsByTeam(DateTime.Today, DateTime.Today.AddDays(1));
-            Assert.Equal(1, counts.Sum());
-            using (var form = new frmStatistics()) form.Show();   // its load counts every group and period
+            string day = DateTime.Today.ToString("yyyy-MM-dd");
+            AddVisit(day);   // group 2, with a card
+            Program.Execute(Program.Name, "INSERT INTO Visitor (Name, Gender, Age, IDType, IDNumber, Team, LastVisitTime, VisitTimes, Cards) VALUES (N'王五', N'男', 40, N'身份证', '110101198001010011', 3, '" + day + " 10:00:00', 1, 0)");
+            Program.Execute(Program.Name, "INSERT INTO VisitTimes (VisitorID, VisitTime, Cards) VALUES (2, '" + day + " 10:00:00', 0)");   // group 3, no card
+            Assert.Equal(new[] { 0, 1, 0, 0, 0 }, new StatisticsBLL().GetCardsByTeam(DateTime.Today, DateTime.Today.AddDays(1)));
+            using (var form = new frmStatistics())
+            {
+                form.Show();   // its load counts every group from a month back to tomorrow
+                var rows = Program.Field<SuperGridControl>(form, "superGridControl1").PrimaryGrid.Rows.Cast<GridRow>()
+                    .Select(r => string.Join(",", r.Cells.Cast<GridCell>().Select(c => c.Value).Where((v, i) => i != 1))).ToArray();
+                Assert.Equal(new[] { "全部,2,1,0,0", "临时访客,0,0,0,0", "未定义,1,1,0,0", "未定义,1,0,0,0", "未定义,0,0,0,0", "临时分组,0,0,0,0" }, rows);
+            }
         }
 
         [Fact]

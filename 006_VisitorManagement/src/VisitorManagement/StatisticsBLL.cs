@@ -26,19 +26,7 @@ namespace VisitorManagement
         /// <returns></returns>
         public int[] GetNumberOfPeopleByTeam()
         {
-            // Counts come back one per group, in whatever order the grouped query yields, with no
-            // group key, so an index says nothing about which group it is.
-            List<int> arry = new List<int>();
-            OleDbDataReader dr = dal.GetNumberOfPeopleByTeam();
-            // With no rows the result is an empty array, not null.
-            if (dr.HasRows)
-            {
-                while (dr.Read())
-                {
-                    arry.Add(Convert.ToInt32(dr[0]));
-                }
-            }
-            return arry.ToArray();
+            return CountsByTeam(dal.GetNumberOfPeopleByTeam());
         }
 
         /// <summary>
@@ -75,18 +63,7 @@ namespace VisitorManagement
         /// <returns></returns>
         public int[] GetNumberOfPeopleByTeam(DateTime dtBegin,DateTime dtEnd)
         {
-            // Same shape as the parameterless overload: one count per group with visits in the
-            // range; groups with no visits in the range get no entry.
-            OleDbDataReader dr = dal.GetNumberOfPeopleByTeam(dtBegin, dtEnd);
-            List<int> arry = new List<int>();
-            if (dr.HasRows)
-            {
-                while (dr.Read())
-                {
-                    arry.Add(Convert.ToInt32(dr[0]));
-                }
-            }
-            return arry.ToArray();
+            return CountsByTeam(dal.GetNumberOfPeopleByTeam(dtBegin, dtEnd));
         }
 
         /// <summary>
@@ -115,18 +92,7 @@ namespace VisitorManagement
         /// <returns>返回各组发卡数组</returns>
         public int[] GetCardsByTeam()
         {
-            List<int> arry = new List<int>();
-            // Only groups that have at least one card appear, so the array length can differ from
-            // the visit counts by group.
-            OleDbDataReader dr = dal.GetCardsByTeam();
-            if (dr.HasRows)
-            {
-                while (dr.Read())
-                {
-                    arry.Add(Convert.ToInt32(dr[0]));
-                }
-            }
-            return arry.ToArray();
+            return CountsByTeam(dal.GetCardsByTeam());
         }
 
         /// <summary>
@@ -137,16 +103,21 @@ namespace VisitorManagement
         /// <returns>返回各组发卡数组</returns>
         public int[] GetCardsByTeam(DateTime dtBegin, DateTime dtEnd)
         {
-            List<int> arry = new List<int>();
-            OleDbDataReader dr = dal.GetCardsByTeam(dtBegin, dtEnd);
-            if (dr.HasRows)
+            return CountsByTeam(dal.GetCardsByTeam(dtBegin, dtEnd));
+        }
+
+        /// <summary>
+        /// The counts of a query's (Team, COUNT(*)) rows, one per group in the order of the group
+        /// names (group autoID 1 first); a group without a row counts 0.
+        /// </summary>
+        private static int[] CountsByTeam(OleDbDataReader dr)
+        {
+            int[] counts = new int[new PermissionBLL().GetTeamName().Length];
+            while (dr.Read())
             {
-                while (dr.Read())
-                {
-                    arry.Add(Convert.ToInt32(dr[0]));
-                }
+                counts[Convert.ToInt32(dr[0]) - 1] = Convert.ToInt32(dr[1]);
             }
-            return arry.ToArray();
+            return counts;
         }
 
         /// <summary>

@@ -20,9 +20,7 @@ namespace VisitorManagement
         /// <returns></returns>
         public OleDbDataReader GetNumberOfPeopleByTeam()
         {
-            // Groups on Team yet selects only the count, so callers get counts without knowing
-            // which group each belongs to.
-            string strSQL = "select COUNT(*) " +
+            string strSQL = "select Team, COUNT(*) " +
                             "from VisitTimes as vt inner join Visitor as vts " +
                             "on vt.VisitorID=vts.autoID " +
                             "group by Team";
@@ -36,7 +34,7 @@ namespace VisitorManagement
         /// <returns></returns>
         public OleDbDataReader GetNumberOfPeopleByTeam(DateTime dtBegin, DateTime dtEnd)
         {
-            string strSQL = "select COUNT(*) " +
+            string strSQL = "select Team, COUNT(*) " +
                             "from VisitTimes as vt inner join Visitor as vts  " +
                             "on vt.VisitorID=vts.autoID " +
                             "where VisitTime>=? and VisitTime<=? " +
@@ -93,7 +91,7 @@ namespace VisitorManagement
         /// <returns>返回各组发卡数</returns>
         public OleDbDataReader GetCardsByTeam()
         {
-            string strSQL = "select COUNT(*) from VisitorCards as vc inner join Visitor as vt on vt.autoID=vc.VisitorID group by vt.Team";
+            string strSQL = "select vt.Team, COUNT(*) from VisitorCards as vc inner join Visitor as vt on vt.autoID=vc.VisitorID group by vt.Team";
             return SqlHelper.ExecuteReader(strSQL);
         }
 
@@ -119,7 +117,7 @@ namespace VisitorManagement
         /// <returns>返回各组发卡数</returns>
         public OleDbDataReader GetCardsByTeam(DateTime dtBegin, DateTime dtEnd)
         {
-            string strSQL = "select COUNT(*) from VisitorCards as vc inner join Visitor as vt on vt.autoID=vc.VisitorID " +
+            string strSQL = "select vt.Team, COUNT(*) from VisitorCards as vc inner join Visitor as vt on vt.autoID=vc.VisitorID " +
                             "where RegistrationTime >=? and  RegistrationTime <=? group by vt.Team";
             OleDbParameter[] paramSams = new OleDbParameter[] { new OleDbParameter("?", dtBegin), new OleDbParameter("?", dtEnd) };
             return SqlHelper.ExecuteReader(strSQL, paramSams);
