@@ -243,7 +243,7 @@ namespace VisitorManagement.Tests
             finally
             {
                 closer.Dispose();
-                main.Hide();
+                main.Dispose();   // with the desk and its timers, which would still query the database
                 File.WriteAllText(Program.SettingPath, saved);
                 new MainBLL().CloseCardUpload();
             }

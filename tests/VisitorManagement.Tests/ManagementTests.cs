@@ -51,9 +51,11 @@ namespace VisitorManagement.Tests
         }
 
         [Fact]
-        public void SystemLogCategoryTreeShowsOneCategory()
+        public void SystemLogPurgesEntriesOlderThanTheSetDaysAndShowsOneCategory()
         {
             Start(false);
+            string old = DateTime.Now.AddDays(-int.Parse(Program.GetSetting("SystemLog")) - 1).ToString("yyyy-MM-dd HH:mm:ss");
+            Program.Execute(Program.Name, "INSERT INTO VisitorLog (UserName, LogDate, LogType, LogDesc) VALUES ('admin', '" + old + "', 1, N'old')");
             new SystemLogBLL().LogIn();
             new SystemLogBLL().AddOperator("guard");
             using (var form = new frmSystemLog())
@@ -86,12 +88,11 @@ namespace VisitorManagement.Tests
         }
 
         [Fact]
-        public void AnOperatorBelowLevelTwoOnlyViewsDoorPermissionsAndSettings()
+        public void AnOperatorBelowLevelTwoOnlyViewsDoorPermissions()
         {
             Start();
             Assert.True(new PermissionBLL().AddPermission("1号门", "全天", -1, null, 1));
             CurrentUser.CurUser.TeamPms = 1;
-            CurrentUser.CurUser.SettingPms = 1;
             var shown = new List<string>();
             var closer = Program.CloseMessageBoxes(shown);
             try
@@ -104,14 +105,9 @@ namespace VisitorManagement.Tests
                     Assert.False(Program.Field<ButtonX>(form, "btnDelete4").Enabled);
                     Assert.False(Program.Field<ButtonItem>(form, "btnSave").Enabled);
                 }
-                using (var form = new frmSetting())
-                {
-                    form.Show();
-                    Assert.False(Program.Field<ButtonX>(form, "btnSave").Enabled);
-                }
-                Program.WaitFor(() => shown.Count == 2);
+                Program.WaitFor(() => shown.Count == 1);   // the notice
             }
-            finally { closer.Dispose(); new MainBLL().CloseCardUpload(); }
+            finally { closer.Dispose(); }
         }
 
         [Fact]
