@@ -12,6 +12,7 @@ if [ ! -f "$exe" ] || [ -n "$(find $sources \( -name bin -o -name obj \) -prune 
   dotnet build 002_LCDPlayNet/LCDPlayNet.vbproj -nologo -v q
 fi
 bash scripts/sqlserver.sh start
+export FONTCONFIG_FILE="$PWD/scripts/fonts.conf"
 if ! xdpyinfo >/dev/null 2>&1; then
   export DISPLAY=:${XVFB_DISPLAY:-91}
   if ! xdpyinfo >/dev/null 2>&1; then
