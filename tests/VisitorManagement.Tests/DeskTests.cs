@@ -108,6 +108,14 @@ namespace VisitorManagement.Tests
             finally { bll.CloseCardUpload(); }
         }
 
+        /// <summary>A card issued for group 1, held by its controller, whose door right has just run out.</summary>
+        static void IssueExpiredCard(MainBLL bll, string file)
+        {
+            Assert.Equal(CardReaderEnum.Succeed, IssueCard(bll, 1));
+            Program.WaitFor(() => HeldCard(file) != null && MainBLL.UploadCardlist.Count == 0);
+            Program.Execute(Program.Name, "update EmplOfEqupt set PermitTime=" + DateTime.Now.AddMinutes(-1).ToOADate().ToString(CultureInfo.InvariantCulture));
+        }
+
         [Fact]
         public void AnExpiredCardIsListedAndReportedLostFromItsControllers()
         {
@@ -115,9 +123,7 @@ namespace VisitorManagement.Tests
             var bll = new MainBLL();
             try
             {
-                Assert.Equal(CardReaderEnum.Succeed, IssueCard(bll, 1));
-                Program.WaitFor(() => HeldCard(file) != null && MainBLL.UploadCardlist.Count == 0);
-                Program.Execute(Program.Name, "update EmplOfEqupt set PermitTime=" + DateTime.Now.AddMinutes(-1).ToOADate().ToString(CultureInfo.InvariantCulture));
+                IssueExpiredCard(bll, file);
                 using (var main = new frmMain())
                 using (var desk = new frmMainUI { MdiParent = main })
                 using (var due = new frmDueCard(desk))
@@ -144,9 +150,7 @@ namespace VisitorManagement.Tests
             VisitorHelper.SqlCanRun = true;   // as the login sets it
             try
             {
-                Assert.Equal(CardReaderEnum.Succeed, IssueCard(bll, 1));
-                Program.WaitFor(() => HeldCard(file) != null && MainBLL.UploadCardlist.Count == 0);
-                Program.Execute(Program.Name, "update EmplOfEqupt set PermitTime=" + DateTime.Now.AddMinutes(-1).ToOADate().ToString(CultureInfo.InvariantCulture));
+                IssueExpiredCard(bll, file);
                 using (var main = new frmMain())
                 using (var desk = new frmMainUI { MdiParent = main })
                 {
