@@ -371,6 +371,17 @@ namespace DevComponents.DotNetBar.Controls
         public ElementStyle Style { get; } = new ElementStyle();
         public ElementStyle StyleMouseDown { get; } = new ElementStyle();
         public ElementStyle StyleMouseOver { get; } = new ElementStyle();
+
+        private bool mPlaced;
+
+        /// <summary>Places its controls below the title, where DotNetBar's client area starts.</summary>
+        protected override void OnCreateControl()
+        {
+            base.OnCreateControl();
+            if (mPlaced) return;
+            mPlaced = true;
+            foreach (Control control in Controls) control.Top += DisplayRectangle.Y;
+        }
     }
 
     /// <summary>An on/off switch, on a push-like CheckBox that shows OnText or OffText.</summary>
@@ -546,9 +557,10 @@ namespace DevComponents.Editors.DateTimeAdv
             }
         }
 
+        /// <summary>The minimum date at 00:00 while empty, as DotNetBar gives it.</summary>
         public new DateTime Value
         {
-            get { return base.Value; }
+            get { return mEmpty ? MinDate.Date : base.Value; }
             set { base.Value = value; mEmpty = false; }
         }
 

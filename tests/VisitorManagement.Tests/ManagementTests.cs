@@ -24,12 +24,13 @@ namespace VisitorManagement.Tests
             Program.Execute(Program.Name, "INSERT INTO TimePiece (TimePieceName) VALUES (N'全天')");
         }
 
-        /// <summary>Visitor 张三 of group 2 with one visit and one card of the given day, the card not returned.</summary>
-        static void AddVisit(string day)
+        /// <summary>Visitor 张三 of group 2 with one visit and one card of the given day and time, the card not returned.</summary>
+        static void AddVisit(string day, string time = "09:00:00")
         {
-            Program.Execute(Program.Name, "INSERT INTO Visitor (Name, Gender, Age, IDType, IDNumber, Team, LastVisitTime, VisitTimes, Cards) VALUES (N'张三', N'男', 30, N'身份证', '110101199001010011', 2, '" + day + " 09:00:00', 1, 1)");
-            Program.Execute(Program.Name, "INSERT INTO VisitTimes (VisitorID, VisitTime, Cards, VisitorEmplName, VisitorDesc, Organisation) VALUES (1, '" + day + " 09:00:00', 1, N'李四', N'送货', N'某公司')");
-            Program.Execute(Program.Name, "INSERT INTO VisitorCards (CardData, CardCode, VisitTimesID, VisitorID, RegistrationTime, Team) VALUES ('123456', '0000123456', 1, 1, '" + day + " 09:00:00', 2)");
+            day += " " + time;
+            Program.Execute(Program.Name, "INSERT INTO Visitor (Name, Gender, Age, IDType, IDNumber, Team, LastVisitTime, VisitTimes, Cards) VALUES (N'张三', N'男', 30, N'身份证', '110101199001010011', 2, '" + day + "', 1, 1)");
+            Program.Execute(Program.Name, "INSERT INTO VisitTimes (VisitorID, VisitTime, Cards, VisitorEmplName, VisitorDesc, Organisation) VALUES (1, '" + day + "', 1, N'李四', N'送货', N'某公司')");
+            Program.Execute(Program.Name, "INSERT INTO VisitorCards (CardData, CardCode, VisitTimesID, VisitorID, RegistrationTime, Team) VALUES ('123456', '0000123456', 1, 1, '" + day + "', 2)");
         }
 
         [Fact]
@@ -140,6 +141,18 @@ namespace VisitorManagement.Tests
             visit.VisitorEmplName = "王五";
             new StatementBLL().updateVisitTimes(visit);
             Assert.Equal("王五", Program.Execute(Program.Name, "select VisitorEmplName from VisitTimes where autoID=1").ToString().Trim());
+        }
+
+        [Fact]
+        public void StatementOpensOnTheWholeOfToday()
+        {
+            Start(false);
+            AddVisit(DateTime.Today.ToString("yyyy-MM-dd"), "00:30:00");
+            using (var form = new frmStatement())
+            {
+                form.Show();   // its load lists the 本日 preset, whose time inputs are empty
+                Assert.Single(Program.Field<SuperGridControl>(form, "sgRecord").PrimaryGrid.Rows);
+            }
         }
 
         [Fact]
