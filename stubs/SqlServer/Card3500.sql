@@ -14,8 +14,9 @@
 --   Department (006 BeginBLL.cs:398 inserts 5 values without a column list).
 -- Equipment's [ReservedNN] columns are placeholders that only keep those positions. The code never
 -- names them, and their real names are unknown.
--- Seed: one operator admin / 123456 (UserID 1) for all three programs. SystemInfo.DataBaseVer =
--- 43590 is stored as the bytes 0x00 + ASCII "43590", which is what
+-- Seed: one operator admin / 123456 (UserID 1) for all three programs; the doors of the controller
+-- in stubs/FCardCDrive/Devices.xml and one time piece, which no screen of these programs adds.
+-- SystemInfo.DataBaseVer = 43590 is stored as the bytes 0x00 + ASCII "43590", which is what
 -- Service.SystemInfo.Get(key, true) decodes from CAST([SystemValue] AS binary(200)).
 
 CREATE TABLE [dbo].[UserList] (
@@ -262,4 +263,17 @@ GO
 INSERT INTO [dbo].[AreaList] ([AreaName]) VALUES (N'1号工地')
 GO
 INSERT INTO [dbo].[AreaListOfDoor] ([AreaID], [EquptID]) VALUES (1, 1)
+GO
+
+-- Seed: the four doors (PortNum 1-4) of the controller FC-8940A46060007 with the password
+-- FFFFFFFF, as stubs/FCardCDrive/Devices.xml lists it. EquptID 1 is the door of the area above.
+INSERT INTO [dbo].[Equipment] ([EquptName], [EquptSN], [PortNum], [ConnPsw]) VALUES (N'1号门', N'FC-8940A46060007', 1, 0xFFFFFFFF)
+INSERT INTO [dbo].[Equipment] ([EquptName], [EquptSN], [PortNum], [ConnPsw]) VALUES (N'2号门', N'FC-8940A46060007', 2, 0xFFFFFFFF)
+INSERT INTO [dbo].[Equipment] ([EquptName], [EquptSN], [PortNum], [ConnPsw]) VALUES (N'3号门', N'FC-8940A46060007', 3, 0xFFFFFFFF)
+INSERT INTO [dbo].[Equipment] ([EquptName], [EquptSN], [PortNum], [ConnPsw]) VALUES (N'4号门', N'FC-8940A46060007', 4, 0xFFFFFFFF)
+GO
+
+-- Seed: the time piece the permission screens list. 006 writes its place in the list (1) as the
+-- door's time group on the controller.
+INSERT INTO [dbo].[TimePiece] ([TimePieceName]) VALUES (N'全天')
 GO

@@ -18,27 +18,24 @@ namespace VisitorManagement.Tests
     /// <summary>The registration desk on its devices: the ID-card reader, the card issuer and the door controllers.</summary>
     public class DeskTests
     {
-        const string SN = "FC-8940A46060007";
-
-        /// <summary>A database with one door controller, one time piece and a door right for group 1; a devices file naming the controller.</summary>
+        /// <summary>A fresh database with the doors and time piece Card3500.sql seeds, and a door right for group 1 on
+        /// its first door; the devices file the program ships, its card 0012D687 on the issuer, its controller online or not.</summary>
         static string PrepareDesk(bool online)
         {
             Program.CreateDatabase();
             new BeginBLL().CheckExist();
             CurrentUser.CurUser = new BLL.UserBLL().GetCurrentUser("admin", "123456");
-            Program.Execute(Program.Name, "insert into Equipment (EquptName,EquptType,EquptSN,PortNum,ConnType,ComPort,CommBaudrate,IPAddr,NetPort,ConnPsw) values (N'大门',0,'" + SN + "',1,1,0,19200,'127.0.0.1',8000,0xFFFFFFFF)");
-            Program.Execute(Program.Name, "insert into TimePiece (TimePieceName) values (N'全天')");
-            Assert.True(new PermissionBLL().AddPermission("大门", "全天", 0, DateTime.Now.AddDays(1), 1));
+            Assert.True(new PermissionBLL().AddPermission("1号门", "全天", 0, DateTime.Now.AddDays(1), 1));
             string file = Path.Combine(Program.Folder, "Devices.xml");
-            new XDocument(new XElement("Devices",
-                new XElement("Reader", new XAttribute("Port", 1), new XAttribute("Card", "0012D687")),
-                new XElement("Controller", new XAttribute("SN", SN), new XAttribute("Password", "FFFFFFFF"), new XAttribute("Online", online ? "true" : "false")))).Save(file);
+            var devices = XDocument.Load(Path.Combine(Program.Root, "stubs", "FCardCDrive", "Devices.xml"));
+            devices.Root.Element("Controller").SetAttributeValue("Online", online ? "true" : "false");
+            devices.Save(file);
             ConnectMain.DevicesFile = file;
             return file;
         }
 
-        static XElement HeldCard(string file) =>
-            XDocument.Load(file).Root.Element("Controller").Elements("Card").FirstOrDefault(c => (string)c.Attribute("Number") == "1234567");
+        static XElement HeldCard(string file, string number = "1234567") =>
+            XDocument.Load(file).Root.Element("Controller").Elements("Card").FirstOrDefault(c => (string)c.Attribute("Number") == number);
 
         static CardReaderEnum IssueCard(MainBLL bll, int team)
         {
@@ -167,12 +164,54 @@ namespace VisitorManagement.Tests
         public void TheTemporaryGroupOffersOnlyTheDoorsItLacks()
         {
             PrepareDesk(true);
-            Program.Execute(Program.Name, "insert into Equipment (EquptName,EquptType,EquptSN,PortNum,ConnType,ComPort,CommBaudrate,IPAddr,NetPort,ConnPsw) values (N'侧门',0,'" + SN + "',2,1,0,19200,'127.0.0.1',8000,0xFFFFFFFF)");
-            Assert.True(new PermissionBLL().AddPermission("侧门", "全天", 0, null, 5));
+            Assert.True(new PermissionBLL().AddPermission("2号门", "全天", 0, null, 5));
             using (var team = new frmTemporaryTeam())
             {
                 team.Show();
-                Assert.Equal(new[] { "大门" }, Program.Field<ComboBox>(team, "cmbEquipment1").Items.Cast<object>().Select(o => o.ToString().Trim()));
+                var doors = Program.Field<ComboBox>(team, "cmbEquipment1");
+                Assert.Equal(new[] { "1号门", "3号门", "4号门" }, doors.Items.Cast<object>().Select(o => o.ToString().Trim()));
+                Program.Field<ButtonX>(team, "btnAdd1").PerformClick();   // a right on 1号门
+                Assert.Equal(new[] { "3号门", "4号门" }, doors.Items.Cast<object>().Select(o => o.ToString().Trim()));
+            }
+        }
+
+        [Fact]
+        public void AfterARegistrationEndsAtTheCardLimitTheNextOneIssuesCardsAsTheFirstDid()
+        {
+            string file = PrepareDesk(true);
+            string saved = File.ReadAllText(Program.SettingPath);
+            Program.SetSetting("MaxCard", "1");
+            var shown = new List<string>();
+            var closer = Program.CloseMessageBoxes(shown);
+            closer.Tick += (s, e) => { foreach (var f in Application.OpenForms.OfType<FrmVisitorInfo>().ToList()) f.Close(); };
+            var main = new frmMain();
+            try
+            {
+                main.Show();
+                var desk = main.GetUI();
+                Program.Field<Timer>(desk, "TmrLoadCamera").Stop();   // no camera here
+                foreach (string card in new[] { "0012D687", "0012D688" })
+                {
+                    var devices = XDocument.Load(file);
+                    devices.Root.Element("Reader").SetAttributeValue("Card", card);
+                    devices.Save(file);
+                    desk.btnCheckIn_Click(null, EventArgs.Empty);
+                    Program.WaitFor(() => !VisitorHelper.IsComplete);   // the issuer found, the registration open
+                    desk.btn2ndIDCard.PerformClick();
+                    Assert.True(Program.Field<ButtonX>(desk, "btnTeam1").Enabled);
+                    Program.Field<ButtonX>(desk, "btnTeam1").PerformClick();
+                    Program.WaitFor(() => VisitorHelper.IsComplete);   // the one card allowed ends it
+                }
+                Program.WaitFor(() => HeldCard(file, "1234568") != null && MainBLL.UploadCardlist.Count == 0);
+                Assert.NotNull(HeldCard(file));
+                Assert.Equal(new[] { "发卡成功。", "发卡成功。" }, shown);
+            }
+            finally
+            {
+                closer.Dispose();
+                main.Dispose();
+                File.WriteAllText(Program.SettingPath, saved);
+                new MainBLL().CloseCardUpload();
             }
         }
 

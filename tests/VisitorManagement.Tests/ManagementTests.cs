@@ -12,16 +12,15 @@ namespace VisitorManagement.Tests
     /// <summary>The management screens of frmMain's menu, through the classes they call.</summary>
     public class ManagementTests
     {
-        /// <summary>A fresh database with the visitor tables, admin logged in, two doors and one time slot.</summary>
+        /// <summary>A fresh database with the visitor tables, admin logged in, the seeded doors 1号门 to 4号门 and time slot 全天, or none.</summary>
         static void Start(bool doors = true)
         {
             Program.CreateDatabase();
             new BeginBLL().CheckExist();
             CurrentUser.CurUser = new BLL.UserBLL().GetCurrentUser("admin", "123456");
-            if (!doors) return;
-            Program.Execute(Program.Name, "INSERT INTO Equipment (EquptName, EquptSN) VALUES (N'1号门', N'FC-8910A00000001')");
-            Program.Execute(Program.Name, "INSERT INTO Equipment (EquptName, EquptSN) VALUES (N'2号门', N'FC-8910A00000002')");
-            Program.Execute(Program.Name, "INSERT INTO TimePiece (TimePieceName) VALUES (N'全天')");
+            if (doors) return;
+            Program.Execute(Program.Name, "DELETE FROM Equipment");
+            Program.Execute(Program.Name, "DELETE FROM TimePiece");
         }
 
         /// <summary>Visitor 张三 of group 2 with one visit and one card of the given day, the card not returned.</summary>
@@ -66,6 +65,33 @@ namespace VisitorManagement.Tests
                 var node4 = Program.Field<DevComponents.AdvTree.Node>(form, "node4");
                 typeof(DevComponents.AdvTree.Node).GetMethod("RaiseNodeClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(node4, null);
                 Assert.Equal(new[] { 4 }, grid.Rows.Cast<GridRow>().Where(r => r.Visible).Select(r => Convert.ToInt32(r.Tag)).ToArray());
+            }
+        }
+
+        [Fact]
+        public void TheSystemLogOpensAgainFromTheMenuAfterItsExit()
+        {
+            Start(false);
+            var main = new frmMain();
+            try
+            {
+                main.Show();
+                Program.Field<System.Windows.Forms.Timer>(main.GetUI(), "TmrLoadCamera").Stop();   // no camera here
+                var menu = Program.Field<ButtonItem>(main, "btnViewLog");
+                menu.RaiseClick();
+                Program.Field<ButtonItem>(main.MdiChildren.OfType<frmSystemLog>().Single(), "btnExit").RaiseClick();
+                string old = DateTime.Now.AddDays(-int.Parse(Program.GetSetting("SystemLog")) - 1).ToString("yyyy-MM-dd HH:mm:ss");
+                Program.Execute(Program.Name, "INSERT INTO VisitorLog (UserName, LogDate, LogType, LogDesc) VALUES ('admin', '" + old + "', 1, N'old')");
+                new SystemLogBLL().AddOperator("guard");
+                menu.RaiseClick();
+                var log = main.MdiChildren.OfType<frmSystemLog>().Single(f => f.Visible);
+                var rows = Program.Field<SuperGridControl>(log, "superGridControl1").PrimaryGrid.Rows.Cast<GridRow>();
+                Assert.Equal(new[] { 4 }, rows.Select(r => Convert.ToInt32(r.Tag)).ToArray());   // the new entry, the old one purged
+            }
+            finally
+            {
+                main.Dispose();
+                new MainBLL().CloseCardUpload();
             }
         }
 

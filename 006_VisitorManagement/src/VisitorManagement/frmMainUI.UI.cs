@@ -1148,11 +1148,12 @@ namespace VisitorManagement
                             this.mReaderCard = 0;
                             MessageBox.Show(I18N.GetString("发卡成功。"));
                             // Once the MaxCard limit is reached, the registration finishes
-                            // automatically. The early return skips re-enabling the buttons,
-                            // because Complete has already reset the screen. When MaxCard is
-                            // "无限制", Cards is int.MaxValue and this never triggers.
+                            // automatically. The buttons are re-enabled for the next registration
+                            // before Complete resets the screen and stops the countdown. When
+                            // MaxCard is "无限制", Cards is int.MaxValue and this never triggers.
                             if (this.cardsnum >= this.Cards)
                             {
+                                this.SetTeamButtonEnabled(true);
                                 this.btnComplete_Click(null, null);
                                 return;
                             }

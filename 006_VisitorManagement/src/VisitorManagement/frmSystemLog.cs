@@ -76,8 +76,7 @@ namespace VisitorManagement
         }
         private void btnExit_Click(object sender, EventArgs e)
         {
-            // The form is hidden rather than closed, so it stays alive under its MDI parent.
-            this.Hide();
+            this.Close();
         }
 
         private void btnOperator_Click(object sender, EventArgs e)

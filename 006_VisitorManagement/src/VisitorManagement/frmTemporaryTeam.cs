@@ -120,6 +120,7 @@ namespace VisitorManagement
         {
             // DropDownList stops free typing, so SelectedIndex is -1 only when the list is empty.
             cmbEquipment1.DropDownStyle = ComboBoxStyle.DropDownList;
+            cmbEquipment1.Items.Clear();
             //已添加的设备不在列表里显示
             Equipment[] equip = bll.GetEquipmentObject();
             // Existing rights for team 5 are read so doors already granted can be left out of the
