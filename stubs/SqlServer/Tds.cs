@@ -145,7 +145,7 @@ namespace SqlServerStandIn
             var database = Field(68);
             if (user != settings.User || password != settings.Password)
             {
-                w.Error(18456, "Login failed for user '" + user + "'.", 14, 1);
+                w.Error(18456, "用户 '" + user + "' 登录失败。", 14, 1);
                 w.Done(TokenWriter.DoneError, 0, 0);
                 return false;
             }
@@ -154,7 +154,7 @@ namespace SqlServerStandIn
             if (name == null)
             {
                 w.Error(4060, "Cannot open database \"" + database + "\" requested by the login. The login failed.", 11, 1);
-                w.Error(18456, "Login failed for user '" + user + "'.", 14, 1);
+                w.Error(18456, "用户 '" + user + "' 登录失败。", 14, 1);
                 w.Done(TokenWriter.DoneError, 0, 0);
                 return false;
             }

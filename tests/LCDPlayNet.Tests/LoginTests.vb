@@ -45,7 +45,7 @@ Public Class LoginTests
         run = New UiRun
         run.Run(Sub() bConnected = New SqlServer().Connection(TestDB("wrong")))
         Assert.False(bConnected)
-        Assert.Contains(run.Messages, Function(m) m.Contains("连接数据库发生错误") AndAlso m.Contains("Login failed"))
+        Assert.Contains(run.Messages, Function(m) m.Contains("连接数据库发生错误") AndAlso m.Contains("登录失败"))
     End Sub
 
     <Fact>
