@@ -1,6 +1,7 @@
 // Stand-in for DevComponents DotNetBar SuperGrid (not served by any registry): the grid model that
 // 002_LCDPlayNet fills (panel, columns, rows, cells and the cell editors it names), shown on a
-// WinForms DataGridView. A cell value set in code or by the user raises CellValueChanged.
+// WinForms DataGridView. A cell value set in code or by the user raises CellValueChanged; cells of
+// an integer or text editor are drawn by the editor's CellRender.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -56,24 +57,26 @@ namespace DevComponents.DotNetBar.SuperGrid
     public partial class GridIntegerInputEditControl : IntegerInput
     {
         public GridCell EditorCell { get; internal set; }
-        public virtual void CellRender(Graphics g) { }
+        public virtual void CellRender(Graphics g) { TextRenderer.DrawText(g, Text, Font, EditorCell.Bounds, ForeColor); }
     }
 
     public partial class GridTextBoxXEditControl : TextBoxX
     {
         public GridCell EditorCell { get; internal set; }
-        public virtual void CellRender(Graphics g) { }
+        public virtual void CellRender(Graphics g) { TextRenderer.DrawText(g, Text, Font, EditorCell.Bounds, ForeColor); }
     }
 
     public partial class GridColumn
     {
         public GridColumn() { CellStyles = new CellVisualStyles(); Width = 100; }
+        int width;
+        /// <summary>A width set in code shows at once in the grid's column.</summary>
+        public int Width { get { return width; } set { width = value; if (GridPanel != null && GridPanel.Grid != null) GridPanel.Grid.ShowColumnWidth(this); } }
         string headerText;
         /// <summary>The header shows the column's name until a header text is set.</summary>
         public string HeaderText { get { return headerText ?? Name; } set { headerText = value; } }
         public string Name { get; set; }
         public bool AllowEdit { get; set; }
-        public int Width { get; set; }
         public Type EditorType { get; set; }
         public ColumnAutoSizeMode AutoSizeMode { get; set; }
         public CellVisualStyles CellStyles { get; private set; }
@@ -84,7 +87,7 @@ namespace DevComponents.DotNetBar.SuperGrid
         internal readonly List<GridColumn> Items = new List<GridColumn>();
         readonly GridPanel panel;
         internal GridColumnCollection(GridPanel panel) { this.panel = panel; }
-        public void Add(GridColumn column) { Items.Add(column); panel.Changed(); }
+        public void Add(GridColumn column) { column.GridPanel = panel; Items.Add(column); panel.Changed(); }
         public int Count { get { return Items.Count; } }
         public GridColumn this[int index] { get { return Items[index]; } }
         public IEnumerator GetEnumerator() { return Items.GetEnumerator(); }
@@ -124,7 +127,11 @@ namespace DevComponents.DotNetBar.SuperGrid
         public IEnumerator GetEnumerator() { return items.GetEnumerator(); }
     }
 
-    public partial class GridElement { }
+    public partial class GridElement
+    {
+        /// <summary>How deep the element is shown under the primary grid's rows.</summary>
+        internal int Level { get; set; }
+    }
 
     public partial class GridRow : GridElement
     {
@@ -133,6 +140,8 @@ namespace DevComponents.DotNetBar.SuperGrid
         public object Tag { get; set; }
         public int RowHeight { get; set; }
         internal SuperGridControl Grid { get; set; }
+        internal GridPanel Panel { get; set; }
+        internal bool Expanded { get; set; }
     }
 
     public partial class GridItemsCollection : IEnumerable
@@ -169,6 +178,9 @@ namespace DevComponents.DotNetBar.SuperGrid
     public partial class SuperGridControl : UserControl
     {
         readonly DataGridView view = new DataGridView();
+        /// <summary>What each view row shows: a row, or the column header of a panel nested under a row.</summary>
+        readonly List<GridElement> lines = new List<GridElement>();
+        readonly Dictionary<Type, Control> editors = new Dictionary<Type, Control>();
         int updating;
         bool filling;
 
@@ -199,6 +211,8 @@ namespace DevComponents.DotNetBar.SuperGrid
                 if (cell != null && CellDoubleClick != null) CellDoubleClick(this, new GridCellDoubleClickEventArgs(cell));
             };
             view.DataError += (s, e) => { e.ThrowException = false; };
+            view.CellPainting += View_CellPainting;
+            Hook();
         }
 
         public GridPanel PrimaryGrid { get; private set; }
@@ -211,9 +225,41 @@ namespace DevComponents.DotNetBar.SuperGrid
 
         GridCell ModelCell(int row, int column)
         {
-            var rows = PrimaryGrid.Rows.List;
-            if (row < 0 || row >= rows.Count || column < 0 || column >= rows[row].Cells.Count) return null;
-            return rows[row].Cells[column];
+            var line = row < 0 || row >= lines.Count ? null : lines[row] as GridRow;
+            if (line == null || column < 0 || column >= line.Cells.Count) return null;
+            return line.Cells[column];
+        }
+
+        /// <summary>A cell of an integer or text editor column is drawn by the editor's CellRender, given the cell's value.</summary>
+        void View_CellPainting(object sender, DataGridViewCellPaintingEventArgs e)
+        {
+            var cell = ModelCell(e.RowIndex, e.ColumnIndex);
+            var columns = cell == null ? null : cell.GridRow.Panel.Columns;
+            var type = columns == null || e.ColumnIndex >= columns.Count ? null : columns[e.ColumnIndex].EditorType;
+            if (type == null || view.IsCurrentCellInEditMode && view.CurrentCell.RowIndex == e.RowIndex && view.CurrentCell.ColumnIndex == e.ColumnIndex) return;
+            Control editor;
+            if (!typeof(GridIntegerInputEditControl).IsAssignableFrom(type) && !typeof(GridTextBoxXEditControl).IsAssignableFrom(type)) return;
+            if (!editors.TryGetValue(type, out editor)) editors[type] = editor = (Control)Activator.CreateInstance(type);
+            editor.Font = e.CellStyle.Font;
+            cell.Bounds = e.CellBounds;
+            e.PaintBackground(e.ClipBounds, true);
+            var number = editor as GridIntegerInputEditControl;
+            if (number != null)
+            {
+                int value;
+                int.TryParse(Convert.ToString(cell.Value), out value);
+                number.Value = value;
+                number.EditorCell = cell;
+                number.CellRender(e.Graphics);
+            }
+            else
+            {
+                var text = (GridTextBoxXEditControl)editor;
+                text.Text = Convert.ToString(cell.Value);
+                text.EditorCell = cell;
+                text.CellRender(e.Graphics);
+            }
+            e.Handled = true;
         }
 
         void View_CellValueChanged(object sender, DataGridViewCellEventArgs e)
@@ -243,7 +289,7 @@ namespace DevComponents.DotNetBar.SuperGrid
         {
             if (updating == 0 && !filling)
             {
-                var rowIndex = PrimaryGrid.Rows.List.IndexOf(cell.GridRow);
+                var rowIndex = lines.IndexOf(cell.GridRow);
                 var columnIndex = cell.ColumnIndex;
                 if (rowIndex >= 0 && rowIndex < view.Rows.Count && columnIndex < view.ColumnCount)
                 {
@@ -262,6 +308,7 @@ namespace DevComponents.DotNetBar.SuperGrid
             try
             {
                 view.Rows.Clear();
+                lines.Clear();
                 if (view.ColumnCount != PrimaryGrid.Columns.Count)
                 {
                     view.Columns.Clear();
@@ -272,15 +319,40 @@ namespace DevComponents.DotNetBar.SuperGrid
                 view.RowHeadersVisible = PrimaryGrid.ShowRowHeaders;
                 if (PrimaryGrid.ColumnAutoSizeMode == ColumnAutoSizeMode.Fill) view.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
                 view.SelectionMode = PrimaryGrid.SelectionGranularity == SelectionGranularity.Cell ? DataGridViewSelectionMode.CellSelect : DataGridViewSelectionMode.FullRowSelect;
-                foreach (var row in PrimaryGrid.Rows.List)
-                {
-                    var values = new object[row.Cells.Count];
-                    for (int i = 0; i < values.Length; i++) values[i] = row.Cells[i].Value;
-                    var index = view.Rows.Add(values);
-                    if (row.RowHeight > 0) view.Rows[index].Height = row.RowHeight;
-                }
+                AddLines(PrimaryGrid.Rows.List, PrimaryGrid, 0);
+                foreach (var line in lines.ToArray())
+                    if (line is GridRow && !((GridRow)line).Visible) ShowRowVisibility((GridRow)line);
             }
             finally { filling = false; }
+        }
+
+        /// <summary>Shows the rows, and under each expanded row its nested rows and panels, a panel after its column header.</summary>
+        void AddLines(List<GridRow> rows, GridPanel panel, int level)
+        {
+            foreach (var row in rows)
+            {
+                var values = new object[Math.Min(row.Cells.Count, view.ColumnCount)];
+                for (int i = 0; i < values.Length; i++) values[i] = row.Cells[i].Value;
+                var index = view.Rows.Add(values);
+                if (row.RowHeight > 0) view.Rows[index].Height = row.RowHeight;
+                row.Grid = this;
+                row.Panel = panel;
+                row.Level = level;
+                lines.Add(row);
+                if (level > 0) view.Rows[index].ReadOnly = panel.ReadOnly;
+                if (row.Children == null || !row.Expanded && panel.ShowTreeButtons) continue;
+                AddLines(row.Children.Rows.List, panel, level + 1);
+                foreach (GridPanel nested in row.Children.Rows.Panels)
+                {
+                    var header = view.Rows[view.Rows.Add(nested.Columns.Items.ConvertAll(c => (object)c.HeaderText).GetRange(0, Math.Min(nested.Columns.Count, view.ColumnCount)).ToArray())];
+                    header.ReadOnly = true;
+                    header.DefaultCellStyle.BackColor = header.DefaultCellStyle.SelectionBackColor = SystemColors.Control;
+                    header.DefaultCellStyle.SelectionForeColor = SystemColors.ControlText;
+                    nested.Level = level + 1;
+                    lines.Add(nested);
+                    AddLines(nested.Rows.List, nested, level + 1);
+                }
+            }
         }
 
         static DataGridViewColumn CreateColumn(GridColumn column)

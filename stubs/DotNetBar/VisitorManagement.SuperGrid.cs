@@ -1,8 +1,10 @@
 // Stand-in for DevComponents DotNetBar SuperGrid (not served by any registry): the grid members
 // that 006_VisitorManagement uses beyond LCDPlayNet.SuperGrid.cs: rows built from values, hidden
-// and checked rows, nested panels kept under a row, and the click, row and column events.
+// rows, rows checked in their check box, nested rows and panels shown under a row (its tree button
+// expands them), check-box cells, and the click, row and column events.
 using System;
 using System.Collections.Generic;
+using System.Drawing;
 using System.Windows.Forms;
 using DevComponents.DotNetBar.SuperGrid.Style;
 
@@ -103,13 +105,15 @@ namespace DevComponents.DotNetBar.SuperGrid
             get { if (mChildren == null) mChildren = new GridContainer(); return mChildren.Rows; }
         }
 
+        internal GridContainer Children { get { return mChildren; } }
+
         private bool mChecked;
 
-        /// <summary>Checked is the row's selection in the view once it is shown.</summary>
+        /// <summary>The tick of the row's check box, shown when its panel has CheckBoxes.</summary>
         public bool Checked
         {
-            get { return Grid != null ? Grid.RowSelected(this) : mChecked; }
-            set { mChecked = value; if (Grid != null) Grid.SelectRow(this, value); }
+            get { return mChecked; }
+            set { mChecked = value; if (Grid != null) Grid.Invalidate(true); }
         }
 
         public bool Visible
@@ -145,30 +149,85 @@ namespace DevComponents.DotNetBar.SuperGrid
         public SelectedElementCollection GetSelectedRows()
         {
             var result = new SelectedElementCollection();
-            var rows = PrimaryGrid.Rows.List;
             foreach (DataGridViewRow r in view.SelectedRows)
-                if (r.Index < rows.Count) result.Add(rows[r.Index]);
+                if (r.Index < lines.Count && lines[r.Index] is GridRow) result.Add(lines[r.Index]);
             return result;
         }
 
-        internal bool RowSelected(GridRow row)
-        {
-            int i = PrimaryGrid.Rows.List.IndexOf(row);
-            return i >= 0 && i < view.Rows.Count && view.Rows[i].Selected;
-        }
-
-        internal void SelectRow(GridRow row, bool selected)
-        {
-            int i = PrimaryGrid.Rows.List.IndexOf(row);
-            if (i >= 0 && i < view.Rows.Count) view.Rows[i].Selected = selected;
-        }
-
+        /// <summary>Shows or hides the row with what is shown under it.</summary>
         internal void ShowRowVisibility(GridRow row)
         {
-            int i = PrimaryGrid.Rows.List.IndexOf(row);
-            if (i < 0 || i >= view.Rows.Count) return;
-            if (!row.Visible && view.CurrentCell != null && view.CurrentCell.RowIndex == i) view.CurrentCell = null;
-            view.Rows[i].Visible = row.Visible;
+            int i = lines.IndexOf(row);
+            for (int j = i; i >= 0 && j < lines.Count && (j == i || lines[j].Level > row.Level); j++)
+            {
+                var line = lines[j] as GridRow;
+                bool visible = row.Visible && (line == null || line.Visible);
+                if (!visible && view.CurrentCell != null && view.CurrentCell.RowIndex == j) view.CurrentCell = null;
+                view.Rows[j].Visible = visible;
+            }
+        }
+
+        internal void ShowColumnWidth(GridColumn column)
+        {
+            int i = PrimaryGrid.Columns.IndexOf(column);
+            if (i >= 0 && i < view.ColumnCount) view.Columns[i].Width = column.Width;
+        }
+
+        const int Step = 16;
+
+        /// <summary>The room before a row's first cell: its depth, its tree button and its check box.</summary>
+        static int Lead(GridElement line)
+        {
+            var row = line as GridRow;
+            return line.Level * Step + (row != null && row.Panel.ShowTreeButtons ? Step : 0) + (row != null && row.Panel.CheckBoxes ? Step : 0);
+        }
+
+        static bool IsCheckBox(GridCell cell)
+        {
+            return cell != null && cell.EditorType != null && typeof(GridCheckBoxXEditControl).IsAssignableFrom(cell.EditorType);
+        }
+
+        static bool Ticked(object value)
+        {
+            int number;
+            return value is bool ? (bool)value : int.TryParse(Convert.ToString(value), out number) && number != 0;
+        }
+
+        /// <summary>Draws a first cell after its tree button and check box, and a check-box cell as its box.</summary>
+        void PaintLead(object sender, DataGridViewCellPaintingEventArgs e)
+        {
+            var line = e.RowIndex < 0 || e.RowIndex >= lines.Count ? null : lines[e.RowIndex];
+            var cell = ModelCell(e.RowIndex, e.ColumnIndex);
+            int lead = line != null && e.ColumnIndex == 0 ? Lead(line) : 0;
+            if (e.Handled || lead == 0 && !IsCheckBox(cell)) return;
+            e.PaintBackground(e.ClipBounds, true);
+            var box = new Rectangle(e.CellBounds.X + lead - Step + 2, e.CellBounds.Y + (e.CellBounds.Height - 13) / 2, 13, 13);
+            var row = line as GridRow;
+            if (IsCheckBox(cell))
+            {
+                box.X = e.CellBounds.X + (e.CellBounds.Width - 13) / 2;
+                ControlPaint.DrawCheckBox(e.Graphics, box, Ticked(cell.Value) ? ButtonState.Checked : ButtonState.Normal);
+            }
+            else
+            {
+                if (row != null && row.Panel.CheckBoxes)
+                {
+                    ControlPaint.DrawCheckBox(e.Graphics, box, row.Checked ? ButtonState.Checked : ButtonState.Normal);
+                    box.X -= Step;
+                }
+                if (row != null && row.Panel.ShowTreeButtons && row.Children != null && row.Children.Rows.Count + row.Children.Rows.Panels.Count > 0)
+                {
+                    box.Inflate(-2, -2);
+                    e.Graphics.DrawRectangle(SystemPens.ControlDark, box);
+                    e.Graphics.DrawLine(SystemPens.ControlText, box.Left + 2, box.Top + 4, box.Right - 2, box.Top + 4);
+                    if (!row.Expanded) e.Graphics.DrawLine(SystemPens.ControlText, box.Left + 4, box.Top + 2, box.Left + 4, box.Bottom - 2);
+                }
+                var text = new Rectangle(e.CellBounds.X + lead, e.CellBounds.Y, e.CellBounds.Width - lead, e.CellBounds.Height);
+                bool selected = (e.State & DataGridViewElementStates.Selected) != 0;
+                TextRenderer.DrawText(e.Graphics, Convert.ToString(e.FormattedValue), e.CellStyle.Font, text, selected ? e.CellStyle.SelectionForeColor : e.CellStyle.ForeColor,
+                    TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | (e.CellStyle.Alignment == DataGridViewContentAlignment.MiddleCenter ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Left));
+            }
+            e.Handled = true;
         }
 
         /// <summary>Routes the view's clicks, selection and column widths to the model.</summary>
@@ -176,11 +235,24 @@ namespace DevComponents.DotNetBar.SuperGrid
         {
             if (mHooked) return;
             mHooked = true;
+            view.CellPainting += PaintLead;
             view.CellMouseClick += (s, e) =>
             {
-                var rows = PrimaryGrid.Rows.List;
-                if (e.RowIndex < 0 || e.RowIndex >= rows.Count) return;
-                var row = rows[e.RowIndex];
+                var row = e.RowIndex < 0 || e.RowIndex >= lines.Count ? null : lines[e.RowIndex] as GridRow;
+                if (row == null) return;
+                int x = e.ColumnIndex == 0 ? e.X - row.Level * Step : -1;
+                if (row.Panel.ShowTreeButtons && x >= 0 && x < Step)
+                {
+                    // the tree button expands or collapses what is nested under the row
+                    int first = view.FirstDisplayedScrollingRowIndex;
+                    row.Expanded = !row.Expanded;
+                    Rebuild();
+                    if (first >= 0 && first < view.RowCount) view.FirstDisplayedScrollingRowIndex = first;
+                    return;
+                }
+                if (row.Panel.CheckBoxes && x >= 0 && x < Lead(row) - row.Level * Step) { row.Checked = !row.Checked; return; }
+                var clicked = e.ColumnIndex < 0 ? null : row.GetCell(e.ColumnIndex);
+                if (IsCheckBox(clicked) && !clicked.ReadOnly) clicked.Value = clicked.Value is bool ? (object)!Ticked(clicked.Value) : Ticked(clicked.Value) ? 0 : 1;
                 if (e.ColumnIndex >= 0 && e.ColumnIndex < row.Cells.Count && mCellClick != null)
                     mCellClick(this, new GridCellClickEventArgs(row.Cells[e.ColumnIndex], e));
                 if (mRowClick != null) mRowClick(this, new GridRowClickEventArgs(row, e));

@@ -88,6 +88,32 @@ namespace VisitorManagement.Tests
         }
 
         [Fact]
+        public void ADoorRightTickedInItsCheckBoxIsDeletedInGroupTwoAndInTheTemporaryGroup()
+        {
+            Start();
+            var bll = new PermissionBLL();
+            Assert.True(bll.AddPermission("1号门", "全天", -1, null, 2));
+            Assert.True(bll.AddPermission("2号门", "全天", -1, null, 2));
+            Assert.True(bll.AddPermission("1号门", "全天", -1, null, 5));
+            using (var form = new frmPermission())
+            {
+                form.Show();
+                var grid = Program.Field<SuperGridControl>(form, "superGridControl2");
+                Program.Field<SuperTabControl>(form, "superTabControl1").SelectedTab = Program.Field<SuperTabItem>(form, "superTabItem2");
+                Program.Click(grid, 1, 0, 8);   // the check box of 2号门
+                Program.Field<ButtonX>(form, "btnDelete2").PerformClick();
+                Assert.Equal(new[] { "1号门" }, grid.PrimaryGrid.Rows.Cast<GridRow>().Select(r => r.Cells[0].Value));
+            }
+            using (var form = new frmTemporaryTeam())
+            {
+                form.Show();
+                Program.Click(Program.Field<SuperGridControl>(form, "superGridControl1"), 0, 0, 8);
+                Program.Field<ButtonX>(form, "btnDelete1").PerformClick();
+                Assert.Null(bll.GetPermission(5));
+            }
+        }
+
+        [Fact]
         public void AnOperatorBelowLevelTwoOnlyViewsDoorPermissions()
         {
             Start();
@@ -152,6 +178,41 @@ namespace VisitorManagement.Tests
             var card = bll.GetLostCardByVisitorID(visitor.ID).Single();
             Assert.True(bll.UpdateCardLeaveTime(card));
             Assert.Null(bll.GetLostCardVisitor());
+        }
+
+        [Fact]
+        public void TheCardsOfAVisitShowUnderItAndOneOfThemIsReportedLost()
+        {
+            Start(false);
+            AddVisit("2026-01-05");
+            Program.Execute(Program.Name, "INSERT INTO VisitorCards (CardData, CardCode, VisitTimesID, VisitorID, RegistrationTime, Team) VALUES ('654321', '0000654321', 1, 1, '2026-01-05 09:00:00', 2)");
+            using (var form = new frmStatement())
+            {
+                form.Show();
+                Program.Field<DevComponents.Editors.DateTimeAdv.DateTimeInput>(form, "dateTimeDayBegin").Value = new DateTime(2026, 1, 1);
+                Program.Field<DevComponents.Editors.DateTimeAdv.DateTimeInput>(form, "dateTimeDayEnd").Value = new DateTime(2026, 1, 31);
+                Program.Field<ButtonItem>(form, "btnSearch").RaiseClick();
+                var grid = Program.Field<SuperGridControl>(form, "sgRecord");
+                Program.Click(grid, 0, 0, 8);   // the visit's tree button
+                var view = (System.Windows.Forms.DataGridView)grid.Controls[0];
+                Assert.Equal(new[] { "张三", "卡号", "123456", "654321" }, view.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Select(r => r.Cells[0].Value.ToString().Trim()));
+            }
+            var answerer = Program.AnswerYes();
+            try
+            {
+                using (var main = new frmMain())
+                using (var desk = new frmMainUI { MdiParent = main })
+                using (var form = new frmLostCard(desk))
+                {
+                    form.Show();
+                    var grid = Program.Field<SuperGridControl>(form, "superGridControl1");
+                    Program.Click(grid, 0, 0, 8);
+                    Program.Click(grid, 3, 1, 30);   // the second card
+                    Program.Field<ButtonItem>(form, "btnLostCard").RaiseClick();
+                    Assert.Equal("123456", new LostCardBLL().GetLostCardByVisitorID(1).Single().CardID.Trim());
+                }
+            }
+            finally { answerer.Dispose(); }
         }
 
         [Fact]

@@ -31,6 +31,8 @@ namespace VisitorManagement.Tests
                 File.Copy(file, target, true);
             }
             Environment.CurrentDirectory = Folder;
+            // the forms read NoPic.bmp from the folder of the base directory, given here without its closing separator
+            File.Copy(Path.Combine(Folder, "NoPic.bmp"), Path.Combine(Path.GetDirectoryName(AppDomain.CurrentDomain.BaseDirectory), "NoPic.bmp"), true);
             SetSetting("DBName", Name);
         }
 
@@ -104,6 +106,27 @@ namespace VisitorManagement.Tests
             };
             closer.Start();
             return closer;
+        }
+
+        /// <summary>Answers Yes to each question the program asks in a message box.</summary>
+        public static Timer AnswerYes()
+        {
+            var answerer = new Timer { Interval = 100 };
+            answerer.Tick += (s, e) =>
+            {
+                foreach (Form f in new System.Collections.ArrayList(Application.OpenForms))
+                    if (f.GetType().Name == "MessageBoxForm") { f.DialogResult = DialogResult.Yes; f.Close(); }
+            };
+            answerer.Start();
+            return answerer;
+        }
+
+        /// <summary>A click x pixels into a cell of the grid, as the mouse gives it.</summary>
+        public static void Click(DevComponents.DotNetBar.SuperGrid.SuperGridControl grid, int row, int column, int x)
+        {
+            var view = (DataGridView)grid.Controls[0];
+            typeof(DataGridView).GetMethod("OnCellMouseClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                .Invoke(view, new object[] { new DataGridViewCellMouseEventArgs(column, row, x, 5, new MouseEventArgs(MouseButtons.Left, 1, x, 5, 0)) });
         }
 
         public static T Field<T>(object form, string name) =>
