@@ -242,7 +242,7 @@ namespace DevComponents.DotNetBar.SuperGrid
             if (!editors.TryGetValue(type, out editor)) editors[type] = editor = (Control)Activator.CreateInstance(type);
             editor.Font = e.CellStyle.Font;
             cell.Bounds = e.CellBounds;
-            e.PaintBackground(e.ClipBounds, true);
+            e.Paint(e.ClipBounds, DataGridViewPaintParts.All & ~DataGridViewPaintParts.ContentForeground);
             var number = editor as GridIntegerInputEditControl;
             if (number != null)
             {
@@ -318,6 +318,7 @@ namespace DevComponents.DotNetBar.SuperGrid
                 for (int i = 0; i < view.ColumnCount; i++) view.Columns[i].HeaderText = PrimaryGrid.Columns[i].HeaderText;
                 view.RowHeadersVisible = PrimaryGrid.ShowRowHeaders;
                 if (PrimaryGrid.ColumnAutoSizeMode == ColumnAutoSizeMode.Fill) view.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
+                if (PrimaryGrid.ColumnAutoSizeMode == ColumnAutoSizeMode.AllCells) view.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells;
                 view.SelectionMode = PrimaryGrid.SelectionGranularity == SelectionGranularity.Cell ? DataGridViewSelectionMode.CellSelect : DataGridViewSelectionMode.FullRowSelect;
                 AddLines(PrimaryGrid.Rows.List, PrimaryGrid, 0);
                 foreach (var line in lines.ToArray())

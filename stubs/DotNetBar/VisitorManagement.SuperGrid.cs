@@ -198,9 +198,10 @@ namespace DevComponents.DotNetBar.SuperGrid
         {
             var line = e.RowIndex < 0 || e.RowIndex >= lines.Count ? null : lines[e.RowIndex];
             var cell = ModelCell(e.RowIndex, e.ColumnIndex);
+            if (line != null && e.ColumnIndex >= 0 && Nested(line) != null) { e.Handled = true; return; }   // drawn after the row
             int lead = line != null && e.ColumnIndex == 0 ? Lead(line) : 0;
             if (e.Handled || lead == 0 && !IsCheckBox(cell)) return;
-            e.PaintBackground(e.ClipBounds, true);
+            e.Paint(e.ClipBounds, DataGridViewPaintParts.All & ~DataGridViewPaintParts.ContentForeground);
             var box = new Rectangle(e.CellBounds.X + lead - Step + 2, e.CellBounds.Y + (e.CellBounds.Height - 13) / 2, 13, 13);
             var row = line as GridRow;
             if (IsCheckBox(cell))
@@ -230,12 +231,50 @@ namespace DevComponents.DotNetBar.SuperGrid
             e.Handled = true;
         }
 
+        GridPanel Nested(GridElement line)
+        {
+            var panel = line is GridRow ? ((GridRow)line).Panel : (GridPanel)line;
+            return panel == PrimaryGrid ? null : panel;
+        }
+
+        /// <summary>Where a nested panel's first column starts in the view.</summary>
+        int NestedLeft(GridElement line)
+        {
+            return (view.RowHeadersVisible ? view.RowHeadersWidth : 0) - view.HorizontalScrollingOffset + line.Level * Step;
+        }
+
+        /// <summary>Draws a nested panel's column header or row in the panel's own columns.</summary>
+        void PaintNested(object sender, DataGridViewRowPostPaintEventArgs e)
+        {
+            var line = e.RowIndex < lines.Count ? lines[e.RowIndex] : null;
+            var panel = line == null ? null : Nested(line);
+            if (panel == null) return;
+            var row = line as GridRow;
+            var style = view.DefaultCellStyle;
+            bool selected = row != null && (e.State & DataGridViewElementStates.Selected) != 0;
+            int x = e.RowBounds.X + NestedLeft(line), left = x - line.Level * Step;
+            using (var back = new SolidBrush(row == null ? SystemColors.Control : selected ? style.SelectionBackColor : style.BackColor))
+                e.Graphics.FillRectangle(back, left, e.RowBounds.Y, e.RowBounds.Right - left, e.RowBounds.Height - 1);
+            var flags = TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis |
+                (panel.DefaultVisualStyles.CellStyles.Default.Alignment == Alignment.MiddleCenter ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Left);
+            foreach (GridColumn column in panel.Columns)
+            {
+                var bounds = new Rectangle(x, e.RowBounds.Y, column.Width, e.RowBounds.Height - 1);
+                var cell = row == null ? null : row.GetCell(panel.Columns.IndexOf(column));
+                TextRenderer.DrawText(e.Graphics, row == null ? column.HeaderText : cell == null ? "" : Convert.ToString(cell.Value), view.Font, bounds,
+                    selected ? style.SelectionForeColor : style.ForeColor, flags);
+                e.Graphics.DrawRectangle(SystemPens.ControlDark, bounds);
+                x += column.Width;
+            }
+        }
+
         /// <summary>Routes the view's clicks, selection and column widths to the model.</summary>
         private void Hook()
         {
             if (mHooked) return;
             mHooked = true;
             view.CellPainting += PaintLead;
+            view.RowPostPaint += PaintNested;
             view.CellMouseClick += (s, e) =>
             {
                 var row = e.RowIndex < 0 || e.RowIndex >= lines.Count ? null : lines[e.RowIndex] as GridRow;
@@ -251,10 +290,17 @@ namespace DevComponents.DotNetBar.SuperGrid
                     return;
                 }
                 if (row.Panel.CheckBoxes && x >= 0 && x < Lead(row) - row.Level * Step) { row.Checked = !row.Checked; return; }
-                var clicked = e.ColumnIndex < 0 ? null : row.GetCell(e.ColumnIndex);
+                int index = e.ColumnIndex;
+                if (Nested(row) != null && index >= 0)
+                {
+                    // a nested row's cell is found by the panel's own columns
+                    x = view.GetCellDisplayRectangle(index, e.RowIndex, false).X + e.X - NestedLeft(row);
+                    for (index = 0; index < row.Panel.Columns.Count - 1 && x >= row.Panel.Columns[index].Width; index++) x -= row.Panel.Columns[index].Width;
+                }
+                var clicked = index < 0 ? null : row.GetCell(index);
                 if (IsCheckBox(clicked) && !clicked.ReadOnly) clicked.Value = clicked.Value is bool ? (object)!Ticked(clicked.Value) : Ticked(clicked.Value) ? 0 : 1;
-                if (e.ColumnIndex >= 0 && e.ColumnIndex < row.Cells.Count && mCellClick != null)
-                    mCellClick(this, new GridCellClickEventArgs(row.Cells[e.ColumnIndex], e));
+                if (clicked != null && mCellClick != null)
+                    mCellClick(this, new GridCellClickEventArgs(clicked, e));
                 if (mRowClick != null) mRowClick(this, new GridRowClickEventArgs(row, e));
             };
             view.ColumnWidthChanged += (s, e) =>
