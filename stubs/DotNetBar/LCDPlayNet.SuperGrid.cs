@@ -345,10 +345,7 @@ namespace DevComponents.DotNetBar.SuperGrid
                 AddLines(row.Children.Rows.List, panel, level + 1);
                 foreach (GridPanel nested in row.Children.Rows.Panels)
                 {
-                    var header = view.Rows[view.Rows.Add(nested.Columns.Items.ConvertAll(c => (object)c.HeaderText).GetRange(0, Math.Min(nested.Columns.Count, view.ColumnCount)).ToArray())];
-                    header.ReadOnly = true;
-                    header.DefaultCellStyle.BackColor = header.DefaultCellStyle.SelectionBackColor = SystemColors.Control;
-                    header.DefaultCellStyle.SelectionForeColor = SystemColors.ControlText;
+                    view.Rows[view.Rows.Add()].ReadOnly = true;   // its column header, drawn by PaintNested
                     nested.Level = level + 1;
                     lines.Add(nested);
                     AddLines(nested.Rows.List, nested, level + 1);

@@ -195,7 +195,7 @@ namespace VisitorManagement.Tests
                 var grid = Program.Field<SuperGridControl>(form, "sgRecord");
                 Program.Click(grid, 0, 0, 8);   // the visit's tree button
                 var view = (System.Windows.Forms.DataGridView)grid.Controls[0];
-                Assert.Equal(new[] { "张三", "卡号", "123456", "654321" }, view.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Select(r => r.Cells[0].Value.ToString().Trim()));
+                Assert.Equal(new[] { "张三", "", "123456", "654321" }, view.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Select(r => Convert.ToString(r.Cells[0].Value).Trim()));   // the card panel's header, its cards
             }
             var answerer = Program.AnswerYes();
             try
