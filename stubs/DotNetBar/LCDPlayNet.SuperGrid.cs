@@ -318,9 +318,13 @@ namespace DevComponents.DotNetBar.SuperGrid
                 for (int i = 0; i < view.ColumnCount; i++) view.Columns[i].HeaderText = PrimaryGrid.Columns[i].HeaderText;
                 view.RowHeadersVisible = PrimaryGrid.ShowRowHeaders;
                 if (PrimaryGrid.ColumnAutoSizeMode == ColumnAutoSizeMode.Fill) view.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
-                if (PrimaryGrid.ColumnAutoSizeMode == ColumnAutoSizeMode.AllCells) view.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells;
                 view.SelectionMode = PrimaryGrid.SelectionGranularity == SelectionGranularity.Cell ? DataGridViewSelectionMode.CellSelect : DataGridViewSelectionMode.FullRowSelect;
                 AddLines(PrimaryGrid.Rows.List, PrimaryGrid, 0);
+                if (PrimaryGrid.ColumnAutoSizeMode == ColumnAutoSizeMode.AllCells && lines.Count > 0)
+                {
+                    view.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells);
+                    view.Columns[0].Width += Lead(lines[0]);   // room for the tree button and check box
+                }
                 foreach (var line in lines.ToArray())
                     if (line is GridRow && !((GridRow)line).Visible) ShowRowVisibility((GridRow)line);
             }
