@@ -128,7 +128,7 @@ namespace VisitorManagement.Tests
                     due.Show();
                     var grid = Program.Field<SuperGridControl>(due, "superGridControl1");
                     Program.WaitFor(() => grid.PrimaryGrid.Rows.Count == 1);
-                    ((GridRow)grid.PrimaryGrid.Rows[0]).Checked = true;
+                    ((DataGridView)grid.Controls[0]).Rows[0].Selected = true;   // the row chosen
                     Program.Field<ButtonItem>(due, "btnLostCard").RaiseClick();
                     Program.WaitFor(() => HeldCard(file) == null && MainBLL.UploadCardlist.Count == 0);
                     Assert.Equal(0, grid.PrimaryGrid.Rows.Count);
