@@ -60,7 +60,7 @@ BEGIN
     DELETE FROM [dbo].[Department_China_Upload] WHERE [DepartmentID] IN (SELECT [DeptID] FROM deleted)
 END
 GO
--- 新人员待上传; 已进场的人员修改后待更新; 删除的人员: 已进场的待退场, 未上传的不再上传
+-- 新人员待上传; 已进场的人员修改后待更新; 删除的人员: 已进场的待退场 (退场时间记在 CreateDate, 退场上传以它为退场日期), 未上传的不再上传
 CREATE TRIGGER [dbo].[TR_Personnel_China_Upload_Insert] ON [dbo].[Personnel] AFTER INSERT AS
 BEGIN
     INSERT INTO [dbo].[Personnel_China_Upload] ([PersonnelID], [UploadState], [IdentityCard], [IdentityCardType], [DepartmentID], [PerName])
@@ -74,7 +74,7 @@ END
 GO
 CREATE TRIGGER [dbo].[TR_Personnel_China_Upload_Delete] ON [dbo].[Personnel] AFTER DELETE AS
 BEGIN
-    UPDATE [dbo].[Personnel_China_Upload] SET [UploadState] = 6, [UpdateDate] = getdate() WHERE [UploadState] = -3 AND [PersonnelID] IN (SELECT [PersonnelID] FROM deleted)
+    UPDATE [dbo].[Personnel_China_Upload] SET [UploadState] = 6, [CreateDate] = getdate(), [UpdateDate] = getdate() WHERE [UploadState] = -3 AND [PersonnelID] IN (SELECT [PersonnelID] FROM deleted)
     DELETE FROM [dbo].[Personnel_China_Upload] WHERE [UploadState] = 1 AND [PersonnelID] IN (SELECT [PersonnelID] FROM deleted)
 END
 GO

@@ -100,6 +100,10 @@ namespace Enterprise.Tests
             BuildTables(login);
             using (var conn = new SqlConnection(Database.Connection))
             {
+                // the delete trigger as an earlier Script.sql made it, which the next login's ModifyScript.sql replaces
+                conn.Execute("DROP TRIGGER TR_Personnel_China_Upload_Delete");
+                conn.Execute("CREATE TRIGGER TR_Personnel_China_Upload_Delete ON Personnel AFTER DELETE AS UPDATE Personnel_China_Upload SET UploadState = 6 WHERE PersonnelID IN (SELECT PersonnelID FROM deleted)");
+                BuildTables(login);
                 conn.Execute("INSERT INTO Department (DeptName) VALUES (N'木工班')");
                 conn.Execute("INSERT INTO Personnel (PName, DepartmentID, IdentityCard) VALUES (N'张三', 1, '110101199001011234')");
                 conn.Execute("INSERT INTO CardRecord (PersonnelID, EquptID) VALUES (1, 1)");
@@ -107,11 +111,12 @@ namespace Enterprise.Tests
                 Assert.Equal(1, conn.ExecuteScalar<int>("SELECT COUNT(0) FROM Department_China_Upload WHERE UploadState = 1"));
                 Assert.Equal(1, conn.ExecuteScalar<int>("SELECT COUNT(0) FROM CardRecord_China_Upload"));
 
-                conn.Execute("UPDATE Personnel_China_Upload SET UploadState = -3");
+                conn.Execute("UPDATE Personnel_China_Upload SET UploadState = -3, CreateDate = '2000-01-01'");
                 conn.Execute("UPDATE Personnel SET Addr = N'北京'");
                 Assert.Equal(1, conn.ExecuteScalar<int>("SELECT NeedUpdate FROM Personnel_China_Upload"));
                 conn.Execute("DELETE FROM Personnel");
                 Assert.Equal(6, conn.ExecuteScalar<int>("SELECT UploadState FROM Personnel_China_Upload"));
+                Assert.Equal(DateTime.Today, conn.ExecuteScalar<DateTime>("SELECT CreateDate FROM Personnel_China_Upload").Date);
             }
         }
 
