@@ -102,7 +102,7 @@ namespace AccessUploadOfChina.Utility
                     }
                 }
 
-                dFile = BitmapToBytes(ob);
+                dFile = BitmapToBytes(ob, jpegICIinfo, ep);
 
                 //保存文件大小判断
                 if (jpegICIinfo != null && dFile.Length > 1024 * size && flag > 10)
@@ -135,13 +135,11 @@ namespace AccessUploadOfChina.Utility
             return Image.FromStream(ms);
         }
 
-        static byte[] BitmapToBytes(Bitmap b)
+        static byte[] BitmapToBytes(Bitmap b, ImageCodecInfo codec, EncoderParameters ep)
         {
             MemoryStream ms = new MemoryStream();
-            b.Save(ms, ImageFormat.Bmp);
-            // GetBuffer returns the stream's internal array, which can be longer than the bytes
-            // actually written.
-            return ms.GetBuffer();
+            b.Save(ms, codec, ep);
+            return ms.ToArray();
         }
     }
 }

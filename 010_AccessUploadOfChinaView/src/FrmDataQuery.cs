@@ -1,4 +1,5 @@
 using AccessUploadOfChina.View.Helper;
+using AccessUploadOfChina.View.Models;
 using System;
 using System.Collections;
 using System.Drawing;
@@ -20,6 +21,7 @@ namespace AccessUploadOfChina.View
         private DateTimePicker dtpDate;
         private NumericUpDown nudPage;
         private DataGridView dgvData;
+        private DataGridView dgvDetail;
         private Label labTotal;
 
         public FrmDataQuery()
@@ -82,6 +84,15 @@ namespace AccessUploadOfChina.View
             }
         }
 
+        /// <summary>
+        /// 所选工资单的明细显示在下方
+        /// </summary>
+        private void dgvData_SelectionChanged(object sender, EventArgs e)
+        {
+            dgvDetail.DataSource = (dgvData.CurrentRow?.DataBoundItem as PayrollInfo)?.detailList;
+            dgvDetail.Visible = dgvDetail.DataSource != null;
+        }
+
         private void InitializeComponent()
         {
             var panTop = new FlowLayoutPanel { Dock = DockStyle.Top, Height = 64 };
@@ -102,7 +113,10 @@ namespace AccessUploadOfChina.View
                 new Label { Text = "日期/月份", AutoSize = true, Padding = new Padding(0, 6, 0, 0) }, dtpDate,
                 new Label { Text = "页", AutoSize = true, Padding = new Padding(0, 6, 0, 0) }, nudPage, btnQuery, labTotal });
             this.dgvData = new DataGridView { Dock = DockStyle.Fill, ReadOnly = true, AllowUserToAddRows = false, RowHeadersVisible = false };
+            this.dgvData.SelectionChanged += new EventHandler(this.dgvData_SelectionChanged);
+            this.dgvDetail = new DataGridView { Dock = DockStyle.Bottom, Height = 200, Visible = false, ReadOnly = true, AllowUserToAddRows = false, RowHeadersVisible = false };
             this.Controls.Add(this.dgvData);
+            this.Controls.Add(this.dgvDetail);
             this.Controls.Add(panTop);
             this.Text = "查询云端数据";
             this.ClientSize = new Size(900, 520);

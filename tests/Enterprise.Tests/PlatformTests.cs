@@ -43,12 +43,14 @@ namespace Enterprise.Tests
             Url = "http://127.0.0.1:" + port + "/open.api";
         }
 
-        /// <summary>How many rows of a kind the platform holds.</summary>
-        public int Count(string list)
+        /// <summary>The rows of a kind the platform holds.</summary>
+        public JArray Rows(string list)
         {
             var state = JObject.Parse(File.ReadAllText(Path.Combine(Folder, "state.json")));
-            return (state["Lists"][list] as JArray)?.Count ?? 0;
+            return state["Lists"][list] as JArray ?? new JArray();
         }
+
+        public int Count(string list) => Rows(list).Count;
 
         public void Dispose()
         {
@@ -86,8 +88,14 @@ namespace Enterprise.Tests
         {
             var login = new Start().LoginForm;
             UploadProgramTests.BuildTables(login);
+            // a photo over 30 KB, which the upload compresses
             var photo = new MemoryStream();
-            using (var bitmap = new Bitmap(60, 80)) bitmap.Save(photo, ImageFormat.Jpeg);
+            var random = new Random(1);
+            using (var bitmap = new Bitmap(240, 320))
+            {
+                for (var i = 0; i < 240 * 320; i++) bitmap.SetPixel(i % 240, i / 240, Color.FromArgb(random.Next(256), random.Next(256), random.Next(256)));
+                bitmap.Save(photo, ImageFormat.Jpeg);
+            }
             var now = DateTime.Now.ToOADate();
             using (var conn = new SqlConnection(Database.Connection))
             {
@@ -135,6 +143,8 @@ namespace Enterprise.Tests
             UploadCycle(main);
 
             Assert.Equal(new[] { 1, 1, 1, 1, 1, 1 }, new[] { "teams", "workers", "entryexits", "attendances", "contracts", "payrolls" }.Select(platform.Count));
+            var headImage = ((string)platform.Rows("workers")[0]["headImage"]).Split(',')[1];
+            Assert.Equal(ImageFormat.Jpeg, Image.FromStream(new MemoryStream(Convert.FromBase64String(headImage))).RawFormat);
             using (var conn = new SqlConnection(Database.Connection))
             {
                 Assert.Equal("100001", conn.ExecuteScalar<string>("SELECT TeamSysNo FROM Department_China_Upload WHERE UploadState = -7"));
@@ -142,10 +152,12 @@ namespace Enterprise.Tests
                 Assert.Equal(0, conn.ExecuteScalar<int>("SELECT COUNT(0) FROM CardRecord_China_Upload"));
                 Assert.Equal(1, conn.ExecuteScalar<int>("SELECT isUpload FROM Payroll_Realname_System"));
 
+                conn.Execute("UPDATE Personnel_China_Upload SET CreateDate = '2000-01-01'");
                 conn.Execute("DELETE FROM Personnel");
                 UploadCycle(main);
 
                 Assert.Equal(2, platform.Count("entryexits"));
+                Assert.Equal(DateTime.Today.ToString("yyyy-MM-dd"), (string)platform.Rows("entryexits").Last["date"]);
                 Assert.Equal(0, conn.ExecuteScalar<int>("SELECT COUNT(0) FROM Personnel_China_Upload"));
             }
         }
@@ -157,13 +169,19 @@ namespace Enterprise.Tests
             var query = new FrmDataQuery();
             query.Show();
             var category = query.Controls.OfType<FlowLayoutPanel>().Single().Controls.OfType<ComboBox>().Single();
-            var grid = query.Controls.OfType<DataGridView>().Single();
+            var search = query.Controls.OfType<FlowLayoutPanel>().Single().Controls.OfType<Button>().Single(b => b.Text == "查询");
+            var grids = query.Controls.OfType<DataGridView>().ToList();
 
             category.SelectedItem = "人员";
-            query.Controls.OfType<FlowLayoutPanel>().Single().Controls.OfType<Button>().Single(b => b.Text == "查询").PerformClick();
+            search.PerformClick();
 
-            Assert.Equal(1, grid.Rows.Count);
-            Assert.Equal("张三", grid.Rows[0].Cells["WorkerName"].Value);
+            Assert.Equal(1, grids[0].Rows.Count);
+            Assert.Equal("张三", grids[0].Rows[0].Cells["WorkerName"].Value);
+
+            category.SelectedItem = "工资";
+            search.PerformClick();
+
+            Assert.Equal(new object[] { "22", "176", "8000" }, new[] { "days", "workHours", "totalPayAmount" }.Select(c => grids[1].Rows[0].Cells[c].Value));
             query.Close();
         }
     }
