@@ -136,14 +136,9 @@ namespace DevComponents.DotNetBar.SuperGrid
 
     public partial class SuperGridControl
     {
-        private bool mHooked;
-        private EventHandler<GridCellClickEventArgs> mCellClick;
-        private EventHandler<GridRowClickEventArgs> mRowClick;
-        private EventHandler<GridColumnEventArgs> mColumnResized;
-
-        public event EventHandler<GridCellClickEventArgs> CellClick { add { Hook(); mCellClick += value; } remove { mCellClick -= value; } }
-        public event EventHandler<GridRowClickEventArgs> RowClick { add { Hook(); mRowClick += value; } remove { mRowClick -= value; } }
-        public event EventHandler<GridColumnEventArgs> ColumnResized { add { Hook(); mColumnResized += value; } remove { mColumnResized -= value; } }
+        public event EventHandler<GridCellClickEventArgs> CellClick;
+        public event EventHandler<GridRowClickEventArgs> RowClick;
+        public event EventHandler<GridColumnEventArgs> ColumnResized;
 
         /// <summary>The rows selected (checked) in the view.</summary>
         public SelectedElementCollection GetSelectedRows()
@@ -268,11 +263,9 @@ namespace DevComponents.DotNetBar.SuperGrid
             }
         }
 
-        /// <summary>Routes the view's clicks, selection and column widths to the model.</summary>
+        /// <summary>Routes the view's clicks, selection and column widths to the model; run once, by the constructor.</summary>
         private void Hook()
         {
-            if (mHooked) return;
-            mHooked = true;
             view.CellPainting += PaintLead;
             view.RowPostPaint += PaintNested;
             view.CellMouseClick += (s, e) =>
@@ -299,16 +292,16 @@ namespace DevComponents.DotNetBar.SuperGrid
                 }
                 var clicked = index < 0 ? null : row.GetCell(index);
                 if (IsCheckBox(clicked) && !clicked.ReadOnly) clicked.Value = clicked.Value is bool ? (object)!Ticked(clicked.Value) : Ticked(clicked.Value) ? 0 : 1;
-                if (clicked != null && mCellClick != null)
-                    mCellClick(this, new GridCellClickEventArgs(clicked, e));
-                if (mRowClick != null) mRowClick(this, new GridRowClickEventArgs(row, e));
+                if (clicked != null && CellClick != null)
+                    CellClick(this, new GridCellClickEventArgs(clicked, e));
+                if (RowClick != null) RowClick(this, new GridRowClickEventArgs(row, e));
             };
             view.ColumnWidthChanged += (s, e) =>
             {
                 if (e.Column.Index >= PrimaryGrid.Columns.Count) return;
                 var column = PrimaryGrid.Columns[e.Column.Index];
                 column.Width = e.Column.Width;
-                if (mColumnResized != null) mColumnResized(this, new GridColumnEventArgs(PrimaryGrid, column));
+                if (ColumnResized != null) ColumnResized(this, new GridColumnEventArgs(PrimaryGrid, column));
             };
         }
     }
