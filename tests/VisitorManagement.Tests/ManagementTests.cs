@@ -236,7 +236,7 @@ namespace VisitorManagement.Tests
                 var view = (System.Windows.Forms.DataGridView)grid.Controls[0];
                 Assert.Equal(new[] { "张三", "", "123456", "654321" }, view.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Select(r => Convert.ToString(r.Cells[0].Value).Trim()));   // the card panel's header, its cards
             }
-            var answerer = Program.AnswerYes();
+            var answerer = Program.CloseMessageBoxes(new List<string>(), System.Windows.Forms.DialogResult.Yes);
             try
             {
                 using (var main = new frmMain())

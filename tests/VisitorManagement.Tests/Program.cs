@@ -91,8 +91,8 @@ namespace VisitorManagement.Tests
             }
         }
 
-        /// <summary>Closes each message box the program shows, keeping its text.</summary>
-        public static Timer CloseMessageBoxes(System.Collections.Generic.List<string> shown)
+        /// <summary>Closes each message box the program shows, keeping its text; with an answer, answers it so.</summary>
+        public static Timer CloseMessageBoxes(System.Collections.Generic.List<string> shown, DialogResult? answer = null)
         {
             var closer = new Timer { Interval = 100 };
             closer.Tick += (s, e) =>
@@ -101,24 +101,12 @@ namespace VisitorManagement.Tests
                     if (f.GetType().Name == "MessageBoxForm")
                     {
                         shown.Add((string)f.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)?.GetValue(f) ?? f.Text);
+                        if (answer != null) f.DialogResult = answer.Value;
                         f.Close();
                     }
             };
             closer.Start();
             return closer;
-        }
-
-        /// <summary>Answers Yes to each question the program asks in a message box.</summary>
-        public static Timer AnswerYes()
-        {
-            var answerer = new Timer { Interval = 100 };
-            answerer.Tick += (s, e) =>
-            {
-                foreach (Form f in new System.Collections.ArrayList(Application.OpenForms))
-                    if (f.GetType().Name == "MessageBoxForm") { f.DialogResult = DialogResult.Yes; f.Close(); }
-            };
-            answerer.Start();
-            return answerer;
         }
 
         /// <summary>A click x pixels into a cell of the grid, as the mouse gives it.</summary>
