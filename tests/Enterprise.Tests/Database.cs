@@ -19,6 +19,16 @@ namespace Enterprise.Tests
     public class Database
     {
         static int count;
+
+        static Database()
+        {
+            // The clock check that each database connect starts asks this machine (the platform stand-in of
+            // PlatformTests, refused when it is not running), not the time service's default address.
+            AccessUploadOfChina.View.Helper.Utility.TimeUrl = "http://127.0.0.1:18089/WebAPI/Login/GetServerDateTime";
+            // Those checks pile up as the tests connect again and again, and Mono's HttpWebRequest waits inside a
+            // lock for a task of the thread pool: with only as many threads as cores they all may wait for ever.
+            System.Threading.ThreadPool.SetMinThreads(32, 32);
+        }
         public static string Name { get; private set; } = "EnterpriseTests";
 
         public static readonly string Root = FindRoot();
