@@ -201,6 +201,7 @@ namespace VisitorManagement.Tests
                     Assert.True(Program.Field<ButtonX>(desk, "btnTeam1").Enabled);
                     Program.Field<ButtonX>(desk, "btnTeam1").PerformClick();
                     Program.WaitFor(() => VisitorHelper.IsComplete);   // the one card allowed ends it
+                    System.Threading.Thread.Sleep(1000);   // a visit's photo is named after the second of its registration
                 }
                 Program.WaitFor(() => HeldCard(file, "1234568") != null && MainBLL.UploadCardlist.Count == 0);
                 Assert.NotNull(HeldCard(file));

@@ -34,6 +34,9 @@ namespace VisitorManagement.Tests
             // the forms read NoPic.bmp from the folder of the base directory, given here without its closing separator
             File.Copy(Path.Combine(Folder, "NoPic.bmp"), Path.Combine(Path.GetDirectoryName(AppDomain.CurrentDomain.BaseDirectory), "NoPic.bmp"), true);
             SetSetting("DBName", Name);
+            // the photos of an earlier run, whose names a visit of this run may take again
+            foreach (string photos in new[] { "CardImg", "PersonImg" })
+                if (Directory.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, photos))) Directory.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, photos), true);
         }
 
         static string FindRoot()
