@@ -260,13 +260,13 @@ namespace VisitorManagement.Tests
             Start(false);
             Process site = null;
             string dll = Path.Combine(Program.Root, "stubs", "WantedSite", "bin", "Debug", "net10.0", "WantedSite.dll");
-            if (!Listening(18082))
-            {
-                site = Process.Start(new ProcessStartInfo("dotnet", "\"" + dll + "\" \"" + Path.Combine(Program.Root, "stubs", "WantedSite", "settings.json") + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
-                Program.WaitFor(() => Listening(18082));
-            }
             try
             {
+                if (!Listening(18082))
+                {
+                    site = Process.Start(new ProcessStartInfo("dotnet", "\"" + dll + "\" \"" + Path.Combine(Program.Root, "stubs", "WantedSite", "settings.json") + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
+                    Program.WaitFor(() => Listening(18082));
+                }
                 Assert.Equal("http://127.0.0.1:18082", Program.GetSetting("WantedSite"));
                 Assert.Equal(4, new WantedBLL().GetAllWanted().Length);   // two pages of the first list, one of the second
                 var stored = new WantedBLL().GetAllWantedBySQL();
