@@ -36,7 +36,10 @@ namespace VisitorManagement.Tests
             SetSetting("DBName", Name);
             // the photos of an earlier run, whose names a visit of this run may take again
             foreach (string photos in new[] { "CardImg", "PersonImg" })
-                if (Directory.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, photos))) Directory.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, photos), true);
+            {
+                string folder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, photos);
+                if (Directory.Exists(folder)) Directory.Delete(folder, true);
+            }
         }
 
         static string FindRoot()
