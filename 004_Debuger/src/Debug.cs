@@ -79,7 +79,7 @@ namespace Debuger
                 // Everything after the last backslash is removed to get the folder, so
                 // "C:\logs\a.txt" gives "C:\logs\". A path with no backslash becomes empty, and no
                 // folder is created.
-                var resultPath = path.Replace(path.Split(new char[] { '\\' }).LastOrDefault(), string.Empty);
+                var resultPath = path.Substring(0, path.LastIndexOf('\\') + 1);
                 if (resultPath.Length > 0 && !Directory.Exists(resultPath))
                 {
                     Directory.CreateDirectory(resultPath);
@@ -87,14 +87,15 @@ namespace Debuger
 
                 // Append creates the file when it is missing and writes after any existing
                 // content.
-                var str = new FileStream(path, FileMode.Append);
-
-                // Encoding.Default is the system's ANSI code page, so characters outside it may
-                // not survive.
-                var bytes = Encoding.Default.GetBytes(text);
-                str.Write(bytes, 0, bytes.Length);
-                str.Flush();
-                str.Close();
+                using (var str = new FileStream(path, FileMode.Append))
+                {
+                    // Encoding.Default is the system's ANSI code page, so characters outside it may
+                    // not survive.
+                    var bytes = Encoding.Default.GetBytes(text);
+                    str.Write(bytes, 0, bytes.Length);
+                    str.Flush();
+                    str.Close();
+                }
                 return true;
             }
             catch (Exception)
