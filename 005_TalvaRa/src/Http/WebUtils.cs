@@ -71,7 +71,16 @@ namespace TalvaRa.Http
         var cookies = response.Cookies;
         // A missing charset falls back to UTF-8; an unknown name makes GetEncoding throw, which
         // this catch does not handle.
-        Encoding encoding = Encoding.GetEncoding(response.CharacterSet ?? "utf-8");
+        Encoding encoding;
+        try
+        {
+          encoding = Encoding.GetEncoding(response.CharacterSet ?? "utf-8");
+        }
+        catch
+        {
+          response.Close();
+          throw;
+        }
         return new HttpResult
         {
           StatusCode = ((int)response.StatusCode).ToString(),
@@ -87,8 +96,17 @@ namespace TalvaRa.Http
         if (ex.Response != null)
         {
           // Error bodies are always read as UTF-8 whatever charset the server sends.
-          var sr = new StreamReader(ex.Response.GetResponseStream(), Encoding.UTF8);
-          body = sr.ReadToEnd();
+          try
+          {
+            using (var sr = new StreamReader(ex.Response.GetResponseStream(), Encoding.UTF8))
+            {
+              body = sr.ReadToEnd();
+            }
+          }
+          finally
+          {
+            ex.Response.Close();
+          }
         }
 
         return new HttpResult
