@@ -38,9 +38,9 @@ namespace TalvaRa.Utility
     {
       try
       {
-        // Folder part is found by removing the last backslash segment wherever it occurs;
+        // Folder part is everything up to and including the last backslash;
         // "C:\\logs\\a.txt" gives "C:\\logs\\". A bare name gives "", so no folder is created.
-        string folderPath = path.Replace(path.Split('\\').LastOrDefault(), string.Empty);
+        string folderPath = path.Substring(0, path.LastIndexOf('\\') + 1);
 
         if (folderPath.Length > 0 && !Directory.Exists(folderPath))
         {
@@ -60,17 +60,20 @@ namespace TalvaRa.Utility
           fs = new FileStream(path, FileMode.Append);
         }
 
-        // Text is written as UTF-8 with no byte-order mark, since only GetBytes output is written.
-        var strByte = System.Text.Encoding.UTF8.GetBytes(text);
-        fs.Write(strByte, 0, strByte.Length);
-        fs.Flush();
-        fs.Close();
+        using (fs)
+        {
+          // Text is written as UTF-8 with no byte-order mark, since only GetBytes output is written.
+          var strByte = System.Text.Encoding.UTF8.GetBytes(text);
+          fs.Write(strByte, 0, strByte.Length);
+          fs.Flush();
+          fs.Close();
+        }
         return true;
       }
       catch (Exception)
       {
         // Any failure, including a null path or a denied folder, is reported as false rather than
-        // thrown; the stream is not closed on that path.
+        // thrown.
         return false;
       }
     }
