@@ -17,7 +17,8 @@ namespace VisitorManagement.BLL
         /// </summary>
         public string[] GetUserID()
         {
-            OleDbDataReader odr = dal.GetUserID();
+            using (OleDbDataReader odr = dal.GetUserID())
+            {
             if (odr.HasRows)
             {
                 List<string> strName = new List<string>();
@@ -30,6 +31,7 @@ namespace VisitorManagement.BLL
             else
             {
                 return null;
+            }
             }
         }
 
