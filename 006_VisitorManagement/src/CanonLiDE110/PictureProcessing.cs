@@ -93,7 +93,9 @@ namespace CanonLiDE110
             {
                 try
                 {
-                    bitmap = bitmap.Clone(rect, bitmap.PixelFormat);
+                    Bitmap cropped = bitmap.Clone(rect, bitmap.PixelFormat);
+                    bitmap.Dispose();
+                    bitmap = cropped;
                 }
                 catch
                 { }
@@ -164,8 +166,8 @@ namespace CanonLiDE110
             {
                 int xSum = 0;
                 int ySum = 0;
-                int xySum = 0;
-                int xQuadSum = 0;
+                long xySum = 0;
+                long xQuadSum = 0;
                 double dividend = 0;
                 double dividendX = 0;
                 double dividendY = 0;
@@ -189,8 +191,8 @@ namespace CanonLiDE110
                 {
                     for (int k = beginIndex; k < endIndex; k++)
                     {
-                        xySum += point[k].X * point[k].Y;
-                        xQuadSum += point[k].X * point[k].X;
+                        xySum += (long)point[k].X * point[k].Y;
+                        xQuadSum += (long)point[k].X * point[k].X;
                     }
                     //斜率
                     dSlope = (xySum - (double)n * averX * averY) / (xQuadSum - ((double)n * (averX * averX)));
