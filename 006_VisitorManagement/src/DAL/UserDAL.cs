@@ -38,7 +38,8 @@ namespace VisitorManagement.DAL
         public User[] GetUser()
         {
             string sql = "select * from UserList";
-            OleDbDataReader odr = SqlHelper.ExecuteReader(sql);
+            using (OleDbDataReader odr = SqlHelper.ExecuteReader(sql))
+            {
             if (odr.HasRows)
             {
                 List<User> Users = new List<User>();
@@ -88,6 +89,7 @@ namespace VisitorManagement.DAL
             else
             {
                 return null;
+            }
             }
         }
 
@@ -213,7 +215,8 @@ namespace VisitorManagement.DAL
              new OleDbParameter("@UserName",ID),
                 new OleDbParameter("@UserPassword",Psw)
             };
-            OleDbDataReader odr = SqlHelper.ExecuteReader(sql, pms);
+            using (OleDbDataReader odr = SqlHelper.ExecuteReader(sql, pms))
+            {
             if (odr.HasRows)
             {
                 odr.Read();
@@ -257,6 +260,7 @@ namespace VisitorManagement.DAL
             else
             {
                 return null;
+            }
             }
         }
     }
