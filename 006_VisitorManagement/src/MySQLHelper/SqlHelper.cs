@@ -59,8 +59,16 @@ namespace MySQLHelper
                 {
                     cmd.Parameters.AddRange(pms);
                 }
-                conn.Open();
-                return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection);
+                try
+                {
+                    conn.Open();
+                    return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection);
+                }
+                catch
+                {
+                    conn.Dispose();
+                    throw;
+                }
             }
         }
 
