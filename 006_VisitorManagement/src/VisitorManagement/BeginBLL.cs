@@ -499,12 +499,28 @@ REFERENCES [dbo].[Visitor] ([autoID])
                 string bakPath = xe.Element("AutoBackupPath").Value;
                 if (!string.IsNullOrEmpty(bakPath))
                 {
-                    // Any earlier backup is replaced with an empty file before a new one is
-                    // written.
+                    // Any earlier backup is copied aside and replaced with an empty file before a
+                    // new one is written; the copy is put back if the new backup fails.
                     if (File.Exists(bakPath))
                     {
+                        string oldPath = bakPath + ".old";
+                        File.Copy(bakPath, oldPath, true);
                         File.Delete(bakPath);
                         FileStream fs = File.Create(bakPath); fs.Close(); fs.Dispose();
+                        try
+                        {
+                            dal.SaveSqlDataBase(bakPath);
+                        }
+                        catch
+                        {
+                            File.Copy(oldPath, bakPath, true);
+                            throw;
+                        }
+                        finally
+                        {
+                            File.Delete(oldPath);
+                        }
+                        return;
                     }
                     else
                     {
