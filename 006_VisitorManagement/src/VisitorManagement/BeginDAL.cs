@@ -21,7 +21,8 @@ namespace VisitorManagement
         {
             // Only rows whose CardState is neither 1 nor 5 are returned, so those two values count
             // as settled states here.
-            OleDbDataReader db = SqlHelper.ExecuteReader("select * from VisitorCardState where CardState <> 1 and CardState <> 5 ");
+            using (OleDbDataReader db = SqlHelper.ExecuteReader("select * from VisitorCardState where CardState <> 1 and CardState <> 5 "))
+            {
             if (db.HasRows)
             {
                 List<CardState> list = new List<CardState>();
@@ -31,6 +32,7 @@ namespace VisitorManagement
                     list.Add(state);
                 }
                 return list.ToArray();
+            }
             }
             // Returns null rather than an empty array when no row matches, so callers must check
             // for null.
@@ -43,7 +45,8 @@ namespace VisitorManagement
         /// <returns></returns>
         internal Model.Card GetCardByCardID(int cardID)
         {
-            OleDbDataReader reader = SqlHelper.ExecuteReader("select * from VisitorCards where autoID=?", new OleDbParameter("@autoID", cardID));
+            using (OleDbDataReader reader = SqlHelper.ExecuteReader("select * from VisitorCards where autoID=?", new OleDbParameter("@autoID", cardID)))
+            {
             if (reader.HasRows)
             {
                 // Returns on the first row read; if several cards shared an autoID only the first
@@ -52,6 +55,7 @@ namespace VisitorManagement
                 {
                     return VisitorHelper.GetCardByReader(reader);
                 }
+            }
             }
             return null;
         }
@@ -176,7 +180,8 @@ namespace VisitorManagement
         {
             // The path is embedded as a literal with single quotes doubled; a null path becomes
             // empty. Note the trailing space before the closing quote is part of the path sent.
-            OleDbDataReader reader = SqlHelper.ExecuteReader("RESTORE HEADERONLY FROM DISK = '" + (path ?? string.Empty).Replace("'", "''") + " '");
+            using (OleDbDataReader reader = SqlHelper.ExecuteReader("RESTORE HEADERONLY FROM DISK = '" + (path ?? string.Empty).Replace("'", "''") + " '"))
+            {
             if (reader.HasRows)
             {
                 List<RecoverList> li = new List<RecoverList>();
@@ -186,6 +191,7 @@ namespace VisitorManagement
                     li.Add(data);
                 }
                 return li.ToArray();
+            }
             }
             // Null is returned when the file holds no backup sets.
             return null;
