@@ -34,7 +34,7 @@ namespace VisitorManagement
             string sql = "select * from VisitorCards where CardData=?  and LeaveTime is null";
             OleDbParameter op1 = new OleDbParameter("@CardData", CardData);
 
-            OleDbDataReader reader = SqlHelper.ExecuteReader(sql, op1);
+            using (OleDbDataReader reader = SqlHelper.ExecuteReader(sql, op1))
             if (reader.HasRows)
             {
                 while (reader.Read())
@@ -54,7 +54,7 @@ namespace VisitorManagement
             Model.Visitor vt = new Model.Visitor();
             string sql = "select * from Visitor where autoID=? ";
             OleDbParameter op1 = new OleDbParameter("@autoID", id);
-            OleDbDataReader reader = SqlHelper.ExecuteReader(sql, op1);
+            using (OleDbDataReader reader = SqlHelper.ExecuteReader(sql, op1))
             if (reader.HasRows)
             {
                 while (reader.Read())
@@ -75,7 +75,7 @@ namespace VisitorManagement
             VisitTimes VisitTimes = new VisitTimes();
             string sql = "select  [autoID],[VisitorID],[VisitTime],[Cards],[VisitorEmplName],[VisitorDesc],[Organisation]  from VisitTimes where autoID=? ";
             OleDbParameter op = new OleDbParameter("@autoID", id);
-            OleDbDataReader reader = SqlHelper.ExecuteReader(sql, op);
+            using (OleDbDataReader reader = SqlHelper.ExecuteReader(sql, op))
             if (reader.HasRows)
             {
                 while (reader.Read())
