@@ -48,13 +48,15 @@ namespace VisitorManagement
         {
             List<CardState> li = new List<CardState>();
             // Only the newest 500 rows are read, newest first, to keep the list short.
-            OleDbDataReader reader = SqlHelper.ExecuteReader("select top 500 * from VisitorCardState order by autoID desc");
-            if (reader.HasRows)
+            using (OleDbDataReader reader = SqlHelper.ExecuteReader("select top 500 * from VisitorCardState order by autoID desc"))
             {
-                while (reader.Read())
+                if (reader.HasRows)
                 {
-                    CardState state = VisitorHelper.GetCardStateByReader(reader);
-                    li.Add(state);
+                    while (reader.Read())
+                    {
+                        CardState state = VisitorHelper.GetCardStateByReader(reader);
+                        li.Add(state);
+                    }
                 }
             }
             // Returns an empty array, not null, when there are no rows.
