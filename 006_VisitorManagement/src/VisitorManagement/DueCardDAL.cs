@@ -87,7 +87,7 @@ namespace VisitorManagement
             // PermitTime is stored as an OLE Automation date (a double), so now is converted the
             // same way; e.g. noon on a given day is that day's serial plus 0.5.
             sqlPara.Value = DateTime.Now.ToOADate();
-            OleDbDataReader reader2000 = SqlHelper.ExecuteReader(sql2005, sqlPara);
+            using (OleDbDataReader reader2000 = SqlHelper.ExecuteReader(sql2005, sqlPara))
             if (reader2000.HasRows)
             {
                 while (reader2000.Read())
@@ -116,7 +116,7 @@ where c.LeaveTime is null and e.DownloadState=1  and e.PermitTime<? Order by Car
 ";
             OleDbParameter sqlPara = new OleDbParameter("PermitTime", OleDbType.Double, 8);
             sqlPara.Value = DateTime.Now.ToOADate();
-            OleDbDataReader reader2000 = SqlHelper.ExecuteReader(sql2005, sqlPara);
+            using (OleDbDataReader reader2000 = SqlHelper.ExecuteReader(sql2005, sqlPara))
             if (reader2000.HasRows)
             {
                 while (reader2000.Read())
@@ -167,7 +167,7 @@ where c.LeaveTime is null and e.DownloadState=1  and e.PermitTime<? Order by Car
         }
         internal void GetTeamNameAndRTimeByCardData(string cardData, ref DueCard dc)
         {
-            OleDbDataReader reader = SqlHelper.ExecuteReader("select top 1 RegistrationTime,TeamName from VisitorCards as vc  inner join VisitorTeam as vt on vc.Team=vt.autoID where CardData=? order by RegistrationTime desc", new OleDbParameter("@CardData", cardData));
+            using (OleDbDataReader reader = SqlHelper.ExecuteReader("select top 1 RegistrationTime,TeamName from VisitorCards as vc  inner join VisitorTeam as vt on vc.Team=vt.autoID where CardData=? order by RegistrationTime desc", new OleDbParameter("@CardData", cardData)))
             if (reader.HasRows)
             {
                 // Only the most recent registration is read because of top 1; with no rows dc is
@@ -191,7 +191,7 @@ where c.LeaveTime is null and e.DownloadState=1  and e.PermitTime<? Order by Car
             // Unlike CardDAL.GetCardByCardData, this ignores LeaveTime and returns null when
             // nothing matches.
             Model.Card wg = null;
-            OleDbDataReader reader = SqlHelper.ExecuteReader("select top 1 * from VisitorCards where CardData = ? order by RegistrationTime desc", new OleDbParameter("@CardData", cardData));
+            using (OleDbDataReader reader = SqlHelper.ExecuteReader("select top 1 * from VisitorCards where CardData = ? order by RegistrationTime desc", new OleDbParameter("@CardData", cardData)))
             if (reader.HasRows)
             {
                 reader.Read();
