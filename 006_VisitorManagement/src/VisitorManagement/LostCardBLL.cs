@@ -24,7 +24,7 @@ namespace VisitorManagement
         {
             List<Visitor> visitors = new List<Visitor>();
             List<int> visitorIDs = new List<int>();
-            OleDbDataReader reader = dal.GetLostCardVisitor();
+            using (OleDbDataReader reader = dal.GetLostCardVisitor())
             if (reader.HasRows)
             {
                 while (reader.Read())
@@ -41,7 +41,7 @@ namespace VisitorManagement
             // shorter than visitorIDs.
             foreach (int id in visitorIDs)
             {
-                OleDbDataReader visitorReader = dal.GetVisitorByAutoID(id);
+                using (OleDbDataReader visitorReader = dal.GetVisitorByAutoID(id))
                 if (visitorReader.HasRows)
                 {
                     while (visitorReader.Read())
@@ -62,7 +62,7 @@ namespace VisitorManagement
         public Card[] GetLostCardByVisitorID(int visitorID)
         {
             List<Card> cards = new List<Card>();
-            OleDbDataReader visitorReader = dal.GetLostCardByVisitorID(visitorID);
+            using (OleDbDataReader visitorReader = dal.GetLostCardByVisitorID(visitorID))
             if (visitorReader.HasRows)
             {
                 while (visitorReader.Read())
