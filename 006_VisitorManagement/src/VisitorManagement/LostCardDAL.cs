@@ -67,14 +67,16 @@ namespace VisitorManagement
             OleDbParameter[] parameters = new OleDbParameter[] { 
                 new OleDbParameter("@VisitorID", VisitorID)
             };
-            OleDbDataReader reader = SqlHelper.ExecuteReader(sql, parameters);
-            if (reader.HasRows)
+            using (OleDbDataReader reader = SqlHelper.ExecuteReader(sql, parameters))
             {
-                while (reader.Read())
+                if (reader.HasRows)
                 {
-                    cardData.Add(reader[0].ToString());
+                    while (reader.Read())
+                    {
+                        cardData.Add(reader[0].ToString());
+                    }
+                    return cardData.ToArray();
                 }
-                return cardData.ToArray();
             }
             return null;
         }
