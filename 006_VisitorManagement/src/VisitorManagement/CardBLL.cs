@@ -89,7 +89,7 @@ namespace VisitorManagement
                 // The state record's autoID is carried in ci.Desc and used as the retry key, so
                 // the asynchronous delete result can be matched back to its record.
                 ci.Desc = autoID.ToString();
-                MainBLL.UploadCardlist.Add(autoID, new RetryCard(cardIoDelete, DateTime.FromOADate(em.PermitTime), em));
+                lock (MainBLL.UploadCardlist) MainBLL.UploadCardlist.Add(autoID, new RetryCard(cardIoDelete, DateTime.FromOADate(em.PermitTime), em));
                 MainBLL.IO.DeleteCardList(ci, cardIoDelete);
 
 

@@ -117,7 +117,7 @@ namespace VisitorManagement
                     info.Desc = cardStateID.ToString();//卡片操作ID
 
                     // The buffer entry exists before the delete is sent.
-                    MainBLL.UploadCardlist.Add(cardStateID, new RetryCard(drivecards, DateTime.FromOADate(eoe.PermitTime), eoe));//添加卡片操作缓冲
+                    lock (MainBLL.UploadCardlist) MainBLL.UploadCardlist.Add(cardStateID, new RetryCard(drivecards, DateTime.FromOADate(eoe.PermitTime), eoe));//添加卡片操作缓冲
 
                     MainBLL.IO.DeleteCardList(info, drivecards);
                 }
@@ -153,7 +153,7 @@ namespace VisitorManagement
                     List<FCardCDrive.Card> drivecards = VisitorHelper.CreatCards(Convert.ToInt64(carddata));
                     info.Desc = cardStateID.ToString();//卡片操作ID
 
-                    MainBLL.UploadCardlist.Add(cardStateID, new RetryCard(drivecards, DateTime.FromOADate(eoe.PermitTime), eoe));//添加卡片操作缓冲
+                    lock (MainBLL.UploadCardlist) MainBLL.UploadCardlist.Add(cardStateID, new RetryCard(drivecards, DateTime.FromOADate(eoe.PermitTime), eoe));//添加卡片操作缓冲
 
                     MainBLL.IO.DeleteCardList(info, drivecards);
                 }

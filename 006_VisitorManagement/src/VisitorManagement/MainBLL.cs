@@ -55,7 +55,7 @@ namespace VisitorManagement
         /// <summary>
         /// Pending uploads keyed by CardState ID. Entries are added in SetDoor and removed on
         /// success, on expiry or on reset. This dictionary is touched from callback and retry
-        /// threads without any locking.
+        /// threads, so every access locks on the dictionary itself.
         /// </summary>
         public static Dictionary<int, RetryCard> UploadCardlist = new Dictionary<int, RetryCard>();
 
@@ -81,12 +81,13 @@ namespace VisitorManagement
         /// </summary>
         public void CloseCardUpload()
         {
-            if (mIO != null)
+            if (IO != null)
             {
-                mIO.Release();
-                mIO = null;
+                IO.Release();
             }
+            mIO = null;
             IO = null;
+            lock (MainBLL.UploadCardlist)
             if (MainBLL.UploadCardlist.Count > 0)
             {
                 MainBLL.UploadCardlist.Clear();
@@ -268,13 +269,13 @@ namespace VisitorManagement
 
                 // The controller clock is written before the card list so time-limited permissions
                 // are checked against the correct time.
-                mIO.WriteTime(oInfo, false); //写时间
+                IO.WriteTime(oInfo, false); //写时间
                 oInfo.Desc = iCardStateID.ToString();
                 // Dictionary.Add throws on a duplicate key, so each CardState ID must be fresh.
                 // The entry is registered before the write so a fast callback can find it.
-                UploadCardlist.Add(iCardStateID, new RetryCard(clist, DateTime.FromOADate(eoe.PermitTime), eoe));// 添加到重试对象
+                lock (UploadCardlist) UploadCardlist.Add(iCardStateID, new RetryCard(clist, DateTime.FromOADate(eoe.PermitTime), eoe));// 添加到重试对象
                 //调用写卡方法
-                mIO.WriteCardList(oInfo, clist);
+                IO.WriteCardList(oInfo, clist);
             }
         }
 
@@ -377,6 +378,7 @@ namespace VisitorManagement
                     equptList.Add(equipTeam);
                 }
             }
+            r_template.Close();
 
             List<Equipment> epmtList = new List<Equipment>();
             if (equptList != null)
@@ -395,6 +397,7 @@ namespace VisitorManagement
                             epmtList.Add(ep);
                         }
                     }
+                    r.Close();
                 }
             }
 
@@ -543,6 +546,8 @@ namespace VisitorManagement
                 // Desc carries the CardState row ID set in SetDoor; it is the key into
                 // UploadCardlist, so Desc must be set before any write or delete is sent.
                 int iCardStateID = Convert.ToInt32(oInfo.Desc);
+                lock (UploadCardlist)
+                {
                 dal.FrameAchieve(iCardStateID);
                 if (iCommandCode == CommandWriteCardList)
                     dal.SetDownloadState(UploadCardlist[iCardStateID].eoe);
@@ -551,6 +556,7 @@ namespace VisitorManagement
                 // Removing the entry ends the retry cycle for this CardState; the error path only
                 // retries IDs still present.
                 UploadCardlist.Remove(iCardStateID);
+                }
             }
         }
 
@@ -571,9 +577,10 @@ namespace VisitorManagement
             // CardState ID; such failures are not retried.
             if (iCardStateID == 0) return;
             // An empty list means uploads were reset by CloseCardUpload, so late errors from the
-            // released connection are ignored.
-            if (UploadCardlist.Count == 0) return;
-            if (VisitorHelper.UploadingContinuing(iCardStateID))
+            // released connection are ignored. The list is checked under the lock that the reset
+            // takes.
+            lock (UploadCardlist)
+            if (UploadCardlist.Count > 0 && VisitorHelper.UploadingContinuing(iCardStateID))
             {
                 bool bExpired = false;
                 // The latest connection info replaces the stored one so the retry resends with the
@@ -684,8 +691,12 @@ namespace VisitorManagement
             using (System.IO.MemoryStream ms = new System.IO.MemoryStream(byteArrayIn))
             {
                 // Image.FromStream needs its stream to stay open for the image's lifetime, so the
-                // image returned after the using block may fail to render or save.
-                Image returnImage = Image.FromStream(ms);
+                // image is copied into a Bitmap that no longer depends on the stream.
+                Image returnImage;
+                using (Image source = Image.FromStream(ms))
+                {
+                    returnImage = new Bitmap(source);
+                }
                 ms.Flush();
                 return returnImage;
             }
@@ -708,6 +719,7 @@ namespace VisitorManagement
             {
                 CanonLiDE110.PictureProcessing pc = new CanonLiDE110.PictureProcessing(bitmap);
                 pc.GetPicValid();
+                if (pc.bitmap != bitmap) bitmap.Dispose();
                 bitmap = pc.bitmap;
                 flag = true;
                 bitmap.Save(sPhotoFile, System.Drawing.Imaging.ImageFormat.Jpeg);
@@ -846,9 +858,10 @@ namespace VisitorManagement
                         FormalCode = Birthday.Substring(0, endindex).Trim();
                         endindex = Addr.IndexOf('\0');
                         DateTime Birth = DateTime.ParseExact(Addr.Substring(0, endindex).Trim(), "yyyyMMdd", System.Globalization.CultureInfo.CurrentCulture);
-                        // Age is the difference in years only, so it can be one too high before
-                        // the birthday in the current year.
+                        // Age is the difference in years, less one before the birthday in the
+                        // current year.
                         Age = DateTime.Now.Year - Birth.Year;
+                        if (Birth.AddYears(Age) > DateTime.Now) Age--;
                         // The reader writes photo.bmp as part of a successful read, so its absence
                         // is treated as a failed read. Deleting it first keeps an old photo from
                         // being reused.
@@ -975,12 +988,14 @@ namespace VisitorManagement
             string[] sName = System.IO.Ports.SerialPort.GetPortNames();
             //// 用以判断需要搜索的COM口是否搜索完毕
             int iOverCount = 0;
-            int iSendCount = 0;
+            int iSendCount = 1; // the send loop itself counts once and completes after the loop
             List<string> sSearchList = new List<string>(10);
             Action funcOver = new Action(() =>
             {
-                // It completes when the reply count reaches the number of sent commands. Replies
-                // arriving before the loop finishes could reach a partial count early.
+                // It completes when the reply count, plus one for the finished send loop, reaches
+                // the number of sent commands plus one.
+                lock (sSearchList)
+                {
                 if (++iOverCount == iSendCount)
                 {
                     var result=new List<ReaderDetial>(sSearchList.Count);
@@ -991,6 +1006,7 @@ namespace VisitorManagement
 
                     }
                     SearchResult(result);
+                }
                 }
             });
             if (sName.Length == 0) // 空时返回
@@ -1013,7 +1029,7 @@ namespace VisitorManagement
                     {
                         // Each hit is stored as "port,address" and split back into ReaderDetial
                         // when the search completes.
-                        sSearchList.Add(t1.CommPort + "," + t3);
+                        lock (sSearchList) sSearchList.Add(t1.CommPort + "," + t3);
                         funcOver();
                     });
                     oInfo.CommandTimeout += new ConnectInfo.DegCommandTimeout((t1, t2, t3, t4) =>
@@ -1024,13 +1040,14 @@ namespace VisitorManagement
                     {
                         funcOver();
                     });
-                    iSendCount++; // 增加发送计数
+                    lock (sSearchList) iSendCount++; // 增加发送计数
                     // Uses the static IO, so SearchReader requires a MainBLL to have been
                     // constructed and not closed.
                     IO.Command(oInfo, "ReadAddr", new object[0]);
 
                 }
             }
+            funcOver(); // 发送循环结束
         }
         #endregion
 
