@@ -57,7 +57,8 @@ namespace VisitorManagement
                 new OleDbParameter("?", id),
                 new OleDbParameter("?", id)
             };
-            OleDbDataReader dr = MySQLHelper.SqlHelper.ExecuteReader(SQLString, ops);
+            using (OleDbDataReader dr = MySQLHelper.SqlHelper.ExecuteReader(SQLString, ops))
+            {
             if (dr.HasRows)
             {
                 list = new List<int>();
@@ -66,6 +67,7 @@ namespace VisitorManagement
                     list.Add(Convert.ToInt32(dr[0]));
                 }
                 return list.ToArray();
+            }
             }
             return null;
         }
