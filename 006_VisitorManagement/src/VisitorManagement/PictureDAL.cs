@@ -12,11 +12,13 @@ namespace VisitorManagement
             { 
                 new OleDbParameter("?", id)
             };
-            OleDbDataReader dr = MySQLHelper.SqlHelper.ExecuteReader(strSql, ops);
-            if (dr.HasRows)
+            using (OleDbDataReader dr = MySQLHelper.SqlHelper.ExecuteReader(strSql, ops))
             {
-                dr.Read();
-                return VisitorHelper.GetVisitTimesByReader(dr);
+                if (dr.HasRows)
+                {
+                    dr.Read();
+                    return VisitorHelper.GetVisitTimesByReader(dr);
+                }
             }
             return null;
         }
@@ -29,11 +31,13 @@ namespace VisitorManagement
             { 
                 new OleDbParameter("?",id)
             };
-            OleDbDataReader dr = MySQLHelper.SqlHelper.ExecuteReader(strSql, ops);
-            if (dr.HasRows)
+            using (OleDbDataReader dr = MySQLHelper.SqlHelper.ExecuteReader(strSql, ops))
             {
-                dr.Read();
-                return VisitorHelper.GetVisitorByReader(dr);
+                if (dr.HasRows)
+                {
+                    dr.Read();
+                    return VisitorHelper.GetVisitorByReader(dr);
+                }
             }
             return null;
         }
