@@ -26,6 +26,7 @@ namespace VisitorManagement
                     lvt.Add(vt);
                 }
             }
+            dr.Close();
             return lvt;
         }
 
@@ -38,6 +39,7 @@ namespace VisitorManagement
                 dr.Read();
                 vt = VisitorHelper.GetVisitorByReader(dr);
             }
+            dr.Close();
             return vt;
         }
 
@@ -62,6 +64,7 @@ namespace VisitorManagement
                     lAutoID.Add(Convert.ToInt32(dr[0]));
                 }
             }
+            dr.Close();
             if (lAutoID != null)
             {
                 System.Data.OleDb.OleDbDataReader vtIDdr = dal.GetVisitTimesByVisitorID(lAutoID);
@@ -86,6 +89,7 @@ namespace VisitorManagement
                         }
                     }
                 }
+                vtIDdr.Close();
                 return lVT.ToArray();
             }
             return null;
