@@ -21,7 +21,7 @@ namespace VisitorManagement
         /// <returns></returns>
         public List<Model.Visitor> GetVisitor()
         {
-            // The reader is not closed here, so its lifetime is left to SqlHelper and the caller.
+            // The reader is closed here before each return.
             OleDbDataReader reader = dal.GetVisitor();
             List<Model.Visitor> visitorList = new List<Model.Visitor>() { };
 
@@ -36,9 +36,11 @@ namespace VisitorManagement
                     Model.Visitor visitor = VisitorHelper.GetVisitorByReader(reader);
                     visitorList.Add(visitor);
                 }
+                reader.Close();
                 return visitorList;
             }
 
+            reader.Close();
             return null;
         }
 
@@ -63,6 +65,7 @@ namespace VisitorManagement
                 }
             }
 
+            reader.Close();
             return visitTimesList;
         }
 
@@ -87,6 +90,7 @@ namespace VisitorManagement
                 }
             }
 
+            reader.Close();
             return visitTimesList;
         }
 
@@ -110,6 +114,7 @@ namespace VisitorManagement
                 }
             }
 
+            reader.Close();
             return cardList;
         }
 
@@ -166,8 +171,10 @@ namespace VisitorManagement
                 }
                 // An empty list is returned when rows exist but none pass the date filter; null
                 // only when the query found no rows.
+                reader.Close();
                 return visitorList;
             }
+            reader.Close();
             return null;
         }
     }
