@@ -129,8 +129,10 @@ namespace VisitorManagement
                     Wanted wanted = VisitorHelper.GetWantedByReader(reader);
                     listWanted.Add(wanted);
                 }
+                reader.Close();
                 return listWanted.ToArray();
             }
+            reader.Close();
             return null;
         }
 
@@ -203,18 +205,18 @@ namespace VisitorManagement
                         dal.DeleteWanted();
                         // Reading stops at the first row with an empty first cell or at the first
                         // missing row.
-                        while (!string.IsNullOrEmpty(row.GetCell(0).ToString().Trim()))
+                        while (!string.IsNullOrEmpty(Convert.ToString(row.GetCell(0)).Trim()))
                         {
                             Wanted wanted = new Wanted();
-                            wanted.Name = row.GetCell(0).ToString();
-                            wanted.Gender = row.GetCell(1).ToString();
-                            wanted.Accent = row.GetCell(2).ToString();
-                            wanted.Birthday = row.GetCell(3).ToString();
-                            wanted.IDnumber = row.GetCell(4).ToString();
-                            wanted.High = row.GetCell(5).ToString();
-                            wanted.WantedTime = row.GetCell(6).ToString();
-                            wanted.Address = row.GetCell(7).ToString();
-                            wanted.BodyTag = row.GetCell(8).ToString();
+                            wanted.Name = Convert.ToString(row.GetCell(0));
+                            wanted.Gender = Convert.ToString(row.GetCell(1));
+                            wanted.Accent = Convert.ToString(row.GetCell(2));
+                            wanted.Birthday = Convert.ToString(row.GetCell(3));
+                            wanted.IDnumber = Convert.ToString(row.GetCell(4));
+                            wanted.High = Convert.ToString(row.GetCell(5));
+                            wanted.WantedTime = Convert.ToString(row.GetCell(6));
+                            wanted.Address = Convert.ToString(row.GetCell(7));
+                            wanted.BodyTag = Convert.ToString(row.GetCell(8));
                             listWanted.Add(wanted);
                             if (!string.IsNullOrEmpty(wanted.IDnumber))
                             {
