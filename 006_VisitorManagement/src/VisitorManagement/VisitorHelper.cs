@@ -502,5 +502,21 @@ namespace VisitorManagement
                 }
             }
         }
+
+        /// <summary>
+        /// A search box's text is a regular expression; text that does not parse as one, such as an
+        /// unclosed '(' or '[', is matched as plain text.
+        /// </summary>
+        public static bool FilterMatches(string value, string pattern)
+        {
+            try
+            {
+                return Regex.IsMatch(value, pattern);
+            }
+            catch (ArgumentException)
+            {
+                return value.Contains(pattern);
+            }
+        }
     }
 }

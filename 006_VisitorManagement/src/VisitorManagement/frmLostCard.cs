@@ -220,10 +220,10 @@ namespace VisitorManagement
             foreach (GridRow row in this.superGridControl1.PrimaryGrid.Rows)
             {
                 // The trimmed name text is used as a regular expression, not a literal: an empty
-                // box matches every row and shows all, and characters such as '(' or '[' can make
-                // IsMatch throw. Only top-level visitor rows are filtered; card rows follow their
-                // parent.
-                if (Regex.IsMatch(row.Cells[0].Value.ToString(), this.txtName.Text.Trim()))
+                // box matches every row and shows all, and text that does not parse as a pattern,
+                // such as an unclosed '(' or '[', is matched as plain text. Only top-level visitor
+                // rows are filtered; card rows follow their parent.
+                if (VisitorHelper.FilterMatches(row.Cells[0].Value.ToString(), this.txtName.Text.Trim()))
                     row.Visible = true;
                 else
                     row.Visible = false;
@@ -365,6 +365,8 @@ namespace VisitorManagement
             string cardPhotoPath = PictureUtil.FindPicture(recordTime,1);
             string noPicPath = Path.Combine(Path.GetDirectoryName(AppDomain.CurrentDomain.BaseDirectory), "NoPic.bmp");
             int oldHeight = pictureCard.Height;
+            Image oldCardImage = pictureCard.Image;
+            Image oldPersonImage = picturePersonel.Image;
             if (File.Exists(cardPhotoPath))
             {
                 pictureCard.Image = MainBLL.GetImageOnFile(cardPhotoPath);
@@ -412,6 +414,11 @@ namespace VisitorManagement
 
                 picturePersonel.Location = new Point(picturePersonel.Location.X, picturePersonel.Location.Y + pictureCard.Height - oldHeight);
             }
+
+            if (oldCardImage != null && oldCardImage != pictureCard.Image)
+                oldCardImage.Dispose();
+            if (oldPersonImage != null && oldPersonImage != picturePersonel.Image)
+                oldPersonImage.Dispose();
         }
 
 
