@@ -48,6 +48,7 @@ namespace VisitorManagement
         private string mPrintPaper;
         private bool mIniCamera;
         private bool mPrintDocument;
+        private Task mPrintTask;
 
         private System.ComponentModel.IContainer components;
         public DevComponents.DotNetBar.Bar bar1;
@@ -507,6 +508,7 @@ namespace VisitorManagement
                 }
                 else
                 {
+                    iMaxCount = i;
                     iMaxWidth += 10;
                 }
             }
@@ -825,7 +827,7 @@ namespace VisitorManagement
                 this.mPVisitor.VisitorDesc = this.mVisitRegDeatil.VisitorDesc;
                 this.mPVisitor.Organisation = this.mVisitRegDeatil.Organisation;
 
-                Task.Factory.StartNew(() =>
+                this.mPrintTask = Task.Factory.StartNew(() =>
                     {
                         PrintVisitor();
                     });
@@ -933,6 +935,10 @@ namespace VisitorManagement
         /// </summary>
         private void ClearVisitorDetail()
         {
+            if (this.mPrintTask != null)
+            {
+                this.mPrintTask.Wait();
+            }
             LoadSetting();
             GetButtenName();
             this.mPVisitor.Clear();
@@ -1433,7 +1439,7 @@ namespace VisitorManagement
                 report.SetParameters(new ReportParameter("VisitorEmpl", this.mPVisitor.CheckFieldNull(this.mPVisitor.VisitorEmpl)));
                 report.SetParameters(new ReportParameter("VisitorDesc", this.mPVisitor.CheckFieldNull(this.mPVisitor.VisitorDesc)));
                 proc = 6;
-                if (mPrintPaper == "B7")
+                if (bB7Paper)
                 {
                     report.SetParameters(new ReportParameter("LabVisitorCard", this.mPVisitor.CheckFieldNull(I18N.GetReportString("登记卡号"))));
                 }
@@ -1461,7 +1467,7 @@ namespace VisitorManagement
                         proc = 7;
                         report.SetParameters(new ReportParameter("VisitorPhoto", IMG));
                     }
-                    catch (StackOverflowException ex)
+                    catch (Exception ex)
                     {
                         MessageBox.Show(I18N.GetString("加载访客照片时发成错误！") + "\n" + ex.Message + "\n" + ex.ToString());
                     }
@@ -1483,9 +1489,10 @@ namespace VisitorManagement
             // nothing is printed.
             if (!this.mPrintDocument) return;
             if (string.IsNullOrEmpty(this.mPrintDriveName)) return;//打印机名称为空
+            LocalReport report = null;
             try
             {
-                LocalReport report = GetReport();
+                report = GetReport();
                 PrintHelp ph = new PrintHelp();
                 //查找打印机是否可用
                 string sDrive = string.Empty;
@@ -1504,7 +1511,6 @@ namespace VisitorManagement
                     return;//不存在则跳出方法
                 }
                 bool b = ph.Run(ref report, sDrive, I18N.GetString("访客单"));
-                report.Dispose();
                 ph = null;
                 if (!b)
                 {
@@ -1514,6 +1520,13 @@ namespace VisitorManagement
             catch (Exception ex)
             {
                 MessageBox.Show(I18N.GetString("打印单据失败！") + "\n" + ex.Message);
+            }
+            finally
+            {
+                if (report != null)
+                {
+                    report.Dispose();
+                }
             }
         }
 
@@ -2081,6 +2094,7 @@ namespace VisitorManagement
                 EncoderParameters myEncoderParameters = new EncoderParameters(1);
                 myEncoderParameters.Param[0] = myEncoderParameter;
                 mintBMPNew.Save(memoryStream, myImageCodecInfo, myEncoderParameters);
+                mintBMPNew.Dispose();
 
 
                 // The locked bits are released only after the copy that wraps Scan0 has been
