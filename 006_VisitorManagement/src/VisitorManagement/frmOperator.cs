@@ -87,9 +87,9 @@ namespace VisitorManagement
 
         private void LoadOperatorPermisson()
         {
-            // An OperatorPms of 1 means view only on this screen, so every button that writes is
-            // disabled. An operator with 0 can still open and browse the list.
-            if (CurrentUser.CurUser.OperatorPms == 1)
+            // An OperatorPms below 2 gives no change rights on this screen, so every button that
+            // writes is disabled. An operator with 0 can still open and browse the list.
+            if (CurrentUser.CurUser.OperatorPms < 2)
             {
                 btnAddOperator.Enabled = false;
                 btnDelete.Enabled = false;
