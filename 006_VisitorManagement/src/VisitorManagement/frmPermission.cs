@@ -272,10 +272,9 @@ namespace VisitorManagement
                     // 2 hours, 15 minutes (1440 + 120 + 15).
                     if (model.OpenTimes > 0 && model.PermitTime != null)
                     {
-                        // The difference is a TimeSpan of PermitTime minutes, split below into its
+                        // d is a TimeSpan of PermitTime minutes, split below into its
                         // Days, Hours and Minutes parts.
-                        TimeSpan d = DateTime.Now.AddMinutes(model.PermitTime.Value)
-                            - DateTime.Now;
+                        TimeSpan d = TimeSpan.FromMinutes(model.PermitTime.Value);
                         grdr = new GridRow(equipmentName, timepiece, model.OpenTimes,
                             d.Days.ToString() + I18N.GetString("天") + d.Hours + I18N.GetString("小时") + d.Minutes + I18N.GetString("分钟"));
                     }
@@ -285,8 +284,7 @@ namespace VisitorManagement
                     }
                     else if (model.OpenTimes < 0 && model.PermitTime != null)
                     {
-                        TimeSpan d = DateTime.Now.AddMinutes(model.PermitTime.Value)
-                            - DateTime.Now;
+                        TimeSpan d = TimeSpan.FromMinutes(model.PermitTime.Value);
                         grdr = new GridRow(equipmentName, timepiece, I18N.GetString("无限制"),
                             d.Days.ToString() + I18N.GetString("天") + d.Hours + I18N.GetString("小时") + d.Minutes + I18N.GetString("分钟"));
                     }
@@ -453,9 +451,11 @@ namespace VisitorManagement
                 // Index 1 is 0 days, so this rejects a validity period of 0 days, 0 hours and 0
                 // minutes. The hour and minute combos hold plain values from index 0, so index 0
                 // there means 0.
+                bool added = true;
                 if (cmbDay1.SelectedIndex == 1 && cmbHour1.SelectedIndex == 0 && cmbMin1.SelectedIndex == 0)
                 {
                     MessageBox.Show(I18N.GetString("有效时间设置错误"));
+                    added = false;
                 }
                 else
                 {
@@ -473,6 +473,7 @@ namespace VisitorManagement
                                 cmbTimePiece1.Items[cmbTimePiece1.SelectedIndex].ToString(), -1, null, 1))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             };
                         }
                         else
@@ -482,6 +483,7 @@ namespace VisitorManagement
                                 Convert.ToInt32(cmbOpenTimes1.Text.Trim()), null, 1))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             }
                         }
                     }
@@ -505,6 +507,7 @@ namespace VisitorManagement
                                 -1, date, 1))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             };
                         }
                         else
@@ -514,13 +517,16 @@ namespace VisitorManagement
                                 Convert.ToInt32(cmbOpenTimes1.Text.Trim()), date, 1))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             }
                         }
                     }
                 }
-                // Runs whenever no exception was thrown. That includes when the zero-period check
-                // showed its message and when AddPermission returned false.
-                logBLL.AddPermission(1);
+                // Runs only when the grant was added.
+                if (added)
+                {
+                    logBLL.AddPermission(1);
+                }
             }
             catch (OleDbException)
             {
@@ -548,9 +554,11 @@ namespace VisitorManagement
             }
             try
             {
+                bool added = true;
                 if (cmbDay2.SelectedIndex == 1 && cmbHour2.SelectedIndex == 0 && cmbMin2.SelectedIndex == 0)
                 {
                     MessageBox.Show(I18N.GetString("有效时间设置错误"));
+                    added = false;
                 }
                 else
                 {
@@ -562,6 +570,7 @@ namespace VisitorManagement
                                 cmbTimePiece2.Items[cmbTimePiece2.SelectedIndex].ToString(), -1, null, 2))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             };
                         }
                         else
@@ -571,6 +580,7 @@ namespace VisitorManagement
                                 Convert.ToInt32(cmbOpenTimes2.Text.Trim()), null, 2))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             }
                         }
                     }
@@ -586,6 +596,7 @@ namespace VisitorManagement
                                 -1, date, 2))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             };
                         }
                         else
@@ -595,11 +606,15 @@ namespace VisitorManagement
                                 Convert.ToInt32(cmbOpenTimes2.Text.Trim()), date, 2))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             }
                         }
                     }
                 }
-                logBLL.AddPermission(2);
+                if (added)
+                {
+                    logBLL.AddPermission(2);
+                }
             }
             catch (OleDbException)
             {
@@ -626,9 +641,11 @@ namespace VisitorManagement
             }
             try
             {
+                bool added = true;
                 if (cmbDay3.SelectedIndex == 1 && cmbHour3.SelectedIndex == 0 && cmbMin3.SelectedIndex == 0)
                 {
                     MessageBox.Show(I18N.GetString("有效时间设置错误"));
+                    added = false;
                 }
                 else
                 {
@@ -640,6 +657,7 @@ namespace VisitorManagement
                                 cmbTimePiece3.Items[cmbTimePiece3.SelectedIndex].ToString(), -1, null, 3))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             };
                         }
                         else
@@ -649,6 +667,7 @@ namespace VisitorManagement
                                 Convert.ToInt32(cmbOpenTimes3.Text.Trim()), null, 3))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             }
                         }
                     }
@@ -664,6 +683,7 @@ namespace VisitorManagement
                                 -1, date, 3))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             };
                         }
                         else
@@ -673,11 +693,15 @@ namespace VisitorManagement
                                 Convert.ToInt32(cmbOpenTimes3.Text.Trim()), date, 3))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             }
                         }
                     }
                 }
-                logBLL.AddPermission(3);
+                if (added)
+                {
+                    logBLL.AddPermission(3);
+                }
             }
             catch (OleDbException)
             {
@@ -704,9 +728,11 @@ namespace VisitorManagement
             }
             try
             {
+                bool added = true;
                 if (cmbDay4.SelectedIndex == 1 && cmbHour4.SelectedIndex == 0 && cmbMin4.SelectedIndex == 0)
                 {
                     MessageBox.Show(I18N.GetString("有效时间设置错误"));
+                    added = false;
                 }
                 else
                 {
@@ -718,6 +744,7 @@ namespace VisitorManagement
                                 cmbTimePiece4.Items[cmbTimePiece4.SelectedIndex].ToString(), -1, null, 4))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             };
                         }
                         else
@@ -727,6 +754,7 @@ namespace VisitorManagement
                                 Convert.ToInt32(cmbOpenTimes4.Text.Trim()), null, 4))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             }
                         }
                     }
@@ -742,6 +770,7 @@ namespace VisitorManagement
                                 -1, date, 4))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             };
                         }
                         else
@@ -751,11 +780,15 @@ namespace VisitorManagement
                                 Convert.ToInt32(cmbOpenTimes4.Text.Trim()), date, 4))
                             {
                                 MessageBox.Show(I18N.GetString("添加失败！"));
+                                added = false;
                             }
                         }
                     }
                 }
-                logBLL.AddPermission(4);
+                if (added)
+                {
+                    logBLL.AddPermission(4);
+                }
             }
             catch (OleDbException)
             {
@@ -1148,7 +1181,7 @@ namespace VisitorManagement
             }
             catch (Exception ex)
             {
-                MessageBox.Show(I18N.GetString("发生未知错误。\r\n错误信息：" + ex.Message));
+                MessageBox.Show(I18N.GetString("发生未知错误。\r\n错误信息：") + ex.Message);
             }
 
             LoadPermissionData();
@@ -1223,7 +1256,7 @@ namespace VisitorManagement
             {
                 this.btnExit_Click(null, null);
             }
-            if (e.KeyCode == Keys.Enter)
+            if (e.KeyCode == Keys.Enter && this.btnSave.Enabled)
             {
                 SaveTeamName();
             }
