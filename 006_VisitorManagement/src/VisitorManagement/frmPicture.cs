@@ -134,9 +134,15 @@ namespace VisitorManagement
             Model.Visitor oV = bll.GetVisitorByID(oTimes.VisitorID);
 
             // Both pictures are hidden first and shown again below only when an image was loaded.
-            // Stale images from a previous visit are cleared in the else branches.
+            // Stale images from a previous visit are released here before the new ones are loaded.
             picCardPhoto.Visible = false;
             picPersonal.Visible = false;
+            Image oldPersonal = picPersonal.Image;
+            Image oldCard = picCardPhoto.Image;
+            picPersonal.Image = null;
+            picCardPhoto.Image = null;
+            if (oldPersonal != null) oldPersonal.Dispose();
+            if (oldCard != null && oldCard != oldPersonal) oldCard.Dispose();
             //重新设置Label的可见性
             SetLable(oTimes, oV);
             string filename = PictureUtil.FindPicture(oTimes.VisitTime, 2);
