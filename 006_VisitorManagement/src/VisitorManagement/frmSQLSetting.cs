@@ -182,6 +182,7 @@ namespace VisitorManagement
                         {
                             MessageBox.Show(I18N.GetString("请输入数据库名称"), I18N.GetString("参数"));
                             this.Invoke(new LabConTextDelegate(ChangeLabConText), "");
+                            return;
                         }
                         else
                         {
@@ -219,7 +220,7 @@ namespace VisitorManagement
                         {
                             MessageBox.Show(I18N.GetString("无法连接数据源，请查看数据库服务器是否开启！"), "连接失败");
                         }
-                        else if (ee.Message.IndexOf("登录失败") > 0)
+                        else if (ee.Message.IndexOf("登录失败") >= 0)
                         {
                             MessageBox.Show(I18N.GetString("SQL数据库连接用户名或密码错误，请核对后重试！") + "\n " + ee.Message, I18N.GetString("登录失败"));
                         }
@@ -243,6 +244,7 @@ namespace VisitorManagement
                     {
                         MessageBox.Show(I18N.GetString("请输入数据库名称"), I18N.GetString("参数"));
                         this.Invoke(new LabConTextDelegate(ChangeLabConText), "");
+                        return;
                     }
                     else
                     {
@@ -273,7 +275,7 @@ namespace VisitorManagement
                     {
                         MessageBox.Show(I18N.GetString("无法连接数据源，请查看数据库服务器是否开启！"), I18N.GetString("连接失败"));
                     }
-                    else if (ee.Message.IndexOf(I18N.GetString("登录失败")) > 0)
+                    else if (ee.Message.IndexOf(I18N.GetString("登录失败")) >= 0)
                     {
                         MessageBox.Show(I18N.GetString("SQL数据库连接用户名或密码错误，请核对后重试！") + "\n " + ee.Message, I18N.GetString("登录失败"));
                     }
@@ -321,7 +323,7 @@ namespace VisitorManagement
         /// </summary>
         private void frmSQLSetting_KeyDown(object sender, KeyEventArgs e)
         {
-            if (e.KeyCode == Keys.Return)
+            if (e.KeyCode == Keys.Return && btnCon.Enabled)
             {
                 btnCon_Click(null, null);
             }
