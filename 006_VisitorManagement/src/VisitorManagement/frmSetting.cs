@@ -469,6 +469,10 @@ namespace VisitorManagement
                 MessageBox.Show(I18N.GetString("请选择备份路径。"), I18N.GetString("提示"));
                 return;
             }
+            if (sgReaderLockCard.Visible && sButICCheckUse.Value && !CheckICPWD(TxtICCheckSectionPWD.Text))
+            {
+                return;
+            }
             SystemLogBLL systemLogBll = new SystemLogBLL();
             systemLogBll.SetSystem();
             //卡片张数
@@ -656,16 +660,15 @@ namespace VisitorManagement
 
         /// <summary>
         /// This handler is shared by the form and several controls: Escape acts like Exit and Enter
-        /// acts like Save. Because of that, Enter goes through the same permission-free path even
-        /// when btnSave is disabled.
+        /// acts like Save. Each key only acts while the matching button is enabled.
         /// </summary>
         private void cmbDay_KeyDown(object sender, KeyEventArgs e)
         {
-            if (e.KeyCode == Keys.Escape)
+            if (e.KeyCode == Keys.Escape && btnExit.Enabled)
             {
                 btnExit_Click(null, null);
             }
-            if (e.KeyCode == Keys.Enter)
+            if (e.KeyCode == Keys.Enter && btnSave.Enabled)
             {
                 btnSave_Click(null, null);
             }
