@@ -325,7 +325,7 @@ namespace VisitorManagement
                             if (row2.Cells[0].Value.ToString().IndexOf(txtCardID.Text.Trim()) >= 0)
                             {
                                 row2.Visible = true;
-                                have = true;
+                                have = have || !isShow;
                             }
                             else
                             {
@@ -341,7 +341,7 @@ namespace VisitorManagement
                             // Cell 3 of a card row is the leave time. AddCardsPanelToRow writes an
                             // empty string when LeaveTime has no value, so an empty cell means the
                             // card has not been returned.
-                            if (string.IsNullOrEmpty(row2.Cells[3].Value.ToString()))
+                            if (string.IsNullOrEmpty(row2.Cells[3].Value.ToString()) && (isEmpty || row2.Cells[0].Value.ToString().IndexOf(txtCardID.Text.Trim()) >= 0))
                             {
                                 row2.Visible = true;
                                 have = true;
@@ -387,6 +387,7 @@ namespace VisitorManagement
                 btnSearch.Enabled = false;
                 // The grid is cleared before reloading so no rows from an earlier query remain.
                 this.sgRecord.PrimaryGrid.Rows.Clear();
+                listSearch.Clear();
                 DateTime dtBegin = new DateTime();
                 DateTime dtEnd = new DateTime();
 
@@ -525,6 +526,8 @@ namespace VisitorManagement
             // The old height is kept so the labels and pictures below can be moved by the change
             // in height.
             int heigth = pictureCard.Height;
+            Image oldCardImage = pictureCard.Image;
+            Image oldPersonImage = picturePersonel.Image;
             if (File.Exists(card))
             {
                 pictureCard.Image = MainBLL.GetImageOnFile(card);
@@ -574,6 +577,10 @@ namespace VisitorManagement
 
             }
 
+            if (oldCardImage != null && oldCardImage != pictureCard.Image)
+                oldCardImage.Dispose();
+            if (oldPersonImage != null && oldPersonImage != picturePersonel.Image)
+                oldPersonImage.Dispose();
         }
 
         /// <summary>
@@ -746,6 +753,9 @@ namespace VisitorManagement
 
             // The end date is set to tomorrow so that visits made today fall inside the range.
             dateTimeDayEnd.Value = DateTime.Now.AddDays(1);
+
+            dateTimeMinBegin.IsEmpty = true;
+            dateTimeMinEnd.IsEmpty = true;
         }
 
         /// <summary>
@@ -835,6 +845,11 @@ namespace VisitorManagement
             GridRow row =(GridRow) selectRows[0];
             // A selected card row carries no tag, so vt is null in that case.
             VisitTimes vt = (VisitTimes)row.Tag;
+            if (vt == null)
+            {
+                MessageBox.Show(I18N.GetString("请选中需要修改的行！"));
+                return;
+            }
             FrmVisitorInfo frm = new FrmVisitorInfo(bll.GetVisitorByAutoID(vt.VisitorID));
             frm.SetInfo(vt);
             frm.ShowDialog();
