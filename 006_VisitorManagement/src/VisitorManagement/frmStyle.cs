@@ -52,8 +52,11 @@ namespace VisitorManagement
         /// <param name="e">事件参数.</param>
         private void frmStyle_MouseDown(object sender, MouseEventArgs e)
         {
-            // The offset is reset on every button, but only a left press starts a drag.
-            this.formPoint = new Point();
+            // The offset is reset on any press made while no drag is active, but only a left press starts a drag.
+            if (!this.formMove)
+            {
+                this.formPoint = new Point();
+            }
             if (e.Button == MouseButtons.Left)
             {
                 // e.X and e.Y are relative to the control that raised the event, so the offset
