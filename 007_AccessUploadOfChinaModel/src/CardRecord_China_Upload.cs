@@ -8,6 +8,7 @@ namespace AccessUploadOfChina.Model
     public class CardRecord_China_Upload
     {
         [Key]
+        [Required]
         public long CardRecordID { get; set; }
         public int UploadState { get; set; }
         public string AsncyCode { get; set; }
