@@ -7,7 +7,7 @@ namespace AccessUploadOfChina.Model
     /// </summary>
     public class Department_China_Upload
     {
-        [Key]
+        [Key, Required]
         public int DepartmentID { get; set; }
         public int UploadState { get; set; }
         /// <summary>
