@@ -43,8 +43,8 @@ namespace AccessUploadOfChina.Utility
                 StringBuilder sb = new StringBuilder();
                 if (needCutLineCreount > 0)
                 {
-                    // Skips the oldest lines at the top of the file and keeps the newest tail.
-                    for (int i = needCutLineCreount; i < allLine.Length; i++)
+                    // Keeps the newest lines at the top of the file and drops the oldest tail.
+                    for (int i = 0; i < allLine.Length - needCutLineCreount; i++)
                     {
                         sb.AppendLine(allLine[i]);
                     }
