@@ -74,9 +74,9 @@ namespace AccessUploadOfChina.Service
         /// <returns></returns>
         public List<Model.Personnel_China_Upload> GetExit()
         {
-            // The T4 IS NULL test keeps resigned people (state 6) who have no swipe with an upload
-            // row; a person with several such swipes appears once per row.
-            string sql2005 = @"SELECT * FROM Personnel_China_Upload AS T1 LEFT JOIN Department_China_Upload AS T2 ON T1.DepartmentID=T2.DepartmentID LEFT JOIN CardRecord AS T3 ON T1.PersonnelID=T3.PersonnelID LEFT JOIN CardRecord_China_Upload AS T4 ON T3.CardRecordID=T4.CardRecordID WHERE T1.UploadState=6 AND T2.Selected=1 AND T4.CardRecordID IS NULL";
+            // Resigned people (state 6) with no swipe, or with a swipe that has no upload row; each
+            // person appears once.
+            string sql2005 = @"SELECT * FROM Personnel_China_Upload AS T1 LEFT JOIN Department_China_Upload AS T2 ON T1.DepartmentID=T2.DepartmentID WHERE T1.UploadState=6 AND T2.Selected=1 AND (NOT EXISTS (SELECT 1 FROM CardRecord AS T3 WHERE T3.PersonnelID=T1.PersonnelID) OR EXISTS (SELECT 1 FROM CardRecord AS T3 LEFT JOIN CardRecord_China_Upload AS T4 ON T3.CardRecordID=T4.CardRecordID WHERE T3.PersonnelID=T1.PersonnelID AND T4.CardRecordID IS NULL))";
             return dal.Query<Model.Personnel_China_Upload>(sql2005).ToList();
         }
 
