@@ -13,9 +13,9 @@ namespace AccessUploadOfChina.Service
         }
         public List<MdsPerson> GetPayroll()
         {
-            // T1 is joined to itself on PersonnelID, so a person with n payroll rows returns n
-            // squared rows.
-            string sql2005 = @"SELECT T3.PersonnelID,T3.DefineFields FROM Payroll_Realname_System AS T1 LEFT JOIN Payroll_Realname_System AS T2 ON T1.PersonnelID=T2.PersonnelID LEFT JOIN PersonnelExtend2 AS T3 ON T2.PersonnelID=T3.PersonnelID WHERE T1.isUpload='0' AND T1.isCheck='1';";
+            // T1 is joined directly to PersonnelExtend2 on PersonnelID, one result per
+            // matching payroll row.
+            string sql2005 = @"SELECT T3.PersonnelID,T3.DefineFields FROM Payroll_Realname_System AS T1 LEFT JOIN PersonnelExtend2 AS T3 ON T1.PersonnelID=T3.PersonnelID WHERE T1.isUpload='0' AND T1.isCheck='1';";
             return dal.Query(sql2005).ToList();
         }
     }
