@@ -35,9 +35,10 @@ namespace AccessUploadOfChina.Service
                 if (dt.Rows.Count > 0)
                 {
                     m.SystemKey = dt.Rows[0]["SystemKey"].ToString();
-                    // This assumes SystemValue comes back as a non-null byte array. With no
+                    // A NULL SystemValue leaves the value unset. With no
                     // matching row, the model is returned with its properties unset.
-                    m.SystemValue = BytesToString((byte[])dt.Rows[0]["SystemValue"]);
+                    if (!Convert.IsDBNull(dt.Rows[0]["SystemValue"]))
+                        m.SystemValue = BytesToString((byte[])dt.Rows[0]["SystemValue"]);
                 }
                 return m;
             }
@@ -94,7 +95,7 @@ namespace AccessUploadOfChina.Service
                     list.Add(new Model.SystemInfo()
                     {
                         SystemKey = row["SystemKey"].ToString(),
-                        SystemValue = BytesToString((byte[])row["SystemValue"])
+                        SystemValue = Convert.IsDBNull(row["SystemValue"]) ? null : BytesToString((byte[])row["SystemValue"])
                     });
                 }
                 return list;
