@@ -173,6 +173,7 @@ namespace AccessUploadOfChina.View
                 }
 
                 _Runing = true;
+                _Stoped = false;
                 btnUpload.Text = _StrStop;
                 txtAppId.Enabled = false;
                 txtAppsecret.Enabled = false;
@@ -324,7 +325,7 @@ namespace AccessUploadOfChina.View
                         var asyncApi = FromJson<ApiResult<AsyncResponse>>(asyncStr);
                         if (asyncApi != null)
                         {
-                            if (asyncApi.Data.Status == "20")
+                            if (asyncApi.Data?.Status == "20")
                             {
                                 //添加施工单位成功
                                 return true;
@@ -535,7 +536,7 @@ namespace AccessUploadOfChina.View
             if (result.StatusCode == "200")
             {
                 var apiResult = FromJson<ApiResult<TeamQuery>>(result.HttpBody);
-                var teams = apiResult.Data.Rows.Where(o => { return o.TeamName == teamName; });
+                var teams = apiResult?.Data?.Rows?.Where(o => { return o.TeamName == teamName; });
                 if (teams == null) { return null; }
                 return teams.FirstOrDefault();
             }
@@ -553,6 +554,7 @@ namespace AccessUploadOfChina.View
         private bool ProcessTeamSysNo(Department_China_Upload d)
         {
             var teamSysNo = GetTeamSysNo(d.AsncyCode);
+            if (teamSysNo == null) { return false; }
             if (teamSysNo.Status == "20")
             {
                 var teamNum = this.FromJson<Department_China_Upload>(teamSysNo.Result);
@@ -568,7 +570,7 @@ namespace AccessUploadOfChina.View
                 if (teamSysNo.Result.Contains("班组已存在!"))
                 {
                     var result = CloudData.TeamQuery(1, 10, d.DeptName);
-                    if (result.Data != null)
+                    if (result.Data != null && result.Data.Any())
                     {
                         d.TeamSysNo = result.Data[0].TeamSysNo;
                         d.UploadState = -7;
@@ -580,7 +582,7 @@ namespace AccessUploadOfChina.View
             else if (teamSysNo.Status == "0")
             {
                 var result = CloudData.TeamQuery(1, 10, d.DeptName);
-                if (result.Data != null)
+                if (result.Data != null && result.Data.Any())
                 {
                     d.TeamSysNo = result.Data[0].TeamSysNo;
                     d.UploadState = -7;
@@ -610,7 +612,7 @@ namespace AccessUploadOfChina.View
         private AsyncResponse GetTeamSysNo(string asncyCode)
         {
             var asyncResult = AsyncInterface(asncyCode);
-            var apiResult = this.FromJson<ApiResult<AsyncResponse>>(asyncResult).Data;
+            var apiResult = this.FromJson<ApiResult<AsyncResponse>>(asyncResult)?.Data;
             return apiResult;
         }
         #endregion
@@ -708,6 +710,7 @@ namespace AccessUploadOfChina.View
                                     {
                                         model.UploadState = 3; OpeCur.BLLSession.Personnel_China_Upload.Modify(model, new string[] { "UploadState", "AsncyCode" });
                                         ShowLog("提交人员【" + p.PName?.TrimEnd() + "】信息成功", null, false);
+                                        addCount++;
                                         break;
                                     }
                                     if (apiResult.Data.Result.Contains("项目中已存在身份证为"))
@@ -882,7 +885,9 @@ namespace AccessUploadOfChina.View
                                 }
                                 else
                                 {
+                                    tip = asyncResult.Data.Result;
                                     ShowLog("错误：" + tip, Color.Red, false);
+                                    AppendError(p.PersonnelID, p.PName, null, tip);
                                 }
                             }
                         }
@@ -1037,7 +1042,7 @@ namespace AccessUploadOfChina.View
                         {
                             OpeCur.BLLSession.Personnel_China_Upload.Delete(p);
                         }
-                        if (entryAsyn.Data.Result.Contains("已经退场不能重复退场") || entryAsyn.Data.Result.Contains("或未找到该工人"))
+                        if (entryAsyn?.Data?.Result?.Contains("已经退场不能重复退场") == true || entryAsyn?.Data?.Result?.Contains("或未找到该工人") == true)
                         {
                             OpeCur.BLLSession.Personnel_China_Upload.Modify(new Personnel_China_Upload()
                             {
@@ -1061,7 +1066,7 @@ namespace AccessUploadOfChina.View
             var asyncResult = this.FromJson<ApiResult<AsyncResponse>>(asyncApi);
             if (asyncResult != null)
             {
-                if (asyncResult.Data.Status == "20" || asyncResult.Data?.Result?.Contains("已经进场不能重复进场") == true)
+                if (asyncResult.Data?.Status == "20" || asyncResult.Data?.Result?.Contains("已经进场不能重复进场") == true)
                 {
                     return -3;
                 }
@@ -1207,7 +1212,7 @@ namespace AccessUploadOfChina.View
                 var asyncResult = this.FromJson<ApiResult<AsyncResponse>>(asyncApi);
                 if (dept.UploadState == -7)
                 {
-                    OpeCur.BLLSession.Department_China_Upload.Modify(new Department_China_Upload { DepartmentID = dept.DepartmentID, AsncyCode = string.Empty, UploadState = -dept.UploadState }, new string[] { "AsncyCode", "UploadState" });
+                    OpeCur.BLLSession.Department_China_Upload.Modify(new Department_China_Upload { DepartmentID = dept.DepartmentID, AsncyCode = string.Empty, UploadState = dept.UploadState }, new string[] { "AsncyCode", "UploadState" });
                     continue;
                 }
                 if (asyncResult != null)
@@ -1440,7 +1445,7 @@ namespace AccessUploadOfChina.View
                     continue;
                 }
                 var attachList = new List<Attachments>();
-                if (string.IsNullOrEmpty(per.FileBase64_1.Trim())) { continue; }
+                if (string.IsNullOrEmpty(per.FileBase64_1?.Trim())) { continue; }
                 if (!string.IsNullOrEmpty(per.FileBase64_1?.Trim()))
                 {
                     var contractType = string.Empty;
@@ -1631,7 +1636,7 @@ namespace AccessUploadOfChina.View
                                     var asyncResult = this.FromJson<ApiResult<AsyncResponse>>(asyncStr);
                                     if (asyncResult != null)
                                     {
-                                        if (asyncResult.Data.Status == "20")
+                                        if (asyncResult.Data?.Status == "20")
                                         {
                                             personnel_China_Upload.PayrollUpload = -1;
                                             OpeCur.BLLSession.Personnel_China_Upload.Modify(personnel_China_Upload, new string[] { "PayrollUpload" });
@@ -1641,7 +1646,7 @@ namespace AccessUploadOfChina.View
                                             count++;
                                             break;
                                         }
-                                        if (asyncResult.Data.Status == "0" && trys < 2)
+                                        if (asyncResult.Data?.Status == "0" && trys < 2)
                                         {
                                             ShowLog("工资上传：等待平台处理", Color.Red, false);
                                         }
@@ -1720,6 +1725,10 @@ namespace AccessUploadOfChina.View
             var builders = CloudData.QueryBuilder(1, 10)?.Data;
             if (builders != null && builders.Count > 0)
             {
+                this.RunOnUIThread(new Action(() =>
+                {
+                    cmbProjects.Items.Clear();
+                }));
                 foreach (var pro in builders)
                 {
                     this.RunOnUIThread(new Action(() =>
@@ -1861,15 +1870,25 @@ namespace AccessUploadOfChina.View
                         }));
                     }
                 }
-                catch (Exception)
+                catch (Exception ex)
                 {
+                    Helper.Utility.LogText.AppendLine("异常：" + ex.Message + " " + ex.ToString());
+                    Helper.Utility.SaveLog();
                     RunOnUIThread(new Action(() =>
                     {
+                        labCorpInfo.Text = "加载项目信息失败";
                         txtAppId.Enabled = true;
                         txtAppsecret.Enabled = true;
                         btnUpload.Enabled = true;
                         btnSetInfo.Enabled = true;
                         btnSelectDept.Enabled = true;
+                        cmbSleep.Enabled = true;
+                        this.chkAutoLogin.Enabled = true;
+                        this.chkAutoUpload.Enabled = true;
+                        cmbProjects.Enabled = true;
+                        btnQueryCloud.Enabled = true;
+                        btnLoadProjectInfo.Visible = true;
+                        btnLoadProjectInfo.Enabled = true;
                     }));
                 }
                 finally
@@ -2068,6 +2087,8 @@ namespace AccessUploadOfChina.View
                         dgvXUploadInfo.Columns[3].Width = 177;
                     });
                 }
+                RunOnUIThread(() =>
+                {
                 if (source.Rows.Count < 4)
                 {
                     var num = 4 - source.Rows.Count;
@@ -2104,6 +2125,7 @@ namespace AccessUploadOfChina.View
                     source.Rows[3][2] = cardFinish;
                     source.Rows[3][3] = cardAddUploading;
                 }
+                });
             }
             catch (Exception ex)
             {
