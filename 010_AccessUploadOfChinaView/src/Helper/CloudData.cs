@@ -107,14 +107,14 @@ namespace AccessUploadOfChina.View.Helper
             WebUtils webUtils = GetWebUnils();
             webUtils.TimeOut = 5000;
             webUtils.TimeOut += 5000;
-            return Request<ProjectWorkerUpdate>(new
+            return Request<ProjectWorkerUpdate>(Utility.ToJson(new
             {
                 pageIndex = pageIndex - 1,
                 pageSize = pageSize,
                 appId = Utility.AppId,
                 teamSysNo = teamSysNo,
                 idCardNumber = string.IsNullOrEmpty(idCard) ? string.Empty : Utility.AESEncrypt(idCard, Utility.Appsecret)
-            }, "ProjectWorker.Query");
+            }), "ProjectWorker.Query", webUtils.TimeOut);
         }
         #endregion
 
@@ -170,9 +170,9 @@ namespace AccessUploadOfChina.View.Helper
             var request = GetRequestParameter("Payroll.Query", json);
             var dict = EntityToDictionary(request);
             HttpResult res = webUtils.DoPost(Utility.Url, dict);
-            JObject jObject = JsonConvert.DeserializeObject(res.HttpBody) as JObject;
             if (res.StatusCode == "200")
             {
+                JObject jObject = JsonConvert.DeserializeObject(res.HttpBody) as JObject;
                 if (jObject["code"].ToString() == "0")
                 {
                     QueryResult<PayrollInfo> queryResult = new QueryResult<PayrollInfo>();
@@ -251,14 +251,18 @@ namespace AccessUploadOfChina.View.Helper
         }
         private static QueryResult<T> Request<T>(string json, string apiParameter)
         {
+            return Request<T>(json, apiParameter, 0);
+        }
+        private static QueryResult<T> Request<T>(string json, string apiParameter, int minTimeOut)
+        {
             WebUtils webUtils = GetWebUnils();
-            webUtils.TimeOut = _Timeout;
+            webUtils.TimeOut = Math.Max(_Timeout, minTimeOut);
             var request = GetRequestParameter(apiParameter, json);
             var dict = EntityToDictionary(request);
             HttpResult res = webUtils.DoPost(Utility.Url, dict);
-            JObject jObject = JsonConvert.DeserializeObject(res.HttpBody) as JObject;
             if (res.StatusCode == "200")
             {
+                JObject jObject = JsonConvert.DeserializeObject(res.HttpBody) as JObject;
                 if (jObject["code"].ToString() == "0")
                 {
                     return GetResultData<T>(jObject);
@@ -270,7 +274,7 @@ namespace AccessUploadOfChina.View.Helper
             }
             else if (res.StatusCode == "Timeout")
             {
-                _Timeout += webUtils.TimeOut + 3000;
+                _Timeout += 3000;
             }
             Utility.LogText.AppendLine("HttpResponse\r\n API:" + apiParameter + " HttpCode:" + res.StatusCode + " HttpBody:" + res.HttpBody);
             return new QueryResult<T>();
