@@ -172,7 +172,10 @@ namespace AccessUploadOfChina.View.Helper
                 oneCardSubKey = rsKey.OpenSubKey(regPathOC);
             }
             if (oneCardSubKey == null) { return null; }
-            return oneCardSubKey.GetValue("Inno Setup: App Path") as string;
+            using (oneCardSubKey)
+            {
+                return oneCardSubKey.GetValue("Inno Setup: App Path") as string;
+            }
         }
         /// <summary>
         /// 获取人员详情数据
@@ -182,6 +185,7 @@ namespace AccessUploadOfChina.View.Helper
         public static PersonnelExtend GetPersonnelExtendData(int id)
         {
             string OneCardInstallPath = GetOneCardInstallPath();
+            if (OneCardInstallPath == null) { return null; }
             var filePath = Path.Combine(OneCardInstallPath, string.Format("PersonnelDetail\\{0}.xml", id));
             if (File.Exists(filePath))
             {
@@ -391,13 +395,29 @@ namespace AccessUploadOfChina.View.Helper
         {
             ProcessStartInfo procInfo = new ProcessStartInfo();
             procInfo.FileName = Application.ExecutablePath;
-            procInfo.Arguments = string.Join(" ", args);
+            procInfo.Arguments = string.Join(" ", args.Select(QuoteArgument));
             procInfo.Verb = "runas";
             try
             {
                 System.Diagnostics.Process.Start(procInfo);
             }
             catch { }
+        }
+
+        private static string QuoteArgument(string arg)
+        {
+            var sb = new StringBuilder("\"");
+            int backslashes = 0;
+            foreach (char c in arg)
+            {
+                if (c == '\\') { backslashes++; continue; }
+                if (c == '"') { sb.Append('\\', backslashes * 2 + 1); }
+                else { sb.Append('\\', backslashes); }
+                backslashes = 0;
+                sb.Append(c);
+            }
+            sb.Append('\\', backslashes * 2);
+            return sb.Append('"').ToString();
         }
 
         public static long VersionNumberToInt64(string verNum)
