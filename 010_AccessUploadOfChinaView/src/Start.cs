@@ -190,7 +190,7 @@ namespace AccessUploadOfChina.View
 
                     if (ScriptFailCount > 0)
                     {
-                        if (dbverInfo != null || currentVer >= 43590)
+                        if (dbverInfo != null && currentVer >= 43590)
                         {
                             checkMessage += "执行更新数据库结构脚本错误，请反馈给我们";
                             Helper.Utility.SaveLog();
