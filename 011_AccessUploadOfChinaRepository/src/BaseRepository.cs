@@ -240,6 +240,9 @@ namespace AccessUploadOfChina.Repository
         {
             var type = typeof(TEntity);
             var modelSql = this.GetUpdateSQLModel(type, updateField);
+            // Field placeholders are left unquoted so that each value carries its own quotes or NULL.
+            for (int i = 0; updateField != null && i < updateField.Length; i++)
+                modelSql = modelSql.Replace("='{" + i + "}'", "={" + i + "}");
 
             Dictionary<string, string> keyNames = this.GetKeyNames(type);
             StringBuilder sbSql = new StringBuilder();
@@ -250,7 +253,7 @@ namespace AccessUploadOfChina.Repository
                 foreach (var field in updateField)
                 {
                     var property = type.GetProperty(field);
-                    // Booleans are written as 1 or 0 so that the quoted literal converts to a bit
+                    // Booleans are written as 1 or 0 so that they convert to a bit
                     // column.
                     if (property.PropertyType == typeof(bool))
                     {
@@ -259,9 +262,8 @@ namespace AccessUploadOfChina.Repository
                     else
                     {
                         // Values go into quoted literals through ToString, so their text must be
-                        // in a form SQL Server can convert; null becomes an empty literal, not
-                        // NULL.
-                        columnValue.Add(EscapeSqlValue(property.GetValue(item, null) == null ? null : property.GetValue(item, null).ToString()));
+                        // in a form SQL Server can convert; null is written as NULL.
+                        columnValue.Add(property.GetValue(item, null) == null ? "NULL" : "'" + EscapeSqlValue(property.GetValue(item, null).ToString()) + "'");
                     }
                 }
                 // Key values follow the field values, matching the placeholder numbering in
@@ -275,6 +277,8 @@ namespace AccessUploadOfChina.Repository
                 sbSql.AppendFormat(modelSql, columnValue.ToArray());
                 sbSql.AppendLine();
             }
+            if (sbSql.Length == 0)
+                return 0;
             int result;
             using (SqlConnection conn = new SqlConnection(ConnectionStr))
             {
