@@ -57,7 +57,9 @@ Public Class FrmDialogTemplet
                     lblTitleMenu.Text = value
                 End If
                 '宽度
-                titWidth = lblTitleMenu.CreateGraphics.MeasureString(value, lblTitleMenu.Font).Width + 20
+                Using g As Graphics = lblTitleMenu.CreateGraphics()
+                    titWidth = g.MeasureString(value, lblTitleMenu.Font).Width + 20
+                End Using
                 If titWidth < dbWidth Then
                     titWidth = dbWidth
                 ElseIf titWidth > maxWidth Then
