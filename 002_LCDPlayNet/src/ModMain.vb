@@ -58,6 +58,7 @@ Module ModMain
         ModPublic.UserEncoding = gEncoding
 
         gLanguageXML = GetLanguageXML("Enum")
+        If gLanguageXML Is Nothing Then Return False
 
         gSkinPath = IO.Path.Combine(Application.StartupPath, lXML.GetValue("Skin", "Skin"))
         mDateFormat = gLanguageXML.GetValue("DateFormat", "")
@@ -161,6 +162,11 @@ Module ModMain
 
         If lBuilder.Length > lMax Then
             lBuilder.Length = lMax
+            Dim lq = 0
+            Do While lq < lBuilder.Length AndAlso lBuilder(lBuilder.Length - 1 - lq) = "'"c
+                lq += 1
+            Loop
+            If lq Mod 2 = 1 Then lBuilder.Length -= 1
         End If
 
         Return lBuilder.ToString()
@@ -185,6 +191,9 @@ Module ModMain
             Dim l As Byte() = New Byte(t.MaxLength - 1) {}
             Array.Copy(lByte, l, t.MaxLength)
             sTxt = gEncoding.GetString(l)
+            If sTxt.Length > 0 AndAlso Not t.Text.StartsWith(sTxt, StringComparison.Ordinal) Then
+                sTxt = sTxt.Substring(0, sTxt.Length - 1)
+            End If
             t.Text = sTxt
             t.SelectionStart = t.MaxLength
         End If
