@@ -43,9 +43,10 @@ Public Class SqlServer
     End Sub
 
     ''' <summary>
-    ''' Only drops the reference and does not close the connection; call DBClose first.
+    ''' Closes the connection and drops the reference.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        If mSqlCon IsNot Nothing Then mSqlCon.Dispose()
         mSqlCon = Nothing
     End Sub
 
@@ -130,6 +131,7 @@ Public Class SqlServer
                 mDatabaseName = lDatabaseName
                 Dim lMasterQueryPath As String = String.Format(mSQLConnStr, "master")
                 Dim lCheckDataBaseURL As String = "SELECT name FROM master.dbo.sysdatabases WHERE name=@DatabaseName;"
+                If mSqlCon IsNot Nothing Then mSqlCon.Close()
                 mSqlCon = New SqlConnection(lMasterQueryPath)
 
 
@@ -183,7 +185,12 @@ Public Class SqlServer
 
                     If lExistDB = True Then
                         mSqlCon.ConnectionString = String.Format(mSQLConnStr, mDatabaseName)
-                        mSqlCon.Open()
+                        Try
+                            mSqlCon.Open()
+                        Catch ex As Exception
+                            mErr = 4
+                            Return False
+                        End Try
                         '写配置文件 
 
                         If mSqlCon.State = ConnectionState.Open Then
@@ -334,6 +341,14 @@ Public Class SqlServer
 
             Return True
         Catch ex As Exception
+            Try
+                If mSqlCon IsNot Nothing Then
+                    mSqlCon.Close()
+                    mSqlCon.ConnectionString = String.Format(mSQLConnStr, mDatabaseName)
+                    mSqlCon.Open()
+                End If
+            Catch
+            End Try
             Return False
 
         End Try
