@@ -159,6 +159,7 @@ Partial Class frmLCDMain
                 found = True
             End If
         Next
+        installedFonts.Dispose()
         If Not found Then
             Dim fontName As String = "Digital dream Fat Narrow"
             Dim fontFileName As String = "Digital dream Fat Narrow.ttf"
@@ -174,7 +175,7 @@ Partial Class frmLCDMain
         context.FontFileName = fontFileName
         context.FontFamilyName = fontName
         Dim result As Boolean
-        Dim fontsDir As String = "C:\windows\fonts"
+        Dim fontsDir As String = Environment.GetFolderPath(Environment.SpecialFolder.Fonts)
         context.MessageCode = 29
         context.WindowHandle = 65535
         context.FontFilePath = fontsDir & "\" & context.FontFileName
