@@ -273,6 +273,14 @@ Public Class frmLogin
         End If
     End Sub
 
+    Private Sub bgwConnectDB_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwConnectDB.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            ShowTip(String.Empty, Color.Red)
+            MsgBox(mXML.GetValue("ConnDBErr", "") & vbCrLf & e.Error.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, gLanguageXML.GetValue("MsgErr", ""))
+            SetFormEnabled(True, False)
+        End If
+    End Sub
+
     Sub GetSQLServerVersion(ByRef sSQLType As Long, ByRef sSQLVer As String)
         '获取数据库版本
         Dim TempDBVersion As Object
