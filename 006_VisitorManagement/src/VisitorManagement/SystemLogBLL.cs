@@ -123,8 +123,10 @@ namespace VisitorManagement
                     SystemLog systemLog = VisitorHelper.GetSystemLogByReader(dr);
                     list.Add(systemLog);
                 }
+                dr.Close();
                 return list.ToArray();
             }
+            dr.Close();
             return null;
         }
 
