@@ -112,9 +112,12 @@ namespace VisitorManagement
         private static int[] CountsByTeam(OleDbDataReader dr)
         {
             int[] counts = new int[new PermissionBLL().GetTeamName().Length];
-            while (dr.Read())
+            using (dr)
             {
-                counts[Convert.ToInt32(dr[0]) - 1] = Convert.ToInt32(dr[1]);
+                while (dr.Read())
+                {
+                    counts[Convert.ToInt32(dr[0]) - 1] = Convert.ToInt32(dr[1]);
+                }
             }
             return counts;
         }
