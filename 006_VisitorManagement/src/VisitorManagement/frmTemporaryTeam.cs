@@ -189,10 +189,12 @@ namespace VisitorManagement
             }
             try
             {
+                bool added = true;
                 //有效期的设置方式不同
                 if (cmbDay1.SelectedIndex == 1 && cmbHour1.SelectedIndex == 0 && cmbMin1.SelectedIndex == 0)
                 {
                     System.Windows.Forms.MessageBox.Show(TOOL.I18N.GetString("有效时间设置错误"));
+                    added = false;
                 }
                 else if (cmbDay1.Text == TOOL.I18N.GetString("无限制"))
                 {
@@ -205,6 +207,7 @@ namespace VisitorManagement
                         null, 5))
                         {
                             System.Windows.Forms.MessageBox.Show(TOOL.I18N.GetString("添加失败！"));
+                            added = false;
                         }
                     }
                     else
@@ -215,6 +218,7 @@ namespace VisitorManagement
                         null, 5))
                         {
                             System.Windows.Forms.MessageBox.Show(TOOL.I18N.GetString("添加失败！"));
+                            added = false;
                         }
                     }
                 }
@@ -238,6 +242,7 @@ namespace VisitorManagement
                     dt, 5))
                         {
                             System.Windows.Forms.MessageBox.Show(TOOL.I18N.GetString("添加失败！"));
+                            added = false;
                         }
                     }
                     else
@@ -248,11 +253,15 @@ namespace VisitorManagement
                         dt, 5))
                         {
                             System.Windows.Forms.MessageBox.Show(TOOL.I18N.GetString("添加失败！"));
+                            added = false;
                         }
                     }
                 }
-                // The log call runs even when AddPermission returned false.
-                logBLL.AddPermission(1);
+                // Runs only when the grant was added.
+                if (added)
+                {
+                    logBLL.AddPermission(1);
+                }
             }
             catch (System.Data.OleDb.OleDbException x)
             {
