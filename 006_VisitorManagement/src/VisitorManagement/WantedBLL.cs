@@ -248,8 +248,9 @@ namespace VisitorManagement
         internal bool JudgeVisibleByNameAndIDCard(GridRow row, string name, string idNumber, string adress)
         {
             bool flag = true;
-            // The filters are treated as regular expressions; an empty filter matches any cell.
-            if (Regex.IsMatch(row[0].Value.ToString().Trim(), name) && Regex.IsMatch(row[4].Value.ToString().Trim(), idNumber) && Regex.IsMatch(row[7].Value.ToString().Trim(), adress))
+            // The filters are treated as regular expressions; an empty filter matches any cell, and
+            // a filter that does not parse as one is matched as plain text.
+            if (VisitorHelper.FilterMatches(row[0].Value.ToString().Trim(), name) && VisitorHelper.FilterMatches(row[4].Value.ToString().Trim(), idNumber) && VisitorHelper.FilterMatches(row[7].Value.ToString().Trim(), adress))
             {
                 flag = true;
             }
