@@ -9,7 +9,7 @@ namespace AccessUploadOfChina.Model
     /// </summary>
     public class Personnel_China_Upload
     {
-        [Key]
+        [Key, Required]
         public int PersonnelID { get; set; }
         public int UploadState { get; set; }
         public DateTime CreateDate { get; set; }
