@@ -64,6 +64,22 @@ namespace VisitorManagement.Tests
         }
 
         [Fact]
+        public void ACardIssuedAtASecondDeskIsWrittenWithItsDoorsTimePiece()
+        {
+            string file = PrepareDesk(true);
+            Program.Execute(Program.Name, "INSERT INTO TimePiece (TimePieceName) VALUES (N'夜班')");
+            Program.Execute(Program.Name, "UPDATE EquipmentTeam SET TimePieceID = 2");
+            var first = new MainBLL();
+            try
+            {
+                Assert.Equal(CardReaderEnum.Succeed, IssueCard(new MainBLL(), 1));
+                Program.WaitFor(() => HeldCard(file) != null && MainBLL.UploadCardlist.Count == 0);
+                Assert.Equal("2,0,0,0", (string)HeldCard(file).Attribute("TimeGroups"));
+            }
+            finally { first.CloseCardUpload(); }
+        }
+
+        [Fact]
         public void AWriteToAControllerOutOfReachIsRetriedUntilItAnswers()
         {
             string file = PrepareDesk(false);
@@ -315,8 +331,19 @@ namespace VisitorManagement.Tests
                     Assert.True(File.Exists(visitor.Photo));
                 }
                 Assert.Equal(1, Convert.ToInt32(Program.Execute(Program.Name, "select count(*) from Visitor where IDNumber='110101198503120018'")));
+
+                // a card whose holder turns 30 tomorrow
+                string card = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "IDCard-birthday.txt");
+                File.WriteAllText(card, "Name=王五\nSex=男\nFolk=汉\nBirthday=" + DateTime.Today.AddDays(1).AddYears(-30).ToString("yyyyMMdd") +
+                    "\nCode=110101199601010033\nAddress=北京市东城区2号\nAgency=北京市公安局东城分局\nStart=20150101\nEnd=20350101\nPhoto=IDPhoto.bmp\n");
+                Environment.SetEnvironmentVariable("SDTAPI_CARD", card);
+                Visitor holder = null;
+                VisitTimes holderTimes = null;
+                System.Drawing.Bitmap holderPhoto;
+                Assert.Equal(IDCardReader.Succeed, bll.AddVisitorBySecondGenerationIDCardReader(ref holder, ref holderTimes, DateTime.Now.AddMinutes(7), out holderPhoto));
+                Assert.Equal(29, holder.Age);
             }
-            finally { closer.Dispose(); bll.CloseCardUpload(); }
+            finally { Environment.SetEnvironmentVariable("SDTAPI_CARD", null); closer.Dispose(); bll.CloseCardUpload(); }
         }
 
         [Fact]

@@ -235,7 +235,15 @@ namespace VisitorManagement.Tests
                 Program.Click(grid, 0, 0, 8);   // the visit's tree button
                 var view = (System.Windows.Forms.DataGridView)grid.Controls[0];
                 Assert.Equal(new[] { "张三", "", "123456", "654321" }, view.Rows.Cast<System.Windows.Forms.DataGridViewRow>().Select(r => Convert.ToString(r.Cells[0].Value).Trim()));   // the card panel's header, its cards
+
+                // a card number and "not yet left" together: the card of that number was returned
+                Program.Execute(Program.Name, "UPDATE VisitorCards SET LeaveTime = '2026-01-05 10:00:00' WHERE CardData = '123456'");
+                Program.Field<System.Windows.Forms.TextBox>(form, "txtCardID").Text = "123456";
+                Program.Field<System.Windows.Forms.CheckBox>(form, "ChkShowOnlyEntry").Checked = true;
+                Program.Field<ButtonItem>(form, "btnSearch").RaiseClick();
+                Assert.False(grid.PrimaryGrid.Rows.Cast<GridRow>().Single().Visible);
             }
+            Program.Execute(Program.Name, "UPDATE VisitorCards SET LeaveTime = NULL");
             var answerer = Program.CloseMessageBoxes(new List<string>(), System.Windows.Forms.DialogResult.Yes);
             try
             {
@@ -289,6 +297,14 @@ namespace VisitorManagement.Tests
             bll.SaveWanted(path, panel);
             Assert.Equal("110101198005010011", bll.GetAllWantedByExcel(path).Single().IDnumber);
             Assert.Equal("张某甲", bll.GetAllWantedBySQL().Single().Name.Trim());
+
+            // a sheet whose row leaves the later cells blank
+            var book = new NPOI.HSSF.UserModel.HSSFWorkbook();
+            var sheet = book.CreateSheet();
+            sheet.CreateRow(0).CreateCell(0).SetCellValue("姓名");
+            sheet.CreateRow(1).CreateCell(0).SetCellValue("张某乙");
+            using (var file = File.Create(path)) book.Write(file);
+            Assert.Equal("", bll.GetAllWantedByExcel(path).Single().IDnumber);
         }
 
         static bool Listening(int port)
