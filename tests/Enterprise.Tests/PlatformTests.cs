@@ -152,10 +152,16 @@ namespace Enterprise.Tests
                 Assert.Equal(0, conn.ExecuteScalar<int>("SELECT COUNT(0) FROM CardRecord_China_Upload"));
                 Assert.Equal(1, conn.ExecuteScalar<int>("SELECT isUpload FROM Payroll_Realname_System"));
 
+                // a second swipe, uploaded too, and an async code left on the uploaded team
+                conn.Execute("INSERT INTO CardRecord (PersonnelID, EquptID, DataTime) VALUES (1, 1, @now)", new { now = DateTime.Now.ToOADate() });
+                conn.Execute("DELETE FROM CardRecord_China_Upload");
+                conn.Execute("UPDATE Department_China_Upload SET AsncyCode = 'team-add-1'");
                 conn.Execute("UPDATE Personnel_China_Upload SET CreateDate = '2000-01-01'");
                 conn.Execute("DELETE FROM Personnel");
+                Assert.Single(main.OpeCur.BLLSession.Personnel.GetExit());
                 UploadCycle(main);
 
+                Assert.Equal(-7, conn.ExecuteScalar<int>("SELECT UploadState FROM Department_China_Upload"));
                 Assert.Equal(2, platform.Count("entryexits"));
                 Assert.Equal(DateTime.Today.ToString("yyyy-MM-dd"), (string)platform.Rows("entryexits").Last["date"]);
                 Assert.Equal(0, conn.ExecuteScalar<int>("SELECT COUNT(0) FROM Personnel_China_Upload"));

@@ -140,6 +140,7 @@ namespace Enterprise.Tests
 
             Assert.True(IoOper.FileWrite(path, "新文件", true));
             Assert.Equal("新文件", IoOper.ReadFileToText(path));
+            Assert.True(IoOper.FileWrite(TempFolder() + "\\Msg.log.d\\Msg.log", "x", false));   // a folder named after the file
         }
 
         [Fact]

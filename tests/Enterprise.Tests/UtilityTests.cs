@@ -59,6 +59,7 @@ namespace Enterprise.Tests
             Assert.True(Debug.FileWrite(path, "b", true));
 
             Assert.Matches(@"^a\r\n\d{4}-\d\d-\d\d \d\d:\d\d:\d\d\tb$", File.ReadAllText(path));
+            Assert.True(Debug.FileWrite(folder + "\\debug.txt.d\\debug.txt", "c"));   // a folder named after the file
             Assert.False(Debug.FileWrite(null, "x"));
         }
     }
