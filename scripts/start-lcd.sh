@@ -6,10 +6,10 @@
 # its XML files are.
 set -euo pipefail
 cd "$(dirname "$0")/.."
-exe=002_LCDPlayNet/bin/Debug/net48/LCDPlayNet.exe
-sources="002_LCDPlayNet 001_IPCStreamLib 003_AxIPCStreamLib stubs/DataTool stubs/ClownFish stubs/DotNetBar stubs/System.Speech stubs/IPCStream"
+exe=LCDPlayNet/bin/Debug/net48/LCDPlayNet.exe
+sources="LCDPlayNet IPCStreamLib AxIPCStreamLib stubs/DataTool stubs/ClownFish stubs/DotNetBar stubs/System.Speech stubs/IPCStream"
 if [ ! -f "$exe" ] || [ -n "$(find $sources \( -name bin -o -name obj \) -prune -o -type f -newer "$exe" -print | head -1)" ]; then
-  dotnet build 002_LCDPlayNet/LCDPlayNet.vbproj -nologo -v q
+  dotnet build LCDPlayNet/LCDPlayNet.vbproj -nologo -v q
 fi
 bash scripts/sqlserver.sh start
 export FONTCONFIG_FILE="$PWD/scripts/fonts.conf"

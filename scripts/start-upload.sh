@@ -4,12 +4,12 @@
 # Arguments are handed to the program (SetTime).
 set -euo pipefail
 cd "$(dirname "$0")/.."
-dotnet build 010_AccessUploadOfChinaView -nologo -v q >/dev/null
+dotnet build AccessUploadOfChina.View -nologo -v q >/dev/null
 bash scripts/sqlserver.sh start >/dev/null
 bash scripts/realnameapi.sh start >/dev/null
 port=$(sed -n 's/.*"Port": *\([0-9]*\).*/\1/p' stubs/RealNameApi/settings.json)
 source scripts/xvfb.sh
-cd 010_AccessUploadOfChinaView/bin/Debug/net48
+cd AccessUploadOfChina.View/bin/Debug/net48
 # ApiUrl and TimeUrl in the program's .config file, where it also keeps its database settings
 python3 - AccessUploadOfChina.exe.config "http://127.0.0.1:$port" <<'PY'
 import os, re, sys

@@ -1,5 +1,5 @@
 // Stand-in for DevComponents DotNetBar SuperGrid (not served by any registry): the grid model that
-// 002_LCDPlayNet fills (panel, columns, rows, cells and the cell editors it names), shown on a
+// LCDPlayNet fills (panel, columns, rows, cells and the cell editors it names), shown on a
 // WinForms DataGridView. A cell value set in code or by the user raises CellValueChanged; cells of
 // an integer or text editor are drawn by the editor's CellRender.
 using System;

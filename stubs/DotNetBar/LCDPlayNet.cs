@@ -1,5 +1,5 @@
 // Stand-in for DevComponents DotNetBar (not served by any registry): the forms, controls, tabs,
-// editors and tooltips that 002_LCDPlayNet uses, on plain WinForms controls, with only the members
+// editors and tooltips that LCDPlayNet uses, on plain WinForms controls, with only the members
 // it calls. Style members are kept and have no effect on the look.
 using System;
 using System.Collections;

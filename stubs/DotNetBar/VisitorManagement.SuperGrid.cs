@@ -1,5 +1,5 @@
 // Stand-in for DevComponents DotNetBar SuperGrid (not served by any registry): the grid members
-// that 006_VisitorManagement uses beyond LCDPlayNet.SuperGrid.cs: rows built from values, hidden
+// that VisitorManagement uses beyond LCDPlayNet.SuperGrid.cs: rows built from values, hidden
 // rows, rows checked in their check box, nested rows and panels shown under a row (its tree button
 // expands them), check-box cells, and the click, row and column events.
 using System;

@@ -1,5 +1,5 @@
 // Stand-in for DevComponents DotNetBar (not served by any registry): the bars, items, buttons,
-// panels, editors, tree, keyboard and colour tables that 006_VisitorManagement uses, on plain
+// panels, editors, tree, keyboard and colour tables that VisitorManagement uses, on plain
 // WinForms controls, with only the members it calls. Style members are kept and have no effect
 // on the look unless said otherwise.
 using System;

@@ -1,5 +1,5 @@
 // Stand-in for System.Windows.Forms.AxHost, the Windows Forms host of an ActiveX control, which Mono
-// does not implement. Compiled as source into 003_AxIPCStreamLib, where it takes the place of the
+// does not implement. Compiled as source into AxIPCStreamLib, where it takes the place of the
 // framework's type of the same name: it creates the managed stand-in of the control (the class in
 // this assembly carrying the control's CLSID as its Guid), attaches the event sink to it and paints
 // what the stand-in reports.

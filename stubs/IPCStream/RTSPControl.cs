@@ -1,5 +1,5 @@
 // Stand-in for the RTSP camera ActiveX control (COM class 250C05C2-..., IPCStreamLib._DRTSPOCX),
-// which cannot run outside Windows. Compiled as source into 003_AxIPCStreamLib and created by the
+// which cannot run outside Windows. Compiled as source into AxIPCStreamLib and created by the
 // AxHost stand-in. It plays nothing: it keeps the stream it is given, reports it on the control's
 // surface and in the ConnectState event, and answers the other calls as an idle control would.
 using System;

@@ -2,8 +2,8 @@
 -- This file stands in for the schema of the one-card (一卡通) access-control software that owns
 -- the database Card3500. That software, not this project, creates these tables. The file lists
 -- ONLY the tables and columns that this project's code reads or writes:
---   009_AccessUploadOfChinaService + 007_AccessUploadOfChinaModel (AccessUploadOfChina),
---   002_LCDPlayNet (LCDPlayNet), 006_VisitorManagement (VisitorManagement).
+--   AccessUploadOfChina.Service + AccessUploadOfChina.Model (AccessUploadOfChina),
+--   LCDPlayNet (LCDPlayNet), VisitorManagement (VisitorManagement).
 -- It leaves out the tables the programs create themselves: Department_China_Upload,
 -- Personnel_China_Upload, CardRecord_China_Upload and ChinaInfo (AccessUploadOfChina's Script.sql),
 -- and Wanted, VisitorTeam, VisitorLog, VisitorCardState, Visitor, EquipmentTeam, VisitTimes and

@@ -12,7 +12,7 @@ namespace VisitorManagement.Tests
 {
     /// <summary>
     /// The program as its start command lays it out: a working folder holding the files of
-    /// 006_VisitorManagement/app, whose Setting.xml points at a fresh database on the SQL Server
+    /// VisitorManagement/app, whose Setting.xml points at a fresh database on the SQL Server
     /// stand-in (started by scripts/test.sh) that holds Card3500's tables.
     /// </summary>
     public static class Program
@@ -24,9 +24,9 @@ namespace VisitorManagement.Tests
 
         static Program()
         {
-            foreach (string file in Directory.GetFiles(Path.Combine(Root, "006_VisitorManagement", "app"), "*", SearchOption.AllDirectories))
+            foreach (string file in Directory.GetFiles(Path.Combine(Root, "VisitorManagement", "app"), "*", SearchOption.AllDirectories))
             {
-                string target = Path.Combine(Folder, file.Substring(Path.Combine(Root, "006_VisitorManagement", "app").Length + 1));
+                string target = Path.Combine(Folder, file.Substring(Path.Combine(Root, "VisitorManagement", "app").Length + 1));
                 Directory.CreateDirectory(Path.GetDirectoryName(target));
                 File.Copy(file, target, true);
             }
