@@ -94,7 +94,6 @@ namespace Debuger
                     var bytes = Encoding.Default.GetBytes(text);
                     str.Write(bytes, 0, bytes.Length);
                     str.Flush();
-                    str.Close();
                 }
                 return true;
             }

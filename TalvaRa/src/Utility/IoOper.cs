@@ -66,7 +66,6 @@ namespace TalvaRa.Utility
           var strByte = System.Text.Encoding.UTF8.GetBytes(text);
           fs.Write(strByte, 0, strByte.Length);
           fs.Flush();
-          fs.Close();
         }
         return true;
       }
