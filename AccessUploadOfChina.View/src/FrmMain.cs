@@ -102,7 +102,7 @@ namespace AccessUploadOfChina.View
             this.MinimumSize = this.Size;
             labTimeViewer.Text = string.Empty;
 
-            this.Text += "Ver2.10.4";
+            this.Text += "Ver" + Helper.Utility.Version;
             labTips.Text = string.Empty;
 
             if (TalvaRa.RealNameAccess.Helper.DataPool.DbSetting != null)
@@ -290,7 +290,7 @@ namespace AccessUploadOfChina.View
             if (!_Runing) { return; }
             UploadCardRecord();
             if (!_Runing) { return; }
-            if (Helper.Utility.OneCardDataBaseVer >= 43590)
+            if (Helper.Utility.OneCardDataBaseVer >= Helper.Utility.CurrentDataBaseVer)
             {
                 UploadWorkerContract();
                 if (!_Runing) { return; }
@@ -2254,7 +2254,7 @@ namespace AccessUploadOfChina.View
             {
                 Int32.TryParse(importPathInfo.SystemValue?.Replace(".", string.Empty), out ver);
             }
-            Int32.TryParse("1.0".Replace(".", string.Empty), out nowVer);
+            Int32.TryParse(Helper.Utility.ClearDataVer.Replace(".", string.Empty), out nowVer);
             var isOk = true;
             if (nowVer > ver)
             {
@@ -2271,7 +2271,7 @@ namespace AccessUploadOfChina.View
 
                 if (isOk)
                 {
-                    OpeCur.BLLSession.SystemInfo.Set("ClearDataVer", "1.0");
+                    OpeCur.BLLSession.SystemInfo.Set("ClearDataVer", Helper.Utility.ClearDataVer);
                 }
             }
         }

@@ -148,11 +148,9 @@ namespace AccessUploadOfChina.View
 
             int.TryParse(dbverInfo?.SystemValue, out currentVer);
 
-            const int minVer = 43558;//v7.22
-            
             Helper.Utility.OneCardDataBaseVer = currentVer;
 
-            if (dbverInfo == null|| currentVer < minVer)
+            if (dbverInfo == null|| currentVer < Helper.Utility.MinDataBaseVer)
             {
                 return new ActionResult() { Success = false, Message = "连接成功", ErrorMsg = "一卡通软件和此软件版本不匹配，请升级一卡通软件到 7.22 及以上版本！" };
             }
@@ -173,7 +171,7 @@ namespace AccessUploadOfChina.View
             }
             else
             {
-                long largeCurrentVer = Helper.Utility.VersionNumberToInt64("2.6");
+                long largeCurrentVer = Helper.Utility.VersionNumberToInt64(Helper.Utility.SqlScriptForUpdateVer);
 
                 Model.SystemInfo updateSqlverInfo = systeminfo_S.Get("SqlScriptForUpdateVer", false);
 
@@ -190,7 +188,7 @@ namespace AccessUploadOfChina.View
 
                     if (ScriptFailCount > 0)
                     {
-                        if (dbverInfo != null && currentVer >= 43590)
+                        if (dbverInfo != null && currentVer >= Helper.Utility.CurrentDataBaseVer)
                         {
                             checkMessage += "执行更新数据库结构脚本错误，请反馈给我们";
                             Helper.Utility.SaveLog();
@@ -199,7 +197,7 @@ namespace AccessUploadOfChina.View
                     }
                     else
                     {
-                        systeminfo_S.Set("SqlScriptForUpdateVer", "2.6");
+                        systeminfo_S.Set("SqlScriptForUpdateVer", Helper.Utility.SqlScriptForUpdateVer);
                     }
                 }
             }
