@@ -341,17 +341,17 @@ namespace AccessUploadOfChina.Repository
 
             foreach (PropertyInfo property in type.GetProperties())
             {
-                string nonPublic = string.Empty;
                 string propertyName = string.Empty;
-                var current = property.GetCustomAttributes(false).Where(o => o is ColumnAttribute).FirstOrDefault() as ColumnAttribute;
-                var get = property.GetCustomAttributes(false).Where(o => o is KeyAttribute).FirstOrDefault();
-                if (get is KeyAttribute)
+                string columnName = string.Empty;
+                var columnAttr = property.GetCustomAttributes(false).Where(o => o is ColumnAttribute).FirstOrDefault() as ColumnAttribute;
+                var keyAttr = property.GetCustomAttributes(false).Where(o => o is KeyAttribute).FirstOrDefault();
+                if (keyAttr is KeyAttribute)
                 {
-                    nonPublic = property.Name;
                     propertyName = property.Name;
-                    if (current != null)
-                        propertyName = current.Name;
-                    result.Add(nonPublic, propertyName);
+                    columnName = property.Name;
+                    if (columnAttr != null)
+                        columnName = columnAttr.Name;
+                    result.Add(propertyName, columnName);
                 }
 
             }

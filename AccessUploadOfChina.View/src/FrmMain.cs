@@ -371,8 +371,8 @@ namespace AccessUploadOfChina.View
                     CorpName = CorpPrjInfo.CorpName,
                     TeamName = dept.DeptName?.TrimEnd()
                 };
-                var meth = ToJson(teamAdd);
-                var param = GetRequestParameter("Team.Add", meth);
+                var json = ToJson(teamAdd);
+                var param = GetRequestParameter("Team.Add", json);
                 var dt = EntityToDictionary(param);
                 var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
@@ -472,8 +472,8 @@ namespace AccessUploadOfChina.View
                     TeamSysNo = dept.TeamSysNo?.TrimEnd(),
                     TeamName = dept.DeptName?.TrimEnd()
                 };
-                var meth = ToJson(teamUpdate);
-                var param = GetRequestParameter("Team.Update", meth);
+                var json = ToJson(teamUpdate);
+                var param = GetRequestParameter("Team.Update", json);
                 var dt = EntityToDictionary(param);
                 var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
@@ -529,8 +529,8 @@ namespace AccessUploadOfChina.View
                 teamName = teamName,
                 teamSysNo = string.Empty
             };
-            var meth = ToJson(team);
-            var param = GetRequestParameter("Team.Query", meth);
+            var json = ToJson(team);
+            var param = GetRequestParameter("Team.Query", json);
             var dt = EntityToDictionary(param);
             var result = request.DoPost(Helper.Utility.Url, dt);
             if (result.StatusCode == "200")
@@ -686,8 +686,8 @@ namespace AccessUploadOfChina.View
                     teamName = p.DeptName.TrimEnd(),
                     WorkerList = workerList
                 };
-                var meth = ToJson(projectWorkerAdd);
-                var param = GetRequestParameter("ProjectWorker.Add", meth);
+                var json = ToJson(projectWorkerAdd);
+                var param = GetRequestParameter("ProjectWorker.Add", json);
                 var dt = EntityToDictionary(param);
                 var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
@@ -842,8 +842,8 @@ namespace AccessUploadOfChina.View
                     CultureLevelType = GetCultureLevelType(p.Study.TrimEnd()) ?? "01",
                     GrantOrg = personnel?.Field_5
                 };
-                var meth = ToJson(projectWorkerUpdate);
-                var param = GetRequestParameter("ProjectWorker.Update", meth);
+                var json = ToJson(projectWorkerUpdate);
+                var param = GetRequestParameter("ProjectWorker.Update", json);
                 var dt = EntityToDictionary(param);
                 var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
@@ -944,8 +944,8 @@ namespace AccessUploadOfChina.View
                     TeamSysNo = p.TeamSysNo.ToString(),
                     WorkerList = workerList
                 };
-                var meth = ToJson(personAdd);
-                var param = GetRequestParameter("WorkerEntryExit.Add", meth);
+                var json = ToJson(personAdd);
+                var param = GetRequestParameter("WorkerEntryExit.Add", json);
                 var dt = EntityToDictionary(param);
                 var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
@@ -1011,8 +1011,8 @@ namespace AccessUploadOfChina.View
                     TeamSysNo = p.TeamSysNo.ToString(),
                     WorkerList = workerList
                 };
-                var meth = ToJson(workerExitAdd);
-                var param = GetRequestParameter("WorkerEntryExit.Add", meth);
+                var json = ToJson(workerExitAdd);
+                var param = GetRequestParameter("WorkerEntryExit.Add", json);
                 var dt = EntityToDictionary(param);
                 var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
@@ -1134,8 +1134,8 @@ namespace AccessUploadOfChina.View
                     TeamSysNo = record.TeamSysNo.TrimEnd(),
                     DataList = list
                 };
-                var meth = ToJson(wa);
-                var param = GetRequestParameter("WorkerAttendance.Add", meth);
+                var json = ToJson(wa);
+                var param = GetRequestParameter("WorkerAttendance.Add", json);
                 var dt = EntityToDictionary(param);
                 var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
@@ -1187,9 +1187,9 @@ namespace AccessUploadOfChina.View
         private string AsyncInterface(string requestSerialCode)
         {
             var request = GetWebUnils();
-            var teamSysNo = new { requestSerialCode = requestSerialCode };
-            var meth = ToJson(teamSysNo);
-            var param = GetRequestParameter("AsyncHandleResult.Query", meth);
+            var query = new { requestSerialCode = requestSerialCode };
+            var json = ToJson(query);
+            var param = GetRequestParameter("AsyncHandleResult.Query", json);
             var args = EntityToDictionary(param);
             var result = request.DoPost(Helper.Utility.Url, args);
             if (result.StatusCode != "200")
@@ -1490,8 +1490,8 @@ namespace AccessUploadOfChina.View
                     ProjectCode = CorpPrjInfo.ProjectCode,
                     ContractList = contractList
                 };
-                var meth = ToJson(conAdd);
-                var param = GetRequestParameter("WorkerContract.Add", meth);
+                var json = ToJson(conAdd);
+                var param = GetRequestParameter("WorkerContract.Add", json);
                 var dt = EntityToDictionary(param);
                 var result = request.DoPost(Helper.Utility.Url, dt);
                 if (result.StatusCode == "200")
@@ -1616,8 +1616,8 @@ namespace AccessUploadOfChina.View
                         PayMonth = DateTime.FromOADate(pay.payMonth).ToString("yyyy-MM"),
                         DetailList = detailList
                     };
-                    var meth = ToJson(payAdd);
-                    var param = GetRequestParameter("Payroll.Add", meth);
+                    var json = ToJson(payAdd);
+                    var param = GetRequestParameter("Payroll.Add", json);
                     var dt = EntityToDictionary(param);
                     var result = request.DoPost(Helper.Utility.Url, dt);
                     if (result.StatusCode == "200")
@@ -2248,11 +2248,11 @@ namespace AccessUploadOfChina.View
         private void RepairData()
         {
             //按版本号修正一次历史数据
-            var importPathInfo = OpeCur.BLLSession.SystemInfo.Get("ClearDataVer", false);
+            var clearDataVerInfo = OpeCur.BLLSession.SystemInfo.Get("ClearDataVer", false);
             int ver = 0, nowVer = 0;
-            if (importPathInfo != null)
+            if (clearDataVerInfo != null)
             {
-                Int32.TryParse(importPathInfo.SystemValue?.Replace(".", string.Empty), out ver);
+                Int32.TryParse(clearDataVerInfo.SystemValue?.Replace(".", string.Empty), out ver);
             }
             Int32.TryParse(Helper.Utility.ClearDataVer.Replace(".", string.Empty), out nowVer);
             var isOk = true;
