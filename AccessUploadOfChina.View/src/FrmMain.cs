@@ -934,8 +934,8 @@ namespace AccessUploadOfChina.View
             foreach (var p in pers)
             {
                 if (!_Runing) { break; }
-                var workerList = new List<WorkerList1>();
-                workerList.Add(new WorkerList1() { Date = p.CreateDate.ToString("yyyy-MM-dd"), IdCardNumber = AESEncrypt(p.IdentityCard?.TrimEnd(), txtAppsecret.Text.Trim()), IdCardType = GetIdCardTypeCode(p.IdentityCardType.TrimEnd()), Type = "1" });
+                var workerList = new List<EntryExitWorker>();
+                workerList.Add(new EntryExitWorker() { Date = p.CreateDate.ToString("yyyy-MM-dd"), IdCardNumber = AESEncrypt(p.IdentityCard?.TrimEnd(), txtAppsecret.Text.Trim()), IdCardType = GetIdCardTypeCode(p.IdentityCardType.TrimEnd()), Type = "1" });
                 var personAdd = new WorkerEntryExitAdd
                 {
                     CorpCode = CorpPrjInfo.CorpCode,
@@ -1001,8 +1001,8 @@ namespace AccessUploadOfChina.View
 
             foreach (var p in pers)
             {
-                var workerList = new List<WorkerList1>();
-                workerList.Add(new WorkerList1() { Date = p.CreateDate.ToString("yyyy-MM-dd"), IdCardNumber = AESEncrypt(p.IdentityCard?.TrimEnd(), Helper.Utility.Appsecret), IdCardType = GetIdCardTypeCode(p.IdentityCardType.TrimEnd()), Type = "0" });
+                var workerList = new List<EntryExitWorker>();
+                workerList.Add(new EntryExitWorker() { Date = p.CreateDate.ToString("yyyy-MM-dd"), IdCardNumber = AESEncrypt(p.IdentityCard?.TrimEnd(), Helper.Utility.Appsecret), IdCardType = GetIdCardTypeCode(p.IdentityCardType.TrimEnd()), Type = "0" });
                 var workerExitAdd = new WorkerEntryExitAdd
                 {
                     CorpCode = CorpPrjInfo.CorpCode,

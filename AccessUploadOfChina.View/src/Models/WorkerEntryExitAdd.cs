@@ -35,6 +35,6 @@ namespace AccessUploadOfChina.View.Models
         /// Starts as an empty list, so callers can add to it at once and an unfilled request sends
         /// an empty list rather than null.
         /// </summary>
-        public List<WorkerList1> WorkerList { get; set; } = new List<WorkerList1>();
+        public List<EntryExitWorker> WorkerList { get; set; } = new List<EntryExitWorker>();
     }
 }

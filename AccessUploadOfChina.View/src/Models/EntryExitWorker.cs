@@ -6,7 +6,7 @@ namespace AccessUploadOfChina.View.Models
     /// <summary>
     /// One worker's entry or exit event, keyed by ID card type and number, not by worker name.
     /// </summary>
-    class WorkerList1
+    class EntryExitWorker
     {
         public string IdCardType
         {
