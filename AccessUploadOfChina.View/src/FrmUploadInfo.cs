@@ -30,7 +30,7 @@ namespace AccessUploadOfChina.View
         private List<AreaInfo> areaInfos = new List<AreaInfo>();
         private bool selectedCorp;
         private bool selectedPjr;
-        private IContainer components = (IContainer)null;
+        private IContainer components = null;
         private Label label1;
         private TextBox txtCorpName;
         private Label label2;
@@ -586,54 +586,52 @@ namespace AccessUploadOfChina.View
             if (Utility.CorpPrjInfo == null)
                 return;
             CorpPrjInfo corpPrjInfo = Utility.CorpPrjInfo;
-            int num1 = 0;
-            int num2 = 0;
-            AreaInfo areaInfo1 = this.areaInfos.Find((Predicate<AreaInfo>)(o => o.Code == corpPrjInfo.CorpAreaCode));
-            AreaInfo areaInfo2 = this.areaInfos.Find((Predicate<AreaInfo>)(o => o.Code == corpPrjInfo.ProjectAreaCode));
+            AreaInfo corpArea = this.areaInfos.Find(o => o.Code == corpPrjInfo.CorpAreaCode);
+            AreaInfo projectArea = this.areaInfos.Find(o => o.Code == corpPrjInfo.ProjectAreaCode);
             // An area code that is not found gives -1, which leaves the box unselected. Save then
             // rejects it with the "select a valid region" warning.
-            int num3 = areaInfo1 == null ? -1 : this.cmbCorpAreaCode.Items.IndexOf((object)areaInfo1);
-            int num4 = areaInfo2 == null ? -1 : this.cmbProjectAreaCode.Items.IndexOf((object)areaInfo2);
+            int corpAreaIndex = corpArea == null ? -1 : this.cmbCorpAreaCode.Items.IndexOf(corpArea);
+            int projectAreaIndex = projectArea == null ? -1 : this.cmbProjectAreaCode.Items.IndexOf(projectArea);
             this.txtCorpName.Text = corpPrjInfo.CorpName;
             this.txtCorpCode.Text = corpPrjInfo.CorpCode;
             this.txtProjectPartyCode.Text = corpPrjInfo.ProjectPartyCode;
             this.txtProjectName.Text = corpPrjInfo.ProjectName;
             this.txtProjectCode.Text = corpPrjInfo.ProjectCode;
-            this.cmbCorpAreaCode.SelectedIndex = num3;
-            this.cmbProjectAreaCode.SelectedIndex = num4;
-            int result1 = 0;
-            int.TryParse(corpPrjInfo.ProjectCategory, out result1);
+            this.cmbCorpAreaCode.SelectedIndex = corpAreaIndex;
+            this.cmbProjectAreaCode.SelectedIndex = projectAreaIndex;
+            int projectCategory = 0;
+            int.TryParse(corpPrjInfo.ProjectCategory, out projectCategory);
             // The saved category code is two digits, "01" to "12", or "99" for the last entry
             // ("其他"). So "03" selects index 2 and "99" selects the last item. A value that does
             // not parse gives 0, and 0 - 1 gives -1, which clears the selection.
-            this.cmbProjectCategory.SelectedIndex = result1 == 99 ? this.cmbProjectCategory.Items.Count - 1 : result1 - 1;
-            int result2 = 0;
-            int.TryParse(corpPrjInfo.ProjectStatus, out result2);
+            this.cmbProjectCategory.SelectedIndex = projectCategory == 99 ? this.cmbProjectCategory.Items.Count - 1 : projectCategory - 1;
+            int projectStatus = 0;
+            int.TryParse(corpPrjInfo.ProjectStatus, out projectStatus);
             // Project status is stored one-based as "001" to "005", so "003" selects index 2
             // ("在建"). A value that does not parse clears the selection.
-            this.cmbProjectStatus.SelectedIndex = result2 - 1;
-            int result3 = 0;
-            int.TryParse(corpPrjInfo.CorpType, out result3);
+            this.cmbProjectStatus.SelectedIndex = projectStatus - 1;
+            int corpType = 0;
+            int.TryParse(corpPrjInfo.CorpType, out corpType);
             // The contractor type header value is stored one-based as "001" to "012". This differs
             // from participating units, whose type is a zero-based index.
-            this.cmbCorpType.SelectedIndex = result3 - 1;
+            this.cmbCorpType.SelectedIndex = corpType - 1;
             foreach (ConstructionUnit constructionUnit in corpPrjInfo.ConstructionUnits)
             {
-                int result4;
-                int.TryParse(constructionUnit.CorpType, out result4);
+                int unitCorpType;
+                int.TryParse(constructionUnit.CorpType, out unitCorpType);
                 // Unit types were saved as zero-based indexes into _CorpType (see btnSave_Click),
                 // so the parsed number is used directly as the array index. A value that does not
                 // parse gives 0, the first type.
-                this.AppendBuilderRow(constructionUnit.CorpName, constructionUnit.CorpCode, this._CorpType[result4 == -1 ? 0 : result4]);
+                this.AppendBuilderRow(constructionUnit.CorpName, constructionUnit.CorpCode, this._CorpType[unitCorpType == -1 ? 0 : unitCorpType]);
             }
-            DateTime result5;
-            if (DateTime.TryParse(corpPrjInfo.CorpRegisterDate, out result5))
-                this.dtpRegisterDate.Value = result5;
+            DateTime registerDate;
+            if (DateTime.TryParse(corpPrjInfo.CorpRegisterDate, out registerDate))
+                this.dtpRegisterDate.Value = registerDate;
             // When the license list is empty, the license grid stays empty.
             if (corpPrjInfo.ProjectLicenses?.Count < 1)
                 return;
             foreach (BuilderLicenses projectLicense in corpPrjInfo.ProjectLicenses)
-                this.dgvXProjectLicense.Rows.Add((object)projectLicense.PrjName, (object)projectLicense.BuilderLicenseNum, (object)"删除");
+                this.dgvXProjectLicense.Rows.Add(projectLicense.PrjName, projectLicense.BuilderLicenseNum, "删除");
         }
 
         private void cmbCorpAreaCode_SelectedIndexChanged(object sender, EventArgs e)
@@ -705,17 +703,17 @@ namespace AccessUploadOfChina.View
             // order. Only the first failure is reported.
             if (this.GetAreaCode(this.cmbCorpAreaCode.Text) == null)
             {
-                int num = (int)MessageBox.Show("请选择正确的区域", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                MessageBox.Show("请选择正确的区域", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 this.cmbCorpAreaCode.Focus();
             }
             else if (this.GetAreaCode(this.cmbProjectAreaCode.Text) == null)
             {
-                int num = (int)MessageBox.Show("请选择正确的区域", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                MessageBox.Show("请选择正确的区域", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 this.cmbProjectAreaCode.Focus();
             }
             else if (string.IsNullOrEmpty(this.txtCorpCode.Text) || string.IsNullOrEmpty(this.txtCorpName.Text) || string.IsNullOrEmpty(this.txtProjectCode.Text) || string.IsNullOrEmpty(this.txtProjectName.Text))
             {
-                int num = (int)MessageBox.Show("“企业名称”、“社会信用代码”、“项目编码”以及“项目名称”为必填项", "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBox.Show("“企业名称”、“社会信用代码”、“项目编码”以及“项目名称”为必填项", "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
             else
             {
@@ -757,12 +755,12 @@ namespace AccessUploadOfChina.View
                     {
                         if (row.Cells[0].Value == null || row.Cells[0].Value.ToString().Trim() == string.Empty)
                         {
-                            int num = (int)MessageBox.Show("请选择“参建单位名称”", "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                            MessageBox.Show("请选择“参建单位名称”", "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                             return;
                         }
                         else if (row.Cells[1].Value == null || row.Cells[1].Value.ToString().Trim() == string.Empty)
                         {
-                            int num = (int)MessageBox.Show("填入“参建单位的社会信用代码或组织机构代码证”", "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                            MessageBox.Show("填入“参建单位的社会信用代码或组织机构代码证”", "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                             return;
                         }
                         else
@@ -770,17 +768,17 @@ namespace AccessUploadOfChina.View
                             // The unit type is stored as the plain zero-based position in
                             // _CorpType, for example "5" for "劳务分包". This uses no zero padding and
                             // no +1, unlike the header CorpType.
-                            int num1 = Enumerable.ToList<string>((IEnumerable<string>)this._CorpType).IndexOf(row.Cells[2].Value?.ToString());
-                            if (num1 < 0)
+                            int corpTypeIndex = Enumerable.ToList<string>((IEnumerable<string>)this._CorpType).IndexOf(row.Cells[2].Value?.ToString());
+                            if (corpTypeIndex < 0)
                             {
-                                int num2 = (int)MessageBox.Show("请选择“参建单位类型”", "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                                MessageBox.Show("请选择“参建单位类型”", "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                                 return;
                             }
                             constructionUnitList.Add(new ConstructionUnit()
                             {
                                 CorpName = row.Cells[0].Value.ToString(),
                                 CorpCode = row.Cells[1].Value.ToString(),
-                                CorpType = num1.ToString()
+                                CorpType = corpTypeIndex.ToString()
                             });
                             // Utility.CorpPrjInfo has already been replaced before the units are
                             // checked. An early return from a failing unit row therefore leaves
@@ -845,42 +843,42 @@ namespace AccessUploadOfChina.View
                     return;
             }
             // Passing null for all three values gives an empty row, ready to be typed into.
-            this.AppendBuilderRow((string)null, (string)null, (string)null);
+            this.AppendBuilderRow(null, null, null);
         }
 
-        private void AppendBuilderRow(string col1, string col2, string col3)
+        private void AppendBuilderRow(string corpName, string corpCode, string corpType)
         {
             DataGridViewRow dataGridViewRow = new DataGridViewRow();
             DataGridViewComboBoxCell comboBoxCell = new DataGridViewComboBoxCell();
             // Each unit row gets its own combo cell holding the _CorpType texts. The saved type is
             // the position of the chosen text in that array.
             comboBoxCell.Items.AddRange((object[])this._CorpType);
-            dataGridViewRow.Cells.Add((DataGridViewCell)new DataGridViewTextBoxCell());
-            dataGridViewRow.Cells.Add((DataGridViewCell)new DataGridViewTextBoxCell());
-            dataGridViewRow.Cells.Add((DataGridViewCell)comboBoxCell);
+            dataGridViewRow.Cells.Add(new DataGridViewTextBoxCell());
+            dataGridViewRow.Cells.Add(new DataGridViewTextBoxCell());
+            dataGridViewRow.Cells.Add(comboBoxCell);
             // Null or empty values leave the cell unset, so the "blank" checks elsewhere treat
             // that cell as empty.
-            if (col1 != null && col1 != string.Empty)
-                dataGridViewRow.Cells[0].Value = (object)col1;
-            if (col2 != null && col2 != string.Empty)
-                dataGridViewRow.Cells[1].Value = (object)col2;
-            if (col3 != null && col3 != string.Empty)
-                dataGridViewRow.Cells[2].Value = (object)col3;
+            if (corpName != null && corpName != string.Empty)
+                dataGridViewRow.Cells[0].Value = corpName;
+            if (corpCode != null && corpCode != string.Empty)
+                dataGridViewRow.Cells[1].Value = corpCode;
+            if (corpType != null && corpType != string.Empty)
+                dataGridViewRow.Cells[2].Value = corpType;
             // Rows.Add returns the new row's index. The row's first cell is made current and
             // editing starts there.
             this.dgvXBuilder.CurrentCell = this.dgvXBuilder.Rows[this.dgvXBuilder.Rows.Add(dataGridViewRow)].Cells[0];
             this.dgvXBuilder.BeginEdit(true);
         }
 
-        private void AppendLicenseRow(string col1, string col2)
+        private void AppendLicenseRow(string projectName, string licenseNum)
         {
             DataGridViewRow dataGridViewRow = new DataGridViewRow();
-            dataGridViewRow.Cells.Add((DataGridViewCell)new DataGridViewTextBoxCell());
-            dataGridViewRow.Cells.Add((DataGridViewCell)new DataGridViewTextBoxCell());
-            if (col1 != null && col1 != string.Empty)
-                dataGridViewRow.Cells[0].Value = (object)col1;
-            if (col2 != null && col2 != string.Empty)
-                dataGridViewRow.Cells[1].Value = (object)col2;
+            dataGridViewRow.Cells.Add(new DataGridViewTextBoxCell());
+            dataGridViewRow.Cells.Add(new DataGridViewTextBoxCell());
+            if (projectName != null && projectName != string.Empty)
+                dataGridViewRow.Cells[0].Value = projectName;
+            if (licenseNum != null && licenseNum != string.Empty)
+                dataGridViewRow.Cells[1].Value = licenseNum;
             this.dgvXProjectLicense.CurrentCell = this.dgvXProjectLicense.Rows[this.dgvXProjectLicense.Rows.Add(dataGridViewRow)].Cells[0];
             this.dgvXProjectLicense.BeginEdit(true);
         }
@@ -902,7 +900,7 @@ namespace AccessUploadOfChina.View
                 if ((row.Cells[0].Value == null || row.Cells[0].Value.ToString().Trim() == string.Empty) && (row.Cells[1].Value == null || row.Cells[1].Value.ToString().Trim() == string.Empty))
                     return;
             }
-            this.AppendLicenseRow((string)null, (string)null);
+            this.AppendLicenseRow(null, null);
         }
 
         private void btnLicenseDelete_Click(object sender, EventArgs e)
