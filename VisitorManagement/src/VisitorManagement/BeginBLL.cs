@@ -119,15 +119,15 @@ namespace VisitorManagement
 
             if (dbs != null)
             {
-                bool mrds = true;
+                bool databaseMissing = true;
                 foreach (string db in dbs)
                 {
                     if (db.ToLower() == MySQLHelper.SqlHelper.DBName.ToLower())
                     {
-                        mrds = false; break;
+                        databaseMissing = false; break;
                     }
                 }
-                if (mrds)
+                if (databaseMissing)
                     return DataBaseEnum.NotExist3500;
             }
             else

@@ -74,7 +74,7 @@ namespace VisitorManagement
             // request; with no rows, only the database updates happen.
             EmplOfEqupt[] emArray = mdal.GetEmplOfEquptByCardData(Convert.ToInt64(card));
             string cardUserName = mdal.GetCardUserName(VisitorCardsID);
-            VisitorHelper.SetCardStateWhereCardStateIsNot0And5(card);
+            VisitorHelper.SetCardStateWhereCardStateIsNot1And5(card);
 
             foreach (EmplOfEqupt em in emArray)
             {

@@ -41,12 +41,12 @@ namespace VisitorManagement
             // shorter than visitorIDs.
             foreach (int id in visitorIDs)
             {
-                using (OleDbDataReader visitorReader = dal.GetVisitorByAutoID(id))
-                if (visitorReader.HasRows)
+                using (OleDbDataReader cardReader = dal.GetVisitorByAutoID(id))
+                if (cardReader.HasRows)
                 {
-                    while (visitorReader.Read())
+                    while (cardReader.Read())
                     {
-                        Visitor vt = VisitorHelper.GetVisitorByReader(visitorReader);
+                        Visitor vt = VisitorHelper.GetVisitorByReader(cardReader);
                         visitors.Add(vt);
                     }
                 }
@@ -62,13 +62,13 @@ namespace VisitorManagement
         public Card[] GetLostCardByVisitorID(int visitorID)
         {
             List<Card> cards = new List<Card>();
-            using (OleDbDataReader visitorReader = dal.GetLostCardByVisitorID(visitorID))
-            if (visitorReader.HasRows)
+            using (OleDbDataReader cardReader = dal.GetLostCardByVisitorID(visitorID))
+            if (cardReader.HasRows)
             {
-                while (visitorReader.Read())
+                while (cardReader.Read())
                 {
                     Card card = new Card();
-                    card = VisitorHelper.GetCardByReader(visitorReader);
+                    card = VisitorHelper.GetCardByReader(cardReader);
                     cards.Add(card);
                 }
                 return cards.ToArray();
@@ -103,7 +103,7 @@ namespace VisitorManagement
             if (dal.UpdateCardLeaveTime(card.ID) > 0)
             {
                 //设置卡片操作状态
-                VisitorHelper.SetCardStateWhereCardStateIsNot0And5(card.CardID);
+                VisitorHelper.SetCardStateWhereCardStateIsNot1And5(card.CardID);
                 foreach (EmplOfEqupt eoe in mdal.GetEmplOfEquptByCardData(Convert.ToInt64(card.CardID)))
                 {
                     Equipment equpt = mdal.GetEquipmentByEquptID(eoe.EquptID);
@@ -142,7 +142,7 @@ namespace VisitorManagement
                 EmplOfEqupt[] eoes = mdal.GetEmplOfEquptByCardData(Convert.ToInt64(carddata));
 
                 //设置卡片操作状态
-                VisitorHelper.SetCardStateWhereCardStateIsNot0And5(carddata);
+                VisitorHelper.SetCardStateWhereCardStateIsNot1And5(carddata);
                 foreach (EmplOfEqupt eoe in eoes)
                 {
                     Equipment equpt = mdal.GetEquipmentByEquptID(eoe.EquptID);

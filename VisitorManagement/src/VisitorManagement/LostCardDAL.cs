@@ -131,7 +131,7 @@ namespace VisitorManagement
             return Convert.ToInt32(SqlHelper.ExecuteScalar(sql, parameters));
         }
 
-        internal int SetCardStateWhereCardStateIsNot0And5(string cardData)
+        internal int SetCardStateWhereCardStateIsNot1And5(string cardData)
         {
 
             // Only rows whose CardState is neither 1 nor 5 change.

@@ -254,7 +254,7 @@ namespace VisitorManagement
             string sUserName = dal.GetCardUserName(card);
             // Existing CardState rows for this card are adjusted before new ones are added, one
             // per permitted channel.
-            VisitorHelper.SetCardStateWhereCardStateIsNot0And5(card.CardID);
+            VisitorHelper.SetCardStateWhereCardStateIsNot1And5(card.CardID);
 
             var etmap = dal.GetEmplOfEquptByCardData(Convert.ToInt64(card.CardID));
 
@@ -772,10 +772,10 @@ namespace VisitorManagement
                         );
                     if (file != null)
                     {
-                        byte[] GeneratedList = file.FileData.BinaryData as byte[];
+                        byte[] imageBytes = file.FileData.BinaryData as byte[];
                         using (System.IO.MemoryStream ms = new System.IO.MemoryStream())
                         {
-                            ms.Write(GeneratedList, 0, GeneratedList.Length);
+                            ms.Write(imageBytes, 0, imageBytes.Length);
                             // The copied Bitmap no longer depends on the stream, which is disposed
                             // on return; GDI+ needs the source stream alive for the first bitmap.
                             Bitmap bmp = new Bitmap(new Bitmap(ms));
@@ -822,12 +822,12 @@ namespace VisitorManagement
                 String Name = new String(' ', 31);
                 String Sex = new String(' ', 4); // the reader's code page: 男 takes 2 bytes on Windows, 3 in UTF-8
                 String Folk = new String(' ', 10);
-                String Birthday = new String(' ', 19);
-                String Code = new String(' ', 71);
-                String Addr = new String(' ', 9);
-                String Agency = new String(' ', 9);
+                String IDNumber = new String(' ', 19);
+                String Address = new String(' ', 71);
+                String Birthday = new String(' ', 9);
                 String ExpireStart = new String(' ', 9);
-                String ExpireEnd = new String(' ', 31);
+                String ExpireEnd = new String(' ', 9);
+                String Agency = new String(' ', 31);
                 string picFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "photo.bmp");
                 //先删掉上次留下的图片文件
                 try
@@ -835,10 +835,7 @@ namespace VisitorManagement
                     if (File.Exists(picFile)) File.Delete(picFile);
                 }
                 catch { }
-                // Arguments are not in the declared parameter order, so values land in differently
-                // named locals. The parsing below reads the name from Name, the sex from Sex, the
-                // ID number from Birthday and the birth date from Addr.
-                Int16 State = ReadBaseInfos(ref Name, ref Sex, ref Folk, ref Addr, ref Birthday, ref Code, ref ExpireEnd, ref Agency, ref ExpireStart);
+                Int16 State = ReadBaseInfos(ref Name, ref Sex, ref Folk, ref Birthday, ref IDNumber, ref Address, ref Agency, ref ExpireStart, ref ExpireEnd);
                 if (State == 0 || State == 1) //读SDT二代证读卡器中的身份证成功
                 {
                     CloseComm(); //关闭COM口
@@ -854,10 +851,10 @@ namespace VisitorManagement
                         FormalName = Name.Substring(0, endindex).Trim();
                         endindex = Sex.IndexOf('\0');
                         FormalSex = Sex.Substring(0, endindex).Trim();
+                        endindex = IDNumber.IndexOf('\0');
+                        FormalCode = IDNumber.Substring(0, endindex).Trim();
                         endindex = Birthday.IndexOf('\0');
-                        FormalCode = Birthday.Substring(0, endindex).Trim();
-                        endindex = Addr.IndexOf('\0');
-                        DateTime Birth = DateTime.ParseExact(Addr.Substring(0, endindex).Trim(), "yyyyMMdd", System.Globalization.CultureInfo.CurrentCulture);
+                        DateTime Birth = DateTime.ParseExact(Birthday.Substring(0, endindex).Trim(), "yyyyMMdd", System.Globalization.CultureInfo.CurrentCulture);
                         // Age is the difference in years, less one before the birthday in the
                         // current year.
                         Age = DateTime.Now.Year - Birth.Year;

@@ -267,7 +267,7 @@ namespace VisitorManagement
                     }
                     break;
             }
-            connInfo.EquptType = GetEquptTypeByInt(qpt.EquptSN);
+            connInfo.EquptType = GetEquptTypeBySN(qpt.EquptSN);
 
             // 直接填回一串从数据库读出的密码
             StringBuilder pswBuilder = new StringBuilder();
@@ -319,7 +319,7 @@ namespace VisitorManagement
         /// </summary>
         /// <param name="sn">SN号</param>
         /// <returns>对应的设备类型</returns>
-        private static ConnectInfo.e_EquptType GetEquptTypeByInt(string sn)
+        private static ConnectInfo.e_EquptType GetEquptTypeBySN(string sn)
         {
             // 和对应的OEM做判断
             string str = sn.Substring(0, 8);
@@ -427,10 +427,10 @@ namespace VisitorManagement
         /// 设置卡状态为不为登记卡和退还卡之外的所有卡设置为丢失卡
         /// </summary>
         /// <param name="cardData">卡号</param>
-        internal static void SetCardStateWhereCardStateIsNot0And5(string cardData)
+        internal static void SetCardStateWhereCardStateIsNot1And5(string cardData)
         {
             LostCardDAL dal = new LostCardDAL();
-            dal.SetCardStateWhereCardStateIsNot0And5(cardData);
+            dal.SetCardStateWhereCardStateIsNot1And5(cardData);
         }
 
         /// <summary>

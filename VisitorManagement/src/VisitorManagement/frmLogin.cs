@@ -84,8 +84,8 @@ namespace VisitorManagement
         private void RemenberPsw()
         {
             //记忆密码
-            string curDirectory = Environment.CurrentDirectory;
-            curDirectory = Path.Combine(curDirectory, "Setting.xml");
+            string settingPath = Environment.CurrentDirectory;
+            settingPath = Path.Combine(settingPath, "Setting.xml");
             if (chbRePsw.Checked == true)
             {
                 XElement root = xml.Root;
@@ -106,7 +106,7 @@ namespace VisitorManagement
                 // file.
                 xml.Root.Element("RemenberPassword").SetValue("fault");
             }
-            xml.Save(curDirectory);
+            xml.Save(settingPath);
         }
 
         #region 登录界面加载程序
@@ -269,9 +269,9 @@ namespace VisitorManagement
         //将数据库信息加载到窗口上
         private void LoadSetting()
         {
-            string curDirectory = Environment.CurrentDirectory;
-            curDirectory = Path.Combine(curDirectory, "Setting.xml");
-            xml = XDocument.Load(curDirectory);
+            string settingPath = Environment.CurrentDirectory;
+            settingPath = Path.Combine(settingPath, "Setting.xml");
+            xml = XDocument.Load(settingPath);
             XElement root = xml.Root;
             XElement setting = root.Element("RemenberPassword");
             XElement uid = root.Element("UserID");
@@ -377,12 +377,12 @@ namespace VisitorManagement
             else
             {
                 MessageBox.Show(I18N.GetString("密码错误"), I18N.GetString("提示"));
-                string curDirectory = Environment.CurrentDirectory;
-                curDirectory = Path.Combine(curDirectory, "Setting.xml");
+                string settingPath = Environment.CurrentDirectory;
+                settingPath = Path.Combine(settingPath, "Setting.xml");
                 // A failed sign-in clears the remember flag in the file so the wrong stored
                 // password is not refilled next start.
                 xml.Root.Element("RemenberPassword").SetValue("fault");
-                xml.Save(curDirectory);
+                xml.Save(settingPath);
                 txtPsw.Text = "";
                 chbRePsw.Checked = false;
             }

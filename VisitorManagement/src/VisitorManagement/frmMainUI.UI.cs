@@ -1046,8 +1046,8 @@ namespace VisitorManagement
 
         private void btnCardState_Click(object sender, EventArgs e)
         {
-            frmCardState AD = new frmCardState();
-            AD.ShowDialog();
+            frmCardState cardStateForm = new frmCardState();
+            cardStateForm.ShowDialog();
         }
 
         private void pictureLamp_Click(object sender, EventArgs e)
@@ -1125,8 +1125,8 @@ namespace VisitorManagement
                     // The number is captured before mReaderCard is reset on success, so the slip
                     // lists the card that was actually issued.
                     var cardid = this.mReaderCard.ToString();
-                    var addIndex = this.bll.AddCard(this.mVisitorDetail, this.mVisitRegDeatil, teamID, this.mReaderCard);
-                    switch (addIndex)
+                    var issueResult = this.bll.AddCard(this.mVisitorDetail, this.mVisitRegDeatil, teamID, this.mReaderCard);
+                    switch (issueResult)
                     {
                         case CardReaderEnum.ConnectionFail:
                             MessageBox.Show(I18N.GetString("读卡器连接失败。"));
@@ -1309,11 +1309,11 @@ namespace VisitorManagement
         {
             // This is the height-to-width ratio. A 400x250 card with a box 139 high gives a width
             // of 139 / 0.625 = 222.
-            double iCardBLL = (double)bitmap.Height / bitmap.Width;
+            double heightToWidth = (double)bitmap.Height / bitmap.Width;
             int iWidth = this.pictureIDCard.Width;
             this.pictureIDCard.Image = bitmap;
             this.pictureIDCard.Location = new Point(0, 0);
-            this.pictureIDCard.Width = (int)(this.pictureIDCard.Height / iCardBLL);
+            this.pictureIDCard.Width = (int)(this.pictureIDCard.Height / heightToWidth);
             iWidth = this.pictureIDCard.Width - iWidth;
             this.panel7.Size = new Size(this.panel7.Size.Width + iWidth, this.panel7.Size.Height);
             this.panel7.Location = new Point(this.panel7.Location.X - iWidth, this.panel7.Location.Y);
@@ -2105,10 +2105,10 @@ namespace VisitorManagement
                 mintBMPSourceImg.Dispose();
                 mintBMPDestinImg = null;
 
-                Byte[] errorImage = memoryStream.ToArray();
+                Byte[] jpegBytes = memoryStream.ToArray();
                 memoryStream.Close();
                 memoryStream = null;
-                return errorImage;
+                return jpegBytes;
             }
         }
 

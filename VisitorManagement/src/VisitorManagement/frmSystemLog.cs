@@ -166,10 +166,10 @@ namespace VisitorManagement
                 dtEnd = DateTime.Now.AddYears(10);
             }
 
-            InvisibleSuperGrid(dtBegin, dtEnd);
+            HideRowsOutsideFilter(dtBegin, dtEnd);
         }
 
-        private void InvisibleSuperGrid(DateTime dtBegin, DateTime dtEnd)
+        private void HideRowsOutsideFilter(DateTime dtBegin, DateTime dtEnd)
         {
             foreach (DevComponents.DotNetBar.SuperGrid.GridRow row in this.superGridControl1.PrimaryGrid.Rows)
             {
