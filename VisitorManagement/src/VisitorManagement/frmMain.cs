@@ -236,7 +236,7 @@ namespace VisitorManagement
         /// </summary>
         private void btnSystemSetting_Click(object sender, EventArgs e)
         {
-            if (CurrentUser.CurUser.SettingPms == 0)
+            if (CurrentUser.CurUser.SettingPms == (int)Permission.None)
             {
                 MessageBox.Show(I18N.GetString("当前账户权限不足，无法查看系统设置。"));
                 return;
@@ -261,7 +261,7 @@ namespace VisitorManagement
             // window can be reselected without checking rights again.
             if (ShowFrom("frmOperator"))
                 return;
-            if (CurrentUser.CurUser.OperatorPms == 0)
+            if (CurrentUser.CurUser.OperatorPms == (int)Permission.None)
             {
                 MessageBox.Show(I18N.GetString("当前账户没有权限查看和修改操作员"), I18N.GetString("提示"));
                 return;
@@ -417,7 +417,7 @@ namespace VisitorManagement
         {
             if (ShowFrom("frmPermission"))
                 return;
-            if (CurrentUser.CurUser.TeamPms == 0)
+            if (CurrentUser.CurUser.TeamPms == (int)Permission.None)
             {
                 MessageBox.Show(I18N.GetString("当前账户权限不足，不法查看权限分组设置。"));
                 return;

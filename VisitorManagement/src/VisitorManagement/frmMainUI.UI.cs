@@ -1024,7 +1024,7 @@ namespace VisitorManagement
 
         private void btnTeamSetting_Click(object sender, EventArgs e)
         {
-            if (CurrentUser.CurUser.TeamPms == 0)
+            if (CurrentUser.CurUser.TeamPms == (int)Permission.None)
             {
                 MessageBox.Show(I18N.GetString("当前账户权限不足，不法查看权限分组设置。"));
                 return;

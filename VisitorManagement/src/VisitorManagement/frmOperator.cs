@@ -89,7 +89,7 @@ namespace VisitorManagement
         {
             // An OperatorPms below 2 gives no change rights on this screen, so every button that
             // writes is disabled. An operator with 0 can still open and browse the list.
-            if (CurrentUser.CurUser.OperatorPms < 2)
+            if (CurrentUser.CurUser.OperatorPms < (int)Permission.Modify)
             {
                 btnAddOperator.Enabled = false;
                 btnDelete.Enabled = false;
@@ -148,13 +148,13 @@ namespace VisitorManagement
             string str = null;
             switch (p)
             {
-                case 0:
+                case (int)Permission.None:
                     str = I18N.GetString("无权");
                     break;
-                case 1:
+                case (int)Permission.View:
                     str = I18N.GetString("只查");
                     break;
-                case 2:
+                case (int)Permission.Modify:
                     str = I18N.GetString("更改");
                     break;
             }

@@ -219,7 +219,7 @@ namespace VisitorManagement
         /// </summary>
         private void LoadUserPermission()
         {
-            if (CurrentUser.CurUser.TeamPms < 2)
+            if (CurrentUser.CurUser.TeamPms < (int)Permission.Modify)
             {
                 MessageBox.Show(I18N.GetString("由于当前账户权限不足，只能查询权限分组。"));
                 this.btnAdd1.Enabled = false;

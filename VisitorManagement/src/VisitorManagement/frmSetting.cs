@@ -324,7 +324,7 @@ namespace VisitorManagement
         {
             // Users with a SettingPms level below 2 can view the settings but cannot save them or
             // pick a backup path.
-            if (CurrentUser.CurUser.SettingPms < 2)
+            if (CurrentUser.CurUser.SettingPms < (int)Permission.Modify)
             {
                 btnSave.Enabled = false;
                 btnSelectPath.Enabled = false;
