@@ -67,8 +67,7 @@ namespace VisitorManagement
             {
                 while (cardReader.Read())
                 {
-                    Card card = new Card();
-                    card = VisitorHelper.GetCardByReader(cardReader);
+                    Card card = VisitorHelper.GetCardByReader(cardReader);
                     cards.Add(card);
                 }
                 return cards.ToArray();

@@ -512,14 +512,11 @@ namespace VisitorManagement
         {
             // Visit and card counts are recomputed from the database rather than incremented, so
             // repeated calls are idempotent.
-            int visitTimesNum = (int)dal.VisitTimesFromVisitor(visitor.ID);
-            int visitCardsNum = (int)dal.CardsFromVisitor(visitor.ID);
-            visitor.VisitTimes = visitTimesNum;
-            visitor.CardNum = visitCardsNum;
+            visitor.VisitTimes = dal.VisitTimesFromVisitor(visitor.ID);
+            visitor.CardNum = dal.CardsFromVisitor(visitor.ID);
             dal.UpdateVisitor(visitor);
 
-            int cardsNum = (int)dal.CardsFromVisitTimes(visitTimes.AutoID);
-            visitTimes.Cards = cardsNum;
+            visitTimes.Cards = dal.CardsFromVisitTimes(visitTimes.AutoID);
             dal.UpdateVisitTimes(visitTimes);
         }
         #endregion 校对访客退出次数

@@ -40,8 +40,7 @@ namespace VisitorManagement
                 new OleDbParameter("@EquptName",name),
                 new OleDbParameter("@TeamID",teamID)
             };
-            object id = MySQLHelper.SqlHelper.ExecuteScalar(strSql, ops);
-            return id;
+            return MySQLHelper.SqlHelper.ExecuteScalar(strSql, ops);
         }
 
         public OleDbDataReader GetTimePiece()

@@ -363,7 +363,7 @@ namespace VisitorManagement
             {
                 if (eoe.TimePieceIndex[i] != 0)
                 {
-                    FC8900.set_TimeGroupNum((byte)(i + 1), (byte)eoe.TimePieceIndex[i]);
+                    FC8900.set_TimeGroupNum((byte)(i + 1), eoe.TimePieceIndex[i]);
                 }
             }
             // 有效日期

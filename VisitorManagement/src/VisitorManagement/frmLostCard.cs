@@ -425,7 +425,7 @@ namespace VisitorManagement
 
         private void superGridControl1_ColumnResized(object sender, GridColumnEventArgs e)
         {
-             GridPanel theTable = (GridPanel)e.GridPanel;
+             GridPanel theTable = e.GridPanel;
              //Adjust Width To Fit
              if (theTable.Tag != null && theTable.Columns[theTable.Columns.Count - 1] == e.GridColumn)
              {

@@ -1268,7 +1268,7 @@ namespace VisitorManagement
         private void superGridControl1_RowClick(object sender, GridRowClickEventArgs e)
         {
             GridRow r = (GridRow)e.GridRow;
-            (r as GridRow).Checked = !(r as GridRow).Checked;
+            r.Checked = !r.Checked;
         }
     }
 }

@@ -655,7 +655,7 @@ namespace VisitorManagement
                         }
 
                         //另存为
-                        using (FileStream stream = File.Create(file.FileName.ToString()))
+                        using (FileStream stream = File.Create(file.FileName))
                         {
                             workbook.Write(stream);
                         }

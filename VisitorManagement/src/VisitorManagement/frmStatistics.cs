@@ -83,7 +83,7 @@ namespace VisitorManagement
 
                         // File.Create overwrites an existing file of the same name, which the save
                         // dialog lets the user pick.
-                        using (FileStream fs = File.Create(dialog.FileName.ToString()))
+                        using (FileStream fs = File.Create(dialog.FileName))
                         {
                             workbook.Write(fs);
                         }
@@ -153,7 +153,7 @@ namespace VisitorManagement
                 DateTime[] times = this.bll.GetTimes();
                 // Here times[0] is the start of the span and times[1] is its end. The other
                 // branches use the same indices for their open bounds.
-                TimeSpan span = (TimeSpan)(times[1] - times[0]);
+                TimeSpan span = times[1] - times[0];
                 // Averages use integer division by whole days, so fractions are dropped. For
                 // example, 45 people over a span of 30 days 12 hours gives Days = 30 and an
                 // average of 1.
@@ -177,7 +177,7 @@ namespace VisitorManagement
                 DateTime end = begin.AddYears(0x3e8);
                 // In this branch the averages divide by the days from begin to times[1], not by
                 // the days to the 1000-year bound used for the counts.
-                TimeSpan span2 = (TimeSpan)(this.bll.GetTimes()[1] - begin);
+                TimeSpan span2 = this.bll.GetTimes()[1] - begin;
                 int numberOfPeopleByTime = this.bll.GetNumberOfPeopleByTime(begin, end);
                 int cardsByTime = this.bll.GetCardsByTime(begin, end);
                 GridRow row4 = new GridRow(new object[] { I18N.GetString("全部"), begin.ToShortDateString() + I18N.GetString("之后"), numberOfPeopleByTime, cardsByTime, numberOfPeopleByTime / span2.Days, cardsByTime / span2.Days });
@@ -196,7 +196,7 @@ namespace VisitorManagement
                 DateTime[] timeArray2 = this.bll.GetTimes();
                 // With no begin date, the lower bound for both the counts and the day span is
                 // times[0].
-                TimeSpan span3 = (TimeSpan)(time2 - timeArray2[0]);
+                TimeSpan span3 = time2 - timeArray2[0];
                 int numberOfPeopleByTime = this.bll.GetNumberOfPeopleByTime(timeArray2[0], time2);
                 int cardsByTime = this.bll.GetCardsByTime(timeArray2[0], time2);
                 GridRow row6 = new GridRow(new object[] { I18N.GetString("全部"), time2.ToShortDateString() + I18N.GetString("之前"), numberOfPeopleByTime, cardsByTime, numberOfPeopleByTime / span3.Days, cardsByTime / span3.Days });
@@ -213,7 +213,7 @@ namespace VisitorManagement
             {
                 DateTime time3 = this.dateTimeBegin.Value;
                 DateTime time4 = this.dateTimeEnd.Value;
-                TimeSpan span4 = (TimeSpan)(time4 - time3);
+                TimeSpan span4 = time4 - time3;
                 int numberOfPeopleByTime = this.bll.GetNumberOfPeopleByTime(time3, time4);
                 int cardsByTime = this.bll.GetCardsByTime(time3, time4);
                 GridRow row8 = new GridRow(new object[] { I18N.GetString("全部"), time3.ToShortDateString() + I18N.GetString("至") + time4.ToShortDateString(), numberOfPeopleByTime, cardsByTime, numberOfPeopleByTime / span4.Days, cardsByTime / span4.Days });
