@@ -182,47 +182,47 @@ namespace VisitorManagement
                 int cardsByTime = this.bll.GetCardsByTime(begin, end);
                 GridRow row4 = new GridRow(new object[] { I18N.GetString("全部"), begin.ToShortDateString() + I18N.GetString("之后"), numberOfPeopleByTime, cardsByTime, numberOfPeopleByTime / span2.Days, cardsByTime / span2.Days });
                 this.superGridControl1.PrimaryGrid.Rows.Add(row4);
-                int[] numArray3 = this.bll.GetCardsByTeam(begin, end);
-                int[] numArray4 = this.bll.GetNumberOfPeopleByTeam(begin, end);
-                for (int j = 0; j < numArray4.Length; j++)
+                int[] cardsByTeam = this.bll.GetCardsByTeam(begin, end);
+                int[] numberOfPeopleByTeam = this.bll.GetNumberOfPeopleByTeam(begin, end);
+                for (int j = 0; j < numberOfPeopleByTeam.Length; j++)
                 {
-                    GridRow row5 = new GridRow(new object[] { this.teamName[j], begin.ToShortDateString() + I18N.GetString("之后"), numArray4[j], numArray3[j], numArray4[j] / span2.Days, numArray3[j] / span2.Days });
+                    GridRow row5 = new GridRow(new object[] { this.teamName[j], begin.ToShortDateString() + I18N.GetString("之后"), numberOfPeopleByTeam[j], cardsByTeam[j], numberOfPeopleByTeam[j] / span2.Days, cardsByTeam[j] / span2.Days });
                     this.superGridControl1.PrimaryGrid.Rows.Add(row5);
                 }
             }
             else if (string.IsNullOrEmpty(this.dateTimeBegin.Text) && !string.IsNullOrEmpty(this.dateTimeEnd.Text))
             {
-                DateTime time2 = this.dateTimeEnd.Value;
-                DateTime[] timeArray2 = this.bll.GetTimes();
+                DateTime end = this.dateTimeEnd.Value;
+                DateTime[] times = this.bll.GetTimes();
                 // With no begin date, the lower bound for both the counts and the day span is
                 // times[0].
-                TimeSpan span3 = time2 - timeArray2[0];
-                int numberOfPeopleByTime = this.bll.GetNumberOfPeopleByTime(timeArray2[0], time2);
-                int cardsByTime = this.bll.GetCardsByTime(timeArray2[0], time2);
-                GridRow row6 = new GridRow(new object[] { I18N.GetString("全部"), time2.ToShortDateString() + I18N.GetString("之前"), numberOfPeopleByTime, cardsByTime, numberOfPeopleByTime / span3.Days, cardsByTime / span3.Days });
+                TimeSpan span3 = end - times[0];
+                int numberOfPeopleByTime = this.bll.GetNumberOfPeopleByTime(times[0], end);
+                int cardsByTime = this.bll.GetCardsByTime(times[0], end);
+                GridRow row6 = new GridRow(new object[] { I18N.GetString("全部"), end.ToShortDateString() + I18N.GetString("之前"), numberOfPeopleByTime, cardsByTime, numberOfPeopleByTime / span3.Days, cardsByTime / span3.Days });
                 this.superGridControl1.PrimaryGrid.Rows.Add(row6);
-                int[] numArray6 = this.bll.GetCardsByTeam(timeArray2[0], time2);
-                int[] numArray7 = this.bll.GetNumberOfPeopleByTeam(timeArray2[0], time2);
-                for (int k = 0; k < numArray7.Length; k++)
+                int[] cardsByTeam = this.bll.GetCardsByTeam(times[0], end);
+                int[] numberOfPeopleByTeam = this.bll.GetNumberOfPeopleByTeam(times[0], end);
+                for (int k = 0; k < numberOfPeopleByTeam.Length; k++)
                 {
-                    GridRow row7 = new GridRow(new object[] { this.teamName[k], time2.ToShortDateString() + I18N.GetString("之前"), numArray7[k], numArray6[k], numArray7[k] / span3.Days, numArray6[k] / span3.Days });
+                    GridRow row7 = new GridRow(new object[] { this.teamName[k], end.ToShortDateString() + I18N.GetString("之前"), numberOfPeopleByTeam[k], cardsByTeam[k], numberOfPeopleByTeam[k] / span3.Days, cardsByTeam[k] / span3.Days });
                     this.superGridControl1.PrimaryGrid.Rows.Add(row7);
                 }
             }
             else
             {
-                DateTime time3 = this.dateTimeBegin.Value;
-                DateTime time4 = this.dateTimeEnd.Value;
-                TimeSpan span4 = time4 - time3;
-                int numberOfPeopleByTime = this.bll.GetNumberOfPeopleByTime(time3, time4);
-                int cardsByTime = this.bll.GetCardsByTime(time3, time4);
-                GridRow row8 = new GridRow(new object[] { I18N.GetString("全部"), time3.ToShortDateString() + I18N.GetString("至") + time4.ToShortDateString(), numberOfPeopleByTime, cardsByTime, numberOfPeopleByTime / span4.Days, cardsByTime / span4.Days });
+                DateTime begin = this.dateTimeBegin.Value;
+                DateTime end = this.dateTimeEnd.Value;
+                TimeSpan span4 = end - begin;
+                int numberOfPeopleByTime = this.bll.GetNumberOfPeopleByTime(begin, end);
+                int cardsByTime = this.bll.GetCardsByTime(begin, end);
+                GridRow row8 = new GridRow(new object[] { I18N.GetString("全部"), begin.ToShortDateString() + I18N.GetString("至") + end.ToShortDateString(), numberOfPeopleByTime, cardsByTime, numberOfPeopleByTime / span4.Days, cardsByTime / span4.Days });
                 this.superGridControl1.PrimaryGrid.Rows.Add(row8);
-                int[] numArray9 = this.bll.GetCardsByTeam(time3, time4);
-                int[] numArray10 = this.bll.GetNumberOfPeopleByTeam(time3, time4);
-                for (int m = 0; m < numArray10.Length; m++)
+                int[] cardsByTeam = this.bll.GetCardsByTeam(begin, end);
+                int[] numberOfPeopleByTeam = this.bll.GetNumberOfPeopleByTeam(begin, end);
+                for (int m = 0; m < numberOfPeopleByTeam.Length; m++)
                 {
-                    GridRow row9 = new GridRow(new object[] { this.teamName[m], time3.ToShortDateString() + I18N.GetString("至") + time4.ToShortDateString(), numArray10[m], numArray9[m], numArray10[m] / span4.Days, numArray9[m] / span4.Days });
+                    GridRow row9 = new GridRow(new object[] { this.teamName[m], begin.ToShortDateString() + I18N.GetString("至") + end.ToShortDateString(), numberOfPeopleByTeam[m], cardsByTeam[m], numberOfPeopleByTeam[m] / span4.Days, cardsByTeam[m] / span4.Days });
                     this.superGridControl1.PrimaryGrid.Rows.Add(row9);
                 }
             }
