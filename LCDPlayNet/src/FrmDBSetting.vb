@@ -86,7 +86,7 @@ Public Class FrmDBSetting
     Private Sub GetDBConn()
         Try
             ' Any CheckType other than 1 selects SQL Server login.
-            If mDB.CheckType = 1 Then
+            If mDB.CheckType = DBLogMode.OnWindows Then
                 cmbDatabaseMode.SelectedIndex = 0
             Else
                 cmbDatabaseMode.SelectedIndex = 1
@@ -125,9 +125,9 @@ Public Class FrmDBSetting
     Private Sub btnConnection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConnection.Click
 
         If cmbDatabaseMode.SelectedIndex = 0 Then
-            mDB.CheckType = 1
+            mDB.CheckType = DBLogMode.OnWindows
         Else
-            mDB.CheckType = 2
+            mDB.CheckType = DBLogMode.OnSQLServer
         End If
         mDB.ServerIP = txtServerAddr.Text
         mDB.DBName = txtDataBaseName.Text

@@ -45,7 +45,7 @@ Public Class FrmDialogTemplet
             MyBase.Text = value
             ' The title strip stays between 30% and 50% of the form width; at width 1000 that is
             ' 300 to 500 pixels.
-            Dim dbWidth As Integer = MyBase.Width * 0.3
+            Dim minWidth As Integer = MyBase.Width * 0.3
             Dim titWidth As Integer = 0
             Dim maxWidth As Integer = MyBase.Width * 0.5
             lblTitleMenu.Text = value
@@ -60,14 +60,14 @@ Public Class FrmDialogTemplet
                 Using g As Graphics = lblTitleMenu.CreateGraphics()
                     titWidth = g.MeasureString(value, lblTitleMenu.Font).Width + 20
                 End Using
-                If titWidth < dbWidth Then
-                    titWidth = dbWidth
+                If titWidth < minWidth Then
+                    titWidth = minWidth
                 ElseIf titWidth > maxWidth Then
                     titWidth = maxWidth
                 End If
             Else
                 ' An empty title hides the label but keeps the strip at its minimum width.
-                titWidth = dbWidth
+                titWidth = minWidth
                 lblTitleMenu.Visible = False
             End If
             PnlTitleMenu.Width = titWidth

@@ -211,8 +211,8 @@ Module ModMain
 
     End Function
 
-    Public Sub Sleep(ByVal iMic As Long)
-        System.Threading.Thread.Sleep(iMic)
+    Public Sub Sleep(ByVal iMilliseconds As Long)
+        System.Threading.Thread.Sleep(iMilliseconds)
     End Sub
 
     Public Sub NewTask(ByVal action As System.Action)

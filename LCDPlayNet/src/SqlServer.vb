@@ -84,7 +84,7 @@ Public Class SqlServer
         Try
             CARD3500DBConnectionString = String.Format(mSQLConnStr, mDatabaseName)
             mSqlCon.Open()
-            mErr = 0
+            mErr = DBErrCode.CodeNull
             Return True
         Catch ex As SqlException
             Dim lMsgText As String = String.Empty
@@ -96,15 +96,15 @@ Public Class SqlServer
                     Select Case .Number
                         Case 53
                             If .State = 0 Then
-                                mErr = 2
+                                mErr = DBErrCode.DBConnectionErr
 
                             End If
                         Case 10061
-                            mErr = 2
+                            mErr = DBErrCode.DBConnectionErr
                         Case 10060
-                            mErr = 2
+                            mErr = DBErrCode.DBConnectionErr
                         Case 18470
-                            mErr = 3
+                            mErr = DBErrCode.DBSQLUserErr
                         Case Else
                             MsgBox("连接数据库发生错误：" & ex.Message, MsgBoxStyle.OkOnly, "提示")
                     End Select
@@ -121,7 +121,7 @@ Public Class SqlServer
     ''' target database.
     ''' </summary>
     Public Function Connection(ByVal oDB As DBDetail) As Boolean
-        mErr = 0
+        mErr = DBErrCode.CodeNull
 
         Dim lDatabaseName As String
         Try
@@ -129,10 +129,10 @@ Public Class SqlServer
                 mSQLConnStr = GetLoginValidate(oDB.CheckType, oDB.User, oDB.Password, oDB.ServerIP)
                 lDatabaseName = oDB.DBName
                 mDatabaseName = lDatabaseName
-                Dim lMasterQueryPath As String = String.Format(mSQLConnStr, "master")
-                Dim lCheckDataBaseURL As String = "SELECT name FROM master.dbo.sysdatabases WHERE name=@DatabaseName;"
+                Dim lMasterConnStr As String = String.Format(mSQLConnStr, "master")
+                Dim lCheckDatabaseSql As String = "SELECT name FROM master.dbo.sysdatabases WHERE name=@DatabaseName;"
                 If mSqlCon IsNot Nothing Then mSqlCon.Close()
-                mSqlCon = New SqlConnection(lMasterQueryPath)
+                mSqlCon = New SqlConnection(lMasterConnStr)
 
 
                 ' On an open failure the connection stays closed, so the check below returns
@@ -149,15 +149,15 @@ Public Class SqlServer
                             Select Case .Number
                                 Case 53
                                     If .State = 0 Then
-                                        mErr = 2
+                                        mErr = DBErrCode.DBConnectionErr
 
                                     End If
                                 Case 10061
-                                    mErr = 2
+                                    mErr = DBErrCode.DBConnectionErr
                                 Case 10060
-                                    mErr = 2
+                                    mErr = DBErrCode.DBConnectionErr
                                 Case 18470
-                                    mErr = 3
+                                    mErr = DBErrCode.DBSQLUserErr
                                 Case Else
                                     MsgBox("连接数据库发生错误：" & ex.Message, MsgBoxStyle.OkOnly, "提示")
                             End Select
@@ -169,7 +169,7 @@ Public Class SqlServer
                 Dim lExistDB As Boolean = False
 
                 If mSqlCon.State = ConnectionState.Open Then
-                    Dim lCmdCheck As New SqlCommand(lCheckDataBaseURL, mSqlCon)
+                    Dim lCmdCheck As New SqlCommand(lCheckDatabaseSql, mSqlCon)
                     lCmdCheck.Parameters.AddWithValue("@DatabaseName", mDatabaseName)
                     Dim lDataReader As SqlDataReader = lCmdCheck.ExecuteReader
                     If lDataReader.HasRows <> 0 Then
@@ -188,22 +188,22 @@ Public Class SqlServer
                         Try
                             mSqlCon.Open()
                         Catch ex As Exception
-                            mErr = 4
+                            mErr = DBErrCode.DBOpenErr
                             Return False
                         End Try
                         '写配置文件 
 
                         If mSqlCon.State = ConnectionState.Open Then
-                            mErr = 0
+                            mErr = DBErrCode.CodeNull
                             CARD3500DBConnectionString = String.Format(mSQLConnStr, mDatabaseName)
                             Return CheckDatabase()
                         Else
-                            mErr = 4
+                            mErr = DBErrCode.DBOpenErr
                             Return False
                         End If
 
                     Else
-                        mErr = 1
+                        mErr = DBErrCode.DBDatabaseNull
                         Return False
                     End If
                 Else
@@ -320,9 +320,9 @@ Public Class SqlServer
             mSqlCon = Nothing
             SqlConnection.ClearAllPools()
             Dim lSqlText As String
-            Dim lMasterQueryPath As String = String.Format(mSQLConnStr, "master")
+            Dim lConnStr As String = String.Format(mSQLConnStr, "master")
             mSqlCon = New SqlConnection()
-            mSqlCon.ConnectionString = lMasterQueryPath
+            mSqlCon.ConnectionString = lConnStr
             mSqlCon.Open()
             ' REPLACE overwrites the existing database. FILE picks the backup set by position
             ' within the file, as listed by GetRecoverList.
@@ -334,8 +334,8 @@ Public Class SqlServer
             lCmd.ExecuteNonQuery()
             mSqlCon.Close()
 
-            lMasterQueryPath = String.Format(mSQLConnStr, mDatabaseName)
-            mSqlCon.ConnectionString = lMasterQueryPath
+            lConnStr = String.Format(mSQLConnStr, mDatabaseName)
+            mSqlCon.ConnectionString = lConnStr
             mSqlCon.Open()
             CheckDatabase()
 

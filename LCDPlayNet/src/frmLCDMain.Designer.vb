@@ -267,7 +267,7 @@ Partial Class frmLCDMain
         Dim watchType As String
         With mXMLSetting
             idList = .GetValue("IDList", "")
-            watchType = .GetValue("WatchType", "Only")
+            watchType = .GetValue("WatchType", AreaOnly)
         End With
         sgArea.BeginUpdate()
         If Len(idList) > 0 Then
@@ -278,7 +278,7 @@ Partial Class frmLCDMain
             Next
         End If
         sgArea.EndUpdate()
-        If watchType = "Only" Then
+        If watchType = AreaOnly Then
             OptOnly.Checked = True
         Else
             OptMuit.Checked = True

@@ -25,7 +25,7 @@ Partial Public Class frmLCDMain
         With Me.mXMLSetting
             ' "Muit" is stored whenever OptOnly is unchecked, so both option handlers end up
             ' writing the same key.
-            .SetValue("WatchType", If(Me.OptOnly.Checked, "Only", "Muit"))
+            .SetValue("WatchType", If(Me.OptOnly.Checked, AreaOnly, AreaMuit))
             .Save(gSettingPath)
         End With
     End Sub
@@ -602,7 +602,7 @@ Partial Public Class frmLCDMain
             para.LCDAreaName = tmp
 
             Dim sl As New List(Of Integer)
-            Dim rows As GridItemsCollection = CType(sgArea.PrimaryGrid, GridContainer).Rows
+            Dim rows As GridItemsCollection = sgArea.PrimaryGrid.Rows
             For Each row As GridRow In rows
                 Dim area As AreaDetail = CType(row.Tag, AreaDetail)
                 Dim used As Boolean = CType(row.Cells(0).Value, Boolean)
@@ -633,7 +633,7 @@ Partial Public Class frmLCDMain
             para.RecordPageSwitchTime = txtRecordPageSwitchTime.Value
 
 
-            rows = CType(sgNotice.PrimaryGrid, GridContainer).Rows
+            rows = sgNotice.PrimaryGrid.Rows
             Dim nl As List(Of frmLCD.Notice) = para.Notice
             ' The notice list is reused from the parameter object, so it is cleared before
             ' refilling. Checked notices with blank text are skipped.
@@ -827,7 +827,7 @@ Partial Public Class frmLCDMain
         ' rather than filled with every city.
         If mCityList.Count = rl.Count Then rl = Nothing
         sgCity.BeginUpdate()
-        Dim rows As GridItemsCollection = CType(sgCity.PrimaryGrid, GridContainer).Rows
+        Dim rows As GridItemsCollection = sgCity.PrimaryGrid.Rows
         rows.Clear()
         If rl IsNot Nothing AndAlso rl.Count > 0 Then
             For Each ct As City In rl
@@ -881,13 +881,13 @@ Partial Public Class frmLCDMain
         ' Setting mSearching makes the value-changed handler ignore the cell writes below, so they
         ' do not re-enter this method.
         mSearching = True
-        Dim rows As GridItemsCollection = CType(sgCity.PrimaryGrid, GridContainer).Rows
+        Dim rows As GridItemsCollection = sgCity.PrimaryGrid.Rows
         sgCity.BeginUpdate()
         ' Checking one row unchecks all the others, so at most one city is ever checked.
         ' Unchecking the checked row clears the weather city.
         If CType(oSelectRow.Cells(0).Value, Boolean) Then
             For Each row As GridRow In rows
-                If CObj(row) IsNot oSelectRow Then
+                If row IsNot oSelectRow Then
                     row.Cells(0).Value = False
                 Else
                     ShowWeather(CType(row.Tag, City))

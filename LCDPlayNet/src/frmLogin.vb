@@ -217,7 +217,7 @@ Public Class frmLogin
         mDB.Password = DecryptSettingPar(XML.GetValue("DBPW", ""))
         mDB.ServerIP = DecryptSettingPar(XML.GetValue("DBAddr", ""))
         If UCase(XML.GetValue("First", "")) = UCase("True") Then
-            bgwConnectDB.ReportProgress(0)
+            bgwConnectDB.ReportProgress(ConnectStringNULL)
             Exit Sub
         End If
 
@@ -229,23 +229,23 @@ Public Class frmLogin
                     mSQLServer.DBClose()
                 End If
             End If
-            bgwConnectDB.ReportProgress(1, New Object() {mXML.GetValue("Tip_1", ""), Color.White})
+            bgwConnectDB.ReportProgress(ConnectProgress, New Object() {mXML.GetValue("Tip_1", ""), Color.White})
             bRes = mSQLServer.Connection(mDB)
-            bgwConnectDB.ReportProgress(1, New Object() {String.Empty, Color.Red})
+            bgwConnectDB.ReportProgress(ConnectProgress, New Object() {String.Empty, Color.Red})
             If bRes = False Then
                 Select Case mSQLServer.GetErrCode
-                    Case 2
-                        bgwConnectDB.ReportProgress(2, mXML.GetValue("ConnDBErr", ""))
-                    Case 1
-                        bgwConnectDB.ReportProgress(2, mXML.GetValue("DBDatabaseNull", ""))
-                    Case 3
-                        bgwConnectDB.ReportProgress(2, mXML.GetValue("DBSQLUserErr", ""))
-                    Case 4
-                        bgwConnectDB.ReportProgress(2, mXML.GetValue("DBOpenErr", ""))
-                    Case 8
-                        bgwConnectDB.ReportProgress(2, mXML.GetValue("DBVerLow", ""))
+                    Case DBErrCode.DBConnectionErr
+                        bgwConnectDB.ReportProgress(ConnectMessage, mXML.GetValue("ConnDBErr", ""))
+                    Case DBErrCode.DBDatabaseNull
+                        bgwConnectDB.ReportProgress(ConnectMessage, mXML.GetValue("DBDatabaseNull", ""))
+                    Case DBErrCode.DBSQLUserErr
+                        bgwConnectDB.ReportProgress(ConnectMessage, mXML.GetValue("DBSQLUserErr", ""))
+                    Case DBErrCode.DBOpenErr
+                        bgwConnectDB.ReportProgress(ConnectMessage, mXML.GetValue("DBOpenErr", ""))
+                    Case DBErrCode.DBDoorDBVerLow
+                        bgwConnectDB.ReportProgress(ConnectMessage, mXML.GetValue("DBVerLow", ""))
                     Case Else
-                        bgwConnectDB.ReportProgress(2, mXML.GetValue("ConnDBErr", ""))
+                        bgwConnectDB.ReportProgress(ConnectMessage, mXML.GetValue("ConnDBErr", ""))
                 End Select
 
             Else
@@ -254,22 +254,22 @@ Public Class frmLogin
                 GetSQLServerVersion(sverlong, sverstring)
 
                 If sverlong < 2000 Then
-                    bgwConnectDB.ReportProgress(2, "数据库版本过低，请更换为 Microsoft SQL Server 2005 或以上版本！")
+                    bgwConnectDB.ReportProgress(ConnectMessage, "数据库版本过低，请更换为 Microsoft SQL Server 2005 或以上版本！")
                     Exit Sub
                 ElseIf sverlong = 2000 Then
                     Dim savesplits() As String = Split(sverstring, ".")
                     If UBound(savesplits) = 2 Then
                         If CLng(savesplits(2)) < 2039 Then
-                            bgwConnectDB.ReportProgress(2, "数据库版本过低，请更换为 Microsoft SQL Server 2005 或以上版本！")
+                            bgwConnectDB.ReportProgress(ConnectMessage, "数据库版本过低，请更换为 Microsoft SQL Server 2005 或以上版本！")
                             Exit Sub
                         End If
                     End If
                 End If
 
-                bgwConnectDB.ReportProgress(3)
+                bgwConnectDB.ReportProgress(ConnectOver)
             End If
         Else
-            bgwConnectDB.ReportProgress(0)
+            bgwConnectDB.ReportProgress(ConnectStringNULL)
         End If
     End Sub
 
@@ -302,20 +302,20 @@ Public Class frmLogin
 
     Private Sub bgwConnectDB_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles bgwConnectDB.ProgressChanged
         Dim Setting As DataTool.XMLOpt
-        If e.ProgressPercentage = 0 Then
+        If e.ProgressPercentage = ConnectStringNULL Then
             btnServerSet_Click(Nothing, Nothing)
         End If
-        If e.ProgressPercentage = 1 Then
+        If e.ProgressPercentage = ConnectProgress Then
             Dim para = e.UserState
             Dim sMsg As String = para(0)
             Dim iColor As Color = para(1)
             ShowTip(sMsg, iColor)
         End If
-        If e.ProgressPercentage = 2 Then
+        If e.ProgressPercentage = ConnectMessage Then
             MsgBox(e.UserState, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, gLanguageXML.GetValue("MsgErr", ""))
             SetFormEnabled(True, False)
         End If
-        If e.ProgressPercentage = 3 Then
+        If e.ProgressPercentage = ConnectOver Then
             mSQLServer.DBClose()
             mSQLServer = Nothing
             Setting = GetSettingXML()
