@@ -36,7 +36,7 @@ namespace IPCStreamLib
             // event interface. In that case nothing after it runs, and the provider stays
             // uninitialised.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref gUID, out ppCP);
-            this.m_ConnectionPoint = (IConnectionPoint) ppCP;
+            this.m_ConnectionPoint = ppCP;
             // Replacing the list here drops no live sinks. Init only runs while m_ConnectionPoint
             // is null, and that only happens after the list was emptied and set to null.
             this.m_aEventSinkHelpers = new ArrayList();

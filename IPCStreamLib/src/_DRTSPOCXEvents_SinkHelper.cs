@@ -17,24 +17,24 @@ namespace IPCStreamLib
         /// </summary>
         public int m_dwCookie = 0;
         public _DRTSPOCXEvents_CaptureResultEventHandler m_CaptureResultDelegate = null;
-        public void CaptureResult(bool bChecked, string bsFile, string sError)
+        public void CaptureResult(bool bSuccess, string sName, string sFailReason)
         {
             // A sink built for a different event leaves this delegate null, so the call is dropped
             // instead of throwing.
             if (m_CaptureResultDelegate != null)
-                m_CaptureResultDelegate(bChecked, bsFile, sError);
+                m_CaptureResultDelegate(bSuccess, sName, sFailReason);
         }
         public _DRTSPOCXEvents_RecordResuleEventHandler m_RecordResuleDelegate = null;
-        public void RecordResule(bool bChecked, string bsFile, string sError)
+        public void RecordResule(bool bSuccess, string pName, string FailReason)
         {
             if (m_RecordResuleDelegate != null)
-                m_RecordResuleDelegate(bChecked, bsFile, sError);
+                m_RecordResuleDelegate(bSuccess, pName, FailReason);
         }
         public _DRTSPOCXEvents_ConnectStateEventHandler m_ConnectStateDelegate = null;
-        public void ConnectState(int nstate, string spath)
+        public void ConnectState(int StatusCode, string describle)
         {
             if (m_ConnectStateDelegate != null)
-                m_ConnectStateDelegate(nstate, spath);
+                m_ConnectStateDelegate(StatusCode, describle);
         }
         public _DRTSPOCXEvents_ClickEventHandler m_ClickDelegate = null;
         public void Click()
@@ -94,16 +94,16 @@ namespace IPCStreamLib
                 m_MouseMoveDelegate(Button, Shift, x, y);
         }
         public _DRTSPOCXEvents_SearchDVREventHandler m_SearchDVRDelegate = null;
-        public void SearchDVR(short playstate, string m_data)
+        public void SearchDVR(short lNum, string sDVRList)
         {
             if (m_SearchDVRDelegate != null)
-                m_SearchDVRDelegate(playstate, m_data);
+                m_SearchDVRDelegate(lNum, sDVRList);
         }
         public _DRTSPOCXEvents_LoginDVREventEventHandler m_LoginDVREventDelegate = null;
-        public void LoginDVREvent(string m_data, bool blogin)
+        public void LoginDVREvent(string sIP, bool bSuccess)
         {
             if (m_LoginDVREventDelegate != null)
-                m_LoginDVREventDelegate(m_data, blogin);
+                m_LoginDVREventDelegate(sIP, bSuccess);
         }
 
         /// <summary>
