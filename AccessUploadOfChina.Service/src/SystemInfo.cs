@@ -23,7 +23,7 @@ namespace AccessUploadOfChina.Service
                 string sql = "SELECT TOP 1 [SystemKey],CAST([SystemValue] as binary(200)) AS [SystemValue] FROM SystemInfo WHERE [SystemKey]='" + Escape(key) + "';";
                 return Get(sql);
             }
-            return dal.Get(key) as Model.SystemInfo;
+            return dal.Get(key);
         }
 
         Model.SystemInfo Get(string sql)

@@ -228,7 +228,7 @@ namespace AccessUploadOfChina.View
 
             if (DateTime.TryParse(result.HttpBody.Replace("\"", ""), out dberTime))
             {
-                var timeSeconds = ((TimeSpan)(dberTime - DateTime.Now)).TotalSeconds;
+                var timeSeconds = (dberTime - DateTime.Now).TotalSeconds;
                 int intervalSecond = (int)timeSeconds;
                 if (Math.Abs(intervalSecond) > 5)
                 {
