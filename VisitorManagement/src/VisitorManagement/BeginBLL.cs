@@ -501,32 +501,31 @@ REFERENCES [dbo].[Visitor] ([autoID])
                 {
                     // Any earlier backup is copied aside and replaced with an empty file before a
                     // new one is written; the copy is put back if the new backup fails.
-                    if (File.Exists(bakPath))
+                    string oldPath = bakPath + ".old";
+                    bool hadBackup = File.Exists(bakPath);
+                    if (hadBackup)
                     {
-                        string oldPath = bakPath + ".old";
                         File.Copy(bakPath, oldPath, true);
                         File.Delete(bakPath);
                         FileStream fs = File.Create(bakPath); fs.Close(); fs.Dispose();
-                        try
-                        {
-                            dal.SaveSqlDataBase(bakPath);
-                        }
-                        catch
-                        {
-                            File.Copy(oldPath, bakPath, true);
-                            throw;
-                        }
-                        finally
-                        {
-                            File.Delete(oldPath);
-                        }
-                        return;
                     }
                     else
                     {
                         FileStream fs = File.Create(bakPath); fs.Close(); fs.Dispose();
                     }
-                    dal.SaveSqlDataBase(bakPath);
+                    try
+                    {
+                        dal.SaveSqlDataBase(bakPath);
+                    }
+                    catch
+                    {
+                        if (hadBackup) File.Copy(oldPath, bakPath, true);
+                        throw;
+                    }
+                    finally
+                    {
+                        if (hadBackup) File.Delete(oldPath);
+                    }
                 }
             }
         }
