@@ -29,9 +29,17 @@ namespace VisitorManagement.Tests
             string file = Path.Combine(Program.Folder, "Devices.xml");
             var devices = XDocument.Load(Path.Combine(Program.Root, "stubs", "FCardCDrive", "Devices.xml"));
             devices.Root.Element("Controller").SetAttributeValue("Online", online ? "true" : "false");
-            devices.Save(file);
+            SaveDevices(devices, file);
             ConnectMain.DevicesFile = file;
             return file;
+        }
+
+        /// <summary>Writes the devices file aside and swaps it in, as the controller stand-in does, since a read of it may be under way.</summary>
+        static void SaveDevices(XDocument devices, string file)
+        {
+            devices.Save(file + ".new");
+            if (File.Exists(file)) File.Replace(file + ".new", file, null);
+            else File.Move(file + ".new", file);
         }
 
         static XElement HeldCard(string file, string number = "1234567") =>
@@ -91,7 +99,7 @@ namespace VisitorManagement.Tests
                 Assert.Null(HeldCard(file));
                 var doc = XDocument.Load(file);
                 doc.Root.Element("Controller").SetAttributeValue("Online", "true");
-                doc.Save(file);
+                SaveDevices(doc, file);
                 Program.WaitFor(() => Program.Execute(Program.Name, "select CardState from VisitorCardState").ToString() == "1");
                 Assert.NotNull(HeldCard(file));
             }
@@ -210,7 +218,7 @@ namespace VisitorManagement.Tests
                 {
                     var devices = XDocument.Load(file);
                     devices.Root.Element("Reader").SetAttributeValue("Card", card);
-                    devices.Save(file);
+                    SaveDevices(devices, file);
                     desk.btnCheckIn_Click(null, EventArgs.Empty);
                     Program.WaitFor(() => !VisitorHelper.IsComplete);   // the issuer found, the registration open
                     desk.btn2ndIDCard.PerformClick();
