@@ -196,6 +196,16 @@ namespace VisitorManagement.Tests
                 Assert.Equal(new[] { "1号门", "3号门", "4号门" }, doors.Items.Cast<object>().Select(o => o.ToString().Trim()));
                 Program.Field<ButtonX>(team, "btnAdd1").PerformClick();   // a right on 1号门
                 Assert.Equal(new[] { "3号门", "4号门" }, doors.Items.Cast<object>().Select(o => o.ToString().Trim()));
+                var shown = new List<string>();
+                var closer = Program.CloseMessageBoxes(shown);
+                try
+                {
+                    Program.Field<ComboBox>(team, "cmbOpenTimes1").Text = "两次";   // typed, not chosen
+                    Program.Field<ButtonX>(team, "btnAdd1").PerformClick();
+                    Assert.Equal(new[] { "请输入正确的数字" }, shown);
+                    Assert.Equal(2, doors.Items.Count);
+                }
+                finally { closer.Dispose(); }
             }
         }
 

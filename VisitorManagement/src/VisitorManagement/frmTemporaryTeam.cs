@@ -267,6 +267,10 @@ namespace VisitorManagement
             {
                 System.Windows.Forms.MessageBox.Show(TOOL.I18N.GetString("添加失败\r\n错误信息：") + x.Message);
             }
+            catch (FormatException)
+            {
+                System.Windows.Forms.MessageBox.Show(TOOL.I18N.GetString("请输入正确的数字"), TOOL.I18N.GetString("提示"));
+            }
             // The grid and door list are reloaded even after a failure, so they always reflect the
             // stored data.
             frmPermission frmPermission = new frmPermission();
@@ -385,6 +389,10 @@ namespace VisitorManagement
             catch (System.Data.OleDb.OleDbException x)
             {
                 System.Windows.Forms.MessageBox.Show(TOOL.I18N.GetString("添加失败\r\n错误信息：") + x.Message);
+            }
+            catch (FormatException)
+            {
+                System.Windows.Forms.MessageBox.Show(TOOL.I18N.GetString("请输入正确的数字"), TOOL.I18N.GetString("提示"));
             }
             frmPermission frmPermission = new frmPermission();
             frmPermission.LoadPermissionDataByTeamID(5, this.superGridControl1);
