@@ -31,7 +31,7 @@ namespace AccessUploadOfChina.View.Helper
         /// <summary>
         /// 时间服务地址: 程序 .config 文件的 TimeUrl, 没有时用默认地址
         /// </summary>
-        public static string TimeUrl = System.Configuration.ConfigurationManager.AppSettings["TimeUrl"] ?? "http://time.example/WebAPI/Login/GetServerDateTime";
+        public static string TimeUrl = System.Configuration.ConfigurationManager.AppSettings["TimeUrl"] ?? "https://time.example/WebAPI/Login/GetServerDateTime";
         /// <summary>
         /// 一卡通用的数据库版本号
         /// </summary>
